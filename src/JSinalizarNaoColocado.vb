@@ -1,0 +1,28 @@
+Imports GalmelioSisoDal.CentralCandidaturas
+Imports RestSharp
+Public Class JSinalizarNaoColocado
+    Private myAct As Action(Of CandidaturaLinha)
+    Private myValue As CandidaturaLinha
+    ''' <summary>
+    ''' Must be called before Guardar is clicked; value must not be Nothing.
+    ''' </summary>
+    Public Sub Populate(saveAction As Action(Of CandidaturaLinha), value As CandidaturaLinha)
+        myAct = saveAction
+        myValue = value
+        Me.ckbNaoColocado.Checked = value.ConfirmadoComoNaoColocado
+    End Sub
+
+    Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
+        ' The flag is set locally before the POST, so the caller receives it whatever the service
+        ' answers.
+        myValue.ConfirmadoComoNaoColocado = Me.ckbNaoColocado.Checked
+        Dim strLink = GetUrlCentral() + "/" & $"/api/candidaturas/UpdateNaoColocacao/{myValue.Id}/{Me.ckbNaoColocado.Checked}"
+        Dim c = New RestClient(strLink)
+        Dim rq As New RestRequest(Method.POST)
+        rq.AddCentralHeaders
+        Dim responseAPI = c.Execute(rq)
+        Me.Close
+        Me.Dispose()
+        myAct.Invoke(myValue)
+    End Sub
+End Class

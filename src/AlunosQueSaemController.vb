@@ -95,7 +95,7 @@ Public Class AlunosQueSaemController
         If response Is Nothing OrElse String.IsNullOrEmpty(response.Content) Then
             cabCentral = New List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab)
         Else
-            cabCentral = ServiceStack.Text.StringExtensions.FromJson(Of List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab))(response.Content)
+            cabCentral = ServiceStack.StringExtensions.FromJson(Of List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab))(response.Content)
             If cabCentral Is Nothing Then
                 cabCentral = New List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab)
             End If

@@ -1,6 +1,6 @@
 Imports RestSharp
 Imports ServiceStack.Text
-Imports MilaLia.Core.Shared
+Imports InovarMais.Core.Shared
 
 ''' <summary>
 ''' Loads the published lists once, at construction; later calls read that snapshot and never

@@ -4,10 +4,10 @@ Imports InovarDal.DALENSINOBASICO
 Imports InovarDal.DALIDENT
 Imports InovarDal.DALMISI
 Imports InovarSisoDal.CentralCandidaturas
-Imports MilaLia.Core
-Imports MilaLia.Core.Extensions
-Imports MilaLia.Core.Extensions.Collections
-Imports MilaLia.Core.Extensions.Data
+Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Extensions.Collections
+Imports InovarMais.Core.Extensions.Data
 Imports ServiceStack.Text
 Imports CentralCandidaturasService
 
@@ -832,7 +832,7 @@ Public Class ImportadorXLSX
             " from Escolas_MISI  " +
             " left join Agrupamentos_MISI on Cod_Agrupamento = Agrup_ID  " +
             " order by C "
-        Dim dt As DataTable = SQL.Q(MilaLia.Core.Shared.BdItem.CentralCandidaturas, query)
+        Dim dt As DataTable = SQL.Q(InovarMais.Core.Shared.BdItem.CentralCandidaturas, query)
         Return dt
     End Function
 
@@ -855,7 +855,7 @@ Public Class ImportadorXLSX
 
         ' Only enrolments of the current central school year are read, and student ids are
         ' integers, so joining them needs no quoting.
-        Dim dtMatriculas As DataTable = SQL.Q(MilaLia.Core.Shared.BdItem.EnsinoBasico, InovarDal.DALENSINOBASICO.DB.Select(Matricula.Columns.Fk_Aluno, Matricula.Columns.Fk_Nivel, Turma.Columns.Fk_Escola, Matricula.Columns.EscalaoAbonoFamilia, Matricula.Columns.EscalaoAse, Matricula.Columns.TransitaExtenso, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula).From(Matricula.Schema).InnerJoin(Turma.Pk_TurmaColumn, Matricula.Fk_TurmaColumn).BuildSqlStatement() & "left join " & InovarDal.DALENSINOBASICO.Tables.AvaliacaoMatriculaTurma & " on " & Turma.Columns.Pk_Turma & " = " & AvaliacaoMatriculaTurma.Fk_TurmaColumn.QualifiedName & " and " & AvaliacaoMatriculaTurma.Columns.Fk_Matricula & " = " & Matricula.Columns.Pk_Matricula & " Where " & Turma.Columns.AnoLectivo & " = " & SharedFunctions.GetAnoLetivoCentral().ToString & " And " & Matricula.Columns.Fk_Aluno & " in (" & String.Join(", ", idsAlunos) & ") And " & Matricula.Columns.Fk_SituacaoDaMatricula & " not in (2, 3)")
+        Dim dtMatriculas As DataTable = SQL.Q(InovarMais.Core.Shared.BdItem.EnsinoBasico, InovarDal.DALENSINOBASICO.DB.Select(Matricula.Columns.Fk_Aluno, Matricula.Columns.Fk_Nivel, Turma.Columns.Fk_Escola, Matricula.Columns.EscalaoAbonoFamilia, Matricula.Columns.EscalaoAse, Matricula.Columns.TransitaExtenso, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula).From(Matricula.Schema).InnerJoin(Turma.Pk_TurmaColumn, Matricula.Fk_TurmaColumn).BuildSqlStatement() & "left join " & InovarDal.DALENSINOBASICO.Tables.AvaliacaoMatriculaTurma & " on " & Turma.Columns.Pk_Turma & " = " & AvaliacaoMatriculaTurma.Fk_TurmaColumn.QualifiedName & " and " & AvaliacaoMatriculaTurma.Columns.Fk_Matricula & " = " & Matricula.Columns.Pk_Matricula & " Where " & Turma.Columns.AnoLectivo & " = " & SharedFunctions.GetAnoLetivoCentral().ToString & " And " & Matricula.Columns.Fk_Aluno & " in (" & String.Join(", ", idsAlunos) & ") And " & Matricula.Columns.Fk_SituacaoDaMatricula & " not in (2, 3)")
         Dim escolasAgrups As List(Of EscolasAgrupamento) = (New EscolasAgrupamentoCollection).Load().ToList()
 
         Dim infoMatricula As New List(Of DadosMatriculaInovarAlunos)
@@ -1021,7 +1021,7 @@ Public Class ImportadorXLSX
 
         ' Single quotes are doubled inside the LIKE literal, and % makes it a prefix match. The
         ' selected OutroDocIdent is cut to eight characters.
-        Dim dtBiFound As DataTable = SQL.Q(MilaLia.Core.Shared.BdItem.Ident, InovarDal.DALIDENT.DB.Select(IdentAluno.Columns.Pk_IdentAluno, IdentAluno.Columns.NumeroProcesso, "LEFT(" & IdentAluno.Columns.OutroDocIdent & ", 8) OutroDocIdent").From(IdentAluno.Schema).BuildSqlStatement() &
+        Dim dtBiFound As DataTable = SQL.Q(InovarMais.Core.Shared.BdItem.Ident, InovarDal.DALIDENT.DB.Select(IdentAluno.Columns.Pk_IdentAluno, IdentAluno.Columns.NumeroProcesso, "LEFT(" & IdentAluno.Columns.OutroDocIdent & ", 8) OutroDocIdent").From(IdentAluno.Schema).BuildSqlStatement() &
              " Where " & String.Join(" or ", lBi_8digitos.Select(Function(x) IdentAluno.Columns.OutroDocIdent & " like '" & x.Replace("'", "''") & "%'")))
 
         For Each rowAlu As DataRow In dtBiFound8.Rows

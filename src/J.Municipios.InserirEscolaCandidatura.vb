@@ -4,7 +4,7 @@ Imports CentralMatriculas.PesquisaIrmaosService
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
 Imports InovarDal.DALMISI
-Imports MilaLia.Core.Web
+Imports InovarMais.Core.Web
 Imports InovarSisoDal.CentralCandidaturas
 Imports InovarSisoDal.GestaoMatriculas
 

@@ -1,4 +1,4 @@
-Imports MilaLia.Core.Web
+Imports InovarMais.Core.Web
 Imports Gizmox.WebGUI.Forms
 Public Class JConfirmacaoAreas
     Inherits FormBase

@@ -1,6 +1,6 @@
 Imports Gizmox.WebGUI.Forms
-Imports AlvaBex
-Imports MilaLia.Core.Shared
+Imports InovarSisoDal
+Imports InovarMais.Core.Shared
 Imports EnsinoBasico
 
 Public Class JDocumentos

@@ -2,12 +2,12 @@ Option Explicit On
 Option Strict On
 
 Imports Gizmox.WebGUI.Forms
-Imports LandaRia.EmbeddedResources
-Imports TalroZo.EnsinoBasicoNovoModelo.SubModels
-Imports AlvaBex.CentralCandidaturas
+Imports InovarAlunos.EmbeddedResources
+Imports InovarServices.EnsinoBasicoNovoModelo.SubModels
+Imports InovarSisoDal.CentralCandidaturas
 
 Partial Public Class JMunicipiosFichaDeCandidatura
-    Inherits MilaLia.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     Private WithEvents lblIDMatricula As Label
 
@@ -186,7 +186,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     End Sub
 
     Private Sub preencheTipoIdent(combo As ComboBox)
-        Dim serv As New TalroZo.GLOBAL_.UtilService
+        Dim serv As New InovarServices.GLOBAL_.UtilService
         Dim itens = serv.DaTipoIdentificacao(False)
         combo.DataSource = itens
         combo.ValueMember = "PKTipoIdent"

@@ -1,20 +1,20 @@
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioMais.Core.Shared
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioDal
-Imports GalmelioSisoDal
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarMais.Core.Shared
+Imports InovarMais.Core.Extensions
+Imports InovarDal
+Imports InovarSisoDal
+Imports InovarSisoDal.CentralCandidaturas
 Imports System.IO
 Imports System.Drawing
-Imports GalmelioServices
-Imports GalmelioServices.GLOBAL_
-Imports GalmelioMais.Core
+Imports InovarServices
+Imports InovarServices.GLOBAL_
+Imports InovarMais.Core
 Imports System.Net
-Imports GalmelioAlunos.Commons
+Imports InovarAlunos.Commons
 Imports EnsinoBasico
 
 Partial Public Class JMunicipiosFichaDeCandidatura
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     Private Sub cmbAgrupamento_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbAgrupamento.SelectedValueChanged
 

@@ -3,11 +3,11 @@ Imports System.Drawing
 Imports Gizmox.WebGUI.Common
 Imports Gizmox.WebGUI.Forms
 Imports Gizmox.WebGUI.Common.Resources
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 
 
 Partial Class JMunicipiosFichaDeCandidatura
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
 #Region "Web Designer"
 #Region "Methods"

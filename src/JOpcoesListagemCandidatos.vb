@@ -1,4 +1,4 @@
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core.Web
 Imports Gizmox.WebGUI.Forms
 
 Public Class JOpcoesListagemCandidatos

@@ -1,5 +1,5 @@
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 Imports EnsinoBasico
 Public Class JPesquisaIrmaos
     Private myCandidatura As CandidaturaCab

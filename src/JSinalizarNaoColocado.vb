@@ -1,4 +1,4 @@
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 Imports RestSharp
 Public Class JSinalizarNaoColocado
     Private myAct As Action(Of CandidaturaLinha)

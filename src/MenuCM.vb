@@ -2,11 +2,11 @@ Imports Gizmox.WebGUI.Common
 Imports Gizmox.WebGUI.Forms
 Imports Gizmox.WebGUI.Common.Interfaces
 Imports System.ComponentModel
-Imports GalmelioServices
-Imports GalmelioServices.GLOBAL_
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Logging
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarServices
+Imports InovarServices.GLOBAL_
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Logging
+Imports InovarSisoDal.CentralCandidaturas
 Imports EnsinoBasico
 
 ''' <summary>
@@ -15,7 +15,7 @@ Imports EnsinoBasico
 ''' the options list runs group-wide tasks.
 ''' </summary>
 Public Class MenuCM
-    Inherits GalmelioMais.Core.Web.UserControlBase
+    Inherits InovarMais.Core.Web.UserControlBase
 
     Dim anoLetivoAtual As Integer
     Dim ctrlCandidatos As MunicipiosCentralMatriculas
@@ -49,7 +49,7 @@ Public Class MenuCM
             SessionHelper.CodigoMunicipio = CodigoMunicipio
             SessionHelper.AnoLetivo = AnoLetivo
             SessionHelper.CodigoAgrupamento = CodigoAgrupamento
-            SessionHelper.Galmelio = Galmelio
+            SessionHelper.Inovar = Galmelio
             SessionHelper.Username = Username
 
 

@@ -1,0 +1,1 @@
+' The maker's libraries: one folder per namespace.

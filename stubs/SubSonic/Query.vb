@@ -1,0 +1,1 @@
+' Stand-in for SubSonic 2, running its queries on PostgreSQL.

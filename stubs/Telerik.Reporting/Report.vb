@@ -1,0 +1,1 @@
+' Stand-in for the report renderer (Telerik.Reporting).

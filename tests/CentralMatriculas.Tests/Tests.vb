@@ -1,0 +1,1 @@
+' Tests of the first commit's code, as the program joins it.

@@ -21,13 +21,15 @@ export PGHOST=127.0.0.1 PGUSER=postgres PGPASSWORD=postgres PGDATABASE=centralma
 export CENTRAL_PORT=${CENTRAL_PORT:-$(python3 -c 'import socket;s=socket.socket();s.bind(("127.0.0.1",0));print(s.getsockname()[1])')}
 export CENTRAL_URL="http://127.0.0.1:$CENTRAL_PORT/"
 export CENTRAL_DATA=${CENTRAL_DATA:-$PWD/.central-data}
+# The key the central server accepts in the apikey header; db/ writes it as the school record's AppKey.
+export CENTRAL_APIKEY=${CENTRAL_APIKEY:-central-local}
 
 services_load() {
-  for f in db/*.sql; do [ -e "$f" ] && psql -q -v ON_ERROR_STOP=1 -v central_url="$CENTRAL_URL" -f "$f" >/dev/null; done
+  for f in db/*.sql; do [ -e "$f" ] && psql -q -v ON_ERROR_STOP=1 -v central_url="$CENTRAL_URL" -v central_apikey="$CENTRAL_APIKEY" -f "$f" >/dev/null; done
   server=stubs/CentralServer/bin/Debug/net48/CentralServer.exe
   if [ -e "$server" ]; then
     mkdir -p "$CENTRAL_DATA"
-    mono "$server" "$CENTRAL_PORT" "$CENTRAL_DATA" > /tmp/centralserver.log 2>&1 &
+    mono "$server" "$CENTRAL_PORT" "$CENTRAL_DATA" "$CENTRAL_APIKEY" > /tmp/centralserver.log 2>&1 &
     export CENTRAL_PID=$!
     sleep 1
   fi

@@ -35,7 +35,7 @@ Public Module Comparador
     Private Function Rating(c As CandidaturaCab, l As CandidaturaLinha) As String
         Return If(c.ExcluidaDaSeriacao OrElse l.InvalidadaPorForcaMaior, "1", "0") &
                String.Concat(Criterios.Select(Function(k) If(k.Item2(c, l), "0", "1"))) &
-               c.DataNascimento.ToString("yyyyMMdd") & l.OrdemPreferencia.ToString("00")
+               c.DataNascimento.ToLocalTime().ToString("yyyyMMdd") & l.OrdemPreferencia.ToString("00")
     End Function
 
     Public Function ComRating(c As CandidaturaCab) As CandidaturaCab
@@ -93,7 +93,7 @@ Public Module Comparador
         For Each k In Criterios
             linhas.Add(k.Item1 & ";" & String.Join(";", pares.Select(Function(x) If(k.Item2(x.Item1, x.Item2), "Sim", "Não"))))
         Next
-        linhas.Add("Data de nascimento;" & String.Join(";", pares.Select(Function(x) x.Item1.DataNascimento.ToString("dd-MM-yyyy"))))
+        linhas.Add("Data de nascimento;" & String.Join(";", pares.Select(Function(x) x.Item1.DataNascimento.ToLocalTime().ToString("dd-MM-yyyy"))))
         linhas.Add("Preferência;" & String.Join(";", pares.Select(Function(x) x.Item2.OrdemPreferencia & ".ª")))
         linhas.Add("Candidatura admitida à seriação;" & String.Join(";", pares.Select(Function(x) If(x.Item1.ExcluidaDaSeriacao OrElse x.Item2.InvalidadaPorForcaMaior, "Não", "Sim"))))
         linhas.Add("Posição na seriação;" & String.Join(";", pares.Select(Function(x) ordem.IndexOf(x) + 1 & ".º")))

@@ -34,7 +34,7 @@ Public Module Ficheiros
         ApagaRTP(id)
         Dim pasta = PastaDe("rtp", id.ToString())
         Directory.CreateDirectory(pasta)
-        File.WriteAllBytes(Path.Combine(pasta, NomeSeguro(If(p.Header("MyFileName") <> "", p.Header("MyFileName"), f.Item1))), f.Item2)
+        File.WriteAllBytes(Path.Combine(pasta, NomeSeguro(If(f.Item1 <> "", f.Item1, p.Header("MyFileName")))), f.Item2)
         Return Resposta.Ok("Anexo gravado.")
     End Function
 
@@ -43,9 +43,19 @@ Public Module Ficheiros
         Dim pasta = PastaDe("rtp", p.SegmentoInt(3).ToString())
         Dim f = If(Directory.Exists(pasta), Directory.GetFiles(pasta).FirstOrDefault(), Nothing)
         Dim r As New Resposta With {.TipoConteudo = "application/octet-stream"}
-        r.Headers("Name") = If(f Is Nothing, "", Path.GetFileName(f))
+        r.Headers("Name") = If(f Is Nothing, "", Ascii(Path.GetFileName(f)))
         If f IsNot Nothing Then r.Corpo = File.ReadAllBytes(f)
         Return r
+    End Function
+
+    ''' <summary>A header carries plain ASCII: accents are dropped, other characters become "_".</summary>
+    Private Function Ascii(nome As String) As String
+        Dim sb As New Text.StringBuilder()
+        For Each ch In nome.Normalize(Text.NormalizationForm.FormD)
+            If Globalization.CharUnicodeInfo.GetUnicodeCategory(ch) = Globalization.UnicodeCategory.NonSpacingMark Then Continue For
+            sb.Append(If(AscW(ch) < 128, ch, "_"c))
+        Next
+        Return sb.ToString()
     End Function
 
     Public Function DeleteRTP(p As Pedido) As Resposta

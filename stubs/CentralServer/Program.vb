@@ -18,6 +18,7 @@ Module Program
         IO.Directory.CreateDirectory(Armazem.Pasta)
         ApiKey = args(2)
         JsConfig.Init(New Config With {.DateHandler = DateHandler.ISO8601, .AlwaysUseUtc = True})
+        Armazem.Carrega()
 
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & args(0) & "/")
@@ -33,7 +34,11 @@ Module Program
                 r = Resposta.Texto(HttpStatusCode.InternalServerError, ex.Message)
             End Try
             Console.WriteLine(ctx.Request.HttpMethod & " " & ctx.Request.RawUrl & " -> " & CInt(r.Status))
-            r.Envia(ctx.Response)
+            Try
+                r.Envia(ctx.Response)
+            Catch ex As Exception
+                Console.Error.WriteLine(ex.Message)
+            End Try
         Loop
     End Function
 

@@ -20,10 +20,12 @@ export PGHOST=127.0.0.1 PGUSER=postgres PGPASSWORD=postgres PGDATABASE=centralma
 # The central server replacement, on a free port; the school record points at it (db/ reads central_url).
 export CENTRAL_PORT=${CENTRAL_PORT:-$(python3 -c 'import socket;s=socket.socket();s.bind(("127.0.0.1",0));print(s.getsockname()[1])')}
 export CENTRAL_URL="http://127.0.0.1:$CENTRAL_PORT/"
+# The key the school record sends to the central (apikey header); the central server is given the same.
+export CENTRAL_KEY=${CENTRAL_KEY:-$(python3 -c 'import secrets;print(secrets.token_hex(16))')}
 export CENTRAL_DATA=${CENTRAL_DATA:-$PWD/.central-data}
 
 services_load() {
-  for f in db/*.sql; do [ -e "$f" ] && psql -q -v ON_ERROR_STOP=1 -v central_url="$CENTRAL_URL" -f "$f" >/dev/null; done
+  for f in db/*.sql; do [ -e "$f" ] && psql -q -v ON_ERROR_STOP=1 -v central_url="$CENTRAL_URL" -v central_key="$CENTRAL_KEY" -f "$f" >/dev/null; done
   server=stubs/CentralServer/bin/Debug/net48/CentralServer.exe
   if [ -e "$server" ]; then
     mkdir -p "$CENTRAL_DATA"

@@ -1,1 +1,0 @@
-' Stand-in for SubSonic 2, running its queries on PostgreSQL.

@@ -14,7 +14,7 @@ Namespace ManageExcel
             Dim dt As New DataTable()
             Dim columns As New Dictionary(Of String, String)
             Dim first As Boolean = True
-            For Each row As IDictionary(Of String, Object) In MiniExcel.Query(path, useHeaderRow:=False)
+            For Each row As IDictionary(Of String, Object) In MiniExcel.Query(path, useHeaderRow:=False, excelType:=ExcelType.XLSX)
                 If first Then
                     For Each cell In row
                         Dim name As String = CellText(cell.Value)
@@ -28,7 +28,7 @@ Namespace ManageExcel
                 Dim dr As DataRow = dt.NewRow()
                 For Each cell In row
                     Dim text As String = CellText(cell.Value)
-                    If columns.ContainsKey(cell.Key) AndAlso text IsNot Nothing Then dr(columns(cell.Key)) = text
+                    If columns.ContainsKey(cell.Key) AndAlso Not String.IsNullOrEmpty(text) Then dr(columns(cell.Key)) = text
                 Next
                 dt.Rows.Add(dr)
             Next

@@ -49,7 +49,7 @@ Namespace SubSonic
         ''' CONVERT(type, x[, 120]) becomes CAST or to_char; "x COLLATE …_CI_AI like" an accent- and
         ''' case-insensitive match; "collate database_default" is dropped.
         ''' </summary>
-        Public Shared Function Translate(sql As String) As String
+        Private Shared Function Translate(sql As String) As String
             sql = Regex.Replace(sql, "\s+collate\s+database_default\b", "", RegexOptions.IgnoreCase)
             Dim m = Regex.Match(sql, "\bCONVERT\s*\(", RegexOptions.IgnoreCase)
             While m.Success

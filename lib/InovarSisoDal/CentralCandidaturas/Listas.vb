@@ -207,6 +207,14 @@ Namespace InovarSisoDal.CentralCandidaturas
             End Select
         End Function
 
+        ''' <summary>The municipality (concelho) code of a MISI agrupamento; 0 when unknown.</summary>
+        Public Shared Function DevolveCodigoMunicipioDoAgrupamento(codAgrupamento As Integer) As Integer
+            Dim agr As New InovarDal.DALMISI.Agrupamentos_Misi(InovarDal.DALMISI.Agrupamentos_Misi.Columns.Cod_Agrupamento, codAgrupamento)
+            Dim codigo As Integer
+            If agr.IsNew OrElse Not Integer.TryParse(agr.Concelho, codigo) Then Return 0
+            Return codigo
+        End Function
+
     End Class
 
 End Namespace

@@ -193,7 +193,7 @@ Public Class JExclusaoDaSeriacao
         ' The year comes from the first line, not the highest as in EnviaDados; First throws if
         ' there are no lines.
         Dim anoCurr As Integer = cand.LinhasCandidatura.First().AnoCurricular
-        Dim errMsg = InovarServices.CentralCandidaturasService.ApagaCandidaturaDeContinuacao(cand.NumeroDeIdentificacao, cand.AnoLetivo, cand.CodigoAgrupamentoMISIEnvio, cand.CodigoMunicipio, anoCurr, SessionHelper.Username)
+        Dim errMsg = CentralCandidaturasService.ApagaCandidaturaDeContinuacao(cand.NumeroDeIdentificacao, cand.AnoLetivo, cand.CodigoAgrupamentoMISIEnvio, cand.CodigoMunicipio, anoCurr, SessionHelper.Username)
         Me.Close()
         Me.Dispose()
         ' The dialog closes and RemoveCandidaturaAluno is raised even when the removal returned an

@@ -70,8 +70,13 @@ Public Class Pedido
         Return Encoding.UTF8.GetString(Corpo)
     End Function
 
-    Public Function Json(Of T)() As T
-        Return Texto().FromJson(Of T)()
+    ''' <summary>The body as T; Nothing when it is empty or not JSON of that shape (the handlers then refuse it).</summary>
+    Public Function Json(Of T As Class)() As T
+        Try
+            Return Texto().FromJson(Of T)()
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     ''' <summary>

@@ -1,1 +1,0 @@
-' The maker's libraries: one folder per namespace.

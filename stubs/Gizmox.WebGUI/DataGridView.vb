@@ -1,0 +1,218 @@
+' Stand-in for the Visual WebGUI framework (Gizmox.WebGUI.Forms): the grid, its rows, columns and
+' cell styles, on System.Windows.Forms.
+Imports SWF = System.Windows.Forms
+
+Namespace Gizmox.WebGUI.Forms
+
+    Public Class DataGridView
+        Inherits SWF.DataGridView
+        Implements Control
+
+        Public Property CustomTemplate As String = "" Implements Control.CustomTemplate
+        Public Property AllowDrag As Boolean
+
+        ' Paging of the web grid: the desktop grid shows every row, and choosing a page scrolls to
+        ' its first row.
+        Public Property UseInternalPaging As Boolean
+        Public Property ItemsPerPage As Integer
+        Private _currentPage As Integer = 1
+
+        Public Property CurrentPage As Integer
+            Get
+                Return _currentPage
+            End Get
+            Set(value As Integer)
+                _currentPage = value
+                Dim first = (value - 1) * ItemsPerPage
+                If UseInternalPaging AndAlso first >= 0 AndAlso first < RowCount AndAlso Rows(first).Visible Then
+                    FirstDisplayedScrollingRowIndex = first
+                End If
+            End Set
+        End Property
+
+        Public Sub New()
+            ' Rows added to the grid are clones of the template, so they are stand-in rows.
+            RowTemplate = New DataGridViewRow()
+        End Sub
+
+        Public Overloads Sub Update(redraw As Boolean)
+            Refresh()
+        End Sub
+
+        Protected Overrides Sub OnCellClick(e As SWF.DataGridViewCellEventArgs)
+            MyBase.OnCellClick(New DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex))
+        End Sub
+
+        Protected Overrides Sub OnCellDoubleClick(e As SWF.DataGridViewCellEventArgs)
+            MyBase.OnCellDoubleClick(New DataGridViewCellEventArgs(e.ColumnIndex, e.RowIndex))
+        End Sub
+
+        Private Property C_Enabled As Boolean Implements Control.Enabled
+            Get
+                Return Enabled
+            End Get
+            Set(value As Boolean)
+                Enabled = value
+            End Set
+        End Property
+
+        Private Property C_Visible As Boolean Implements Control.Visible
+            Get
+                Return Visible
+            End Get
+            Set(value As Boolean)
+                Visible = value
+            End Set
+        End Property
+
+        Private Property C_Text As String Implements Control.Text
+            Get
+                Return Text
+            End Get
+            Set(value As String)
+                Text = value
+            End Set
+        End Property
+    End Class
+
+    Public Class DataGridViewRow
+        Inherits SWF.DataGridViewRow
+    End Class
+
+    Public Class DataGridViewCellStyle
+        Inherits SWF.DataGridViewCellStyle
+    End Class
+
+    ' The common base of the stand-in column types; each one is a column with the cell template of
+    ' the WinForms column of the same name.
+    Public Class DataGridViewColumn
+        Inherits SWF.DataGridViewColumn
+
+        Protected Sub New(cellTemplate As SWF.DataGridViewCell)
+            MyBase.New(cellTemplate)
+        End Sub
+    End Class
+
+    Public Class DataGridViewTextBoxColumn
+        Inherits DataGridViewColumn
+
+        Public Sub New()
+            MyBase.New(New SWF.DataGridViewTextBoxCell())
+            SortMode = SWF.DataGridViewColumnSortMode.Automatic
+        End Sub
+    End Class
+
+    Public Class DataGridViewCheckBoxColumn
+        Inherits DataGridViewColumn
+
+        Public Sub New()
+            MyBase.New(New SWF.DataGridViewCheckBoxCell())
+            DefaultCellStyle.Alignment = SWF.DataGridViewContentAlignment.MiddleCenter
+        End Sub
+    End Class
+
+    Public Class DataGridViewImageColumn
+        Inherits DataGridViewColumn
+
+        Public Sub New()
+            MyBase.New(New SWF.DataGridViewImageCell())
+            DefaultCellStyle.Alignment = SWF.DataGridViewContentAlignment.MiddleCenter
+        End Sub
+    End Class
+
+    Public Class DataGridViewLinkColumn
+        Inherits DataGridViewColumn
+
+        ' Link behaviour of the web grid (a client-side or URL link): here the click reaches CellClick.
+        Public Property ClientMode As Boolean
+        Public Property Url As String = ""
+
+        Public Sub New()
+            MyBase.New(New SWF.DataGridViewLinkCell())
+        End Sub
+
+        Private ReadOnly Property Link As SWF.DataGridViewLinkCell
+            Get
+                Return DirectCast(CellTemplate, SWF.DataGridViewLinkCell)
+            End Get
+        End Property
+
+        Public Property ActiveLinkColor As Color
+            Get
+                Return Link.ActiveLinkColor
+            End Get
+            Set(value As Color)
+                Link.ActiveLinkColor = value
+            End Set
+        End Property
+
+        Public Property LinkColor As Color
+            Get
+                Return Link.LinkColor
+            End Get
+            Set(value As Color)
+                Link.LinkColor = value
+            End Set
+        End Property
+
+        Public Property VisitedLinkColor As Color
+            Get
+                Return Link.VisitedLinkColor
+            End Get
+            Set(value As Color)
+                Link.VisitedLinkColor = value
+            End Set
+        End Property
+
+        Public Property TrackVisitedState As Boolean
+            Get
+                Return Link.TrackVisitedState
+            End Get
+            Set(value As Boolean)
+                Link.TrackVisitedState = value
+            End Set
+        End Property
+    End Class
+
+    Public Class DataGridViewComboBoxColumn
+        Inherits DataGridViewColumn
+
+        Public Sub New()
+            MyBase.New(New SWF.DataGridViewComboBoxCell())
+        End Sub
+
+        Private ReadOnly Property Combo As SWF.DataGridViewComboBoxCell
+            Get
+                Return DirectCast(CellTemplate, SWF.DataGridViewComboBoxCell)
+            End Get
+        End Property
+
+        Public Property DataSource As Object
+            Get
+                Return Combo.DataSource
+            End Get
+            Set(value As Object)
+                Combo.DataSource = value
+            End Set
+        End Property
+
+        Public Property DisplayMember As String
+            Get
+                Return Combo.DisplayMember
+            End Get
+            Set(value As String)
+                Combo.DisplayMember = value
+            End Set
+        End Property
+
+        Public Property ValueMember As String
+            Get
+                Return Combo.ValueMember
+            End Get
+            Set(value As String)
+                Combo.ValueMember = value
+            End Set
+        End Property
+    End Class
+
+End Namespace

@@ -40,9 +40,28 @@ Namespace EnsinoBasico
                 End Using
                 Icones(texto) = bmp
             End If
-            col.DefaultCellStyle.NullValue = Icones(texto)
+            col.CellTemplate = New CelulaIcone With {.Icone = Icones(texto)}
             col.DefaultCellStyle.Alignment = SWF.DataGridViewContentAlignment.MiddleCenter
         End Sub
+
+        ' An image cell that shows the icon while it holds no value of its own.
+        Private Class CelulaIcone
+            Inherits SWF.DataGridViewImageCell
+
+            Public Icone As Image
+
+            Protected Overrides Function GetFormattedValue(value As Object, rowIndex As Integer, ByRef cellStyle As SWF.DataGridViewCellStyle, valueTypeConverter As ComponentModel.TypeConverter,
+                                                           formattedValueTypeConverter As ComponentModel.TypeConverter, context As SWF.DataGridViewDataErrorContexts) As Object
+                If value Is Nothing OrElse IsDBNull(value) Then Return Icone
+                Return MyBase.GetFormattedValue(value, rowIndex, cellStyle, valueTypeConverter, formattedValueTypeConverter, context)
+            End Function
+
+            Public Overrides Function Clone() As Object
+                Dim c = DirectCast(MyBase.Clone(), CelulaIcone)
+                c.Icone = Icone
+                Return c
+            End Function
+        End Class
 
         ''' <summary>
         ''' The cell's text shows plain, without link colour or underline; the cell stays as it was

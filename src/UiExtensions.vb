@@ -994,7 +994,7 @@ Public Module UiExtensions
     ''' <param name="item">item da lista</param>
     ''' <returns></returns>
     <Extension()>
-    Public Function TryCastObjectPanelTo(Of T As Gizmox.WebGUI.Forms.Control)(item As ListViewItem) As T
+    Public Function TryCastObjectPanelTo(Of T As {Class, Gizmox.WebGUI.Forms.Control})(item As ListViewItem) As T
 
         Dim lp As ListViewPanelItem = TryCast(item, ListViewPanelItem)
         If lp Is Nothing Then Return Nothing
@@ -1703,7 +1703,7 @@ Public Module UiExtensions
     End Function
 
     <Extension>
-    Public Function GetControlAt(Of T As Control)(lv As ListView, rowIndex As Integer, columnIndex As Integer) As T
+    Public Function GetControlAt(Of T As {Class, Control})(lv As ListView, rowIndex As Integer, columnIndex As Integer) As T
 
         If Not rowIndex.IsBetween(0, lv.Items.Count - 1) OrElse
            Not columnIndex.IsBetween(0, lv.Columns.Count - 1) Then Return Nothing

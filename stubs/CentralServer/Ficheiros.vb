@@ -114,7 +114,8 @@ Public Module Ficheiros
 
     ''' <summary>The type as the client appends it (a DownloadContentType, by name or number), in lower case.</summary>
     Private Function TipoDownload(tipo As String) As String
-        Return tipo.ToLowerInvariant()
+        Dim t As InovarMais.Core.Shared.DownloadContentType
+        Return If([Enum].TryParse(tipo, True, t), t.ToString(), tipo).ToLowerInvariant()
     End Function
 
 End Module

@@ -40,7 +40,7 @@ Public Class FicheirosCandidaturaController
 
     Public Function Download(p As PublicacaoColocados, tipo As DownloadContentType) As Byte()
         ' Returns an empty array rather than Nothing, so callers can pass the result on unchecked.
-        If CentralNaoConfigurada() Then Return New List(Of Byte).ToArray()
+        If CentralNaoConfigurada() Then Return New List(Of Byte)().ToArray()
 
         Dim _path As String = GetUrlCentral()
         Dim _client = New RestClient(_path)

@@ -179,7 +179,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         If candidatura.CodigoAgrupamentoAnoAnterior = GetCodAgrupamento() Then
             Dim anoAnterior = candidatura.AnoLetivo - 1
 
-            Dim identAluno = New IdentAluno(IdentAluno.Columns.NumeroProcesso, candidatura.Processo)
+            Dim identAluno As IdentAluno = New IdentAluno(IdentAluno.Columns.NumeroProcesso, candidatura.Processo)
 
             If Not identAluno.IsNew Then
                 Dim idMatriculaAnoAnterior = New InovarServices.EnsinoBasico.MatriculaService().DaIDMatriculaPeloAnoLectivo(identAluno.Pk_IdentAluno, anoAnterior)

@@ -30,6 +30,22 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
+        ' The web grid selects whole columns over sortable columns; WinForms refuses that unless
+        ' they sort from code only, which is all that a header click then leaves them.
+        Public Shadows Property SelectionMode As SWF.DataGridViewSelectionMode
+            Get
+                Return MyBase.SelectionMode
+            End Get
+            Set(value As SWF.DataGridViewSelectionMode)
+                If value = SWF.DataGridViewSelectionMode.FullColumnSelect Then
+                    For Each column As SWF.DataGridViewColumn In Columns
+                        If column.SortMode = SWF.DataGridViewColumnSortMode.Automatic Then column.SortMode = SWF.DataGridViewColumnSortMode.Programmatic
+                    Next
+                End If
+                MyBase.SelectionMode = value
+            End Set
+        End Property
+
         Public Sub New()
             ' Rows added to the grid are clones of the template, so they are stand-in rows.
             RowTemplate = New DataGridViewRow()
@@ -91,6 +107,21 @@ Namespace Gizmox.WebGUI.Forms
         Protected Sub New(cellTemplate As SWF.DataGridViewCell)
             MyBase.New(cellTemplate)
         End Sub
+
+        ' In a grid that selects whole columns, a sortable column sorts from code only (see
+        ' DataGridView.SelectionMode).
+        Public Shadows Property SortMode As SWF.DataGridViewColumnSortMode
+            Get
+                Return MyBase.SortMode
+            End Get
+            Set(value As SWF.DataGridViewColumnSortMode)
+                If value = SWF.DataGridViewColumnSortMode.Automatic AndAlso DataGridView IsNot Nothing AndAlso
+                   DataGridView.SelectionMode = SWF.DataGridViewSelectionMode.FullColumnSelect Then
+                    value = SWF.DataGridViewColumnSortMode.Programmatic
+                End If
+                MyBase.SortMode = value
+            End Set
+        End Property
     End Class
 
     Public Class DataGridViewTextBoxColumn
@@ -115,15 +146,31 @@ Namespace Gizmox.WebGUI.Forms
         Inherits DataGridViewColumn
 
         Public Sub New()
-            MyBase.New(New SWF.DataGridViewImageCell())
+            MyBase.New(New ImageCell())
             DefaultCellStyle.Alignment = SWF.DataGridViewContentAlignment.MiddleCenter
         End Sub
+
+        ' A web image cell without an image shows nothing (WinForms paints its error image).
+        Private Class ImageCell
+            Inherits SWF.DataGridViewImageCell
+
+            Protected Overrides Sub Paint(graphics As Graphics, clipBounds As Rectangle, cellBounds As Rectangle, rowIndex As Integer,
+                                          cellState As SWF.DataGridViewElementStates, value As Object, formattedValue As Object, errorText As String,
+                                          cellStyle As SWF.DataGridViewCellStyle, advancedBorderStyle As SWF.DataGridViewAdvancedBorderStyle,
+                                          paintParts As SWF.DataGridViewPaintParts)
+                If (value Is Nothing OrElse TypeOf value Is DBNull) AndAlso Not TypeOf cellStyle.NullValue Is Image Then
+                    paintParts = paintParts And Not SWF.DataGridViewPaintParts.ContentForeground
+                End If
+                MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
+            End Sub
+        End Class
     End Class
 
     Public Class DataGridViewLinkColumn
         Inherits DataGridViewColumn
 
         ' Link behaviour of the web grid (a client-side or URL link): here the click reaches CellClick.
+        ' An empty link colour is the skin's: the desktop default stays.
         Public Property ClientMode As Boolean
         Public Property Url As String = ""
 
@@ -142,7 +189,7 @@ Namespace Gizmox.WebGUI.Forms
                 Return Link.ActiveLinkColor
             End Get
             Set(value As Color)
-                Link.ActiveLinkColor = value
+                If Not value.IsEmpty Then Link.ActiveLinkColor = value
             End Set
         End Property
 
@@ -151,7 +198,7 @@ Namespace Gizmox.WebGUI.Forms
                 Return Link.LinkColor
             End Get
             Set(value As Color)
-                Link.LinkColor = value
+                If Not value.IsEmpty Then Link.LinkColor = value
             End Set
         End Property
 
@@ -160,7 +207,7 @@ Namespace Gizmox.WebGUI.Forms
                 Return Link.VisitedLinkColor
             End Get
             Set(value As Color)
-                Link.VisitedLinkColor = value
+                If Not value.IsEmpty Then Link.VisitedLinkColor = value
             End Set
         End Property
 

@@ -3,14 +3,9 @@ Imports InovarMais.Core
 ' CurriculoHelper.GetUltimoCursoDoAluno against the database, with rows each test inserts.
 Public Class CurriculoHelperTests
 
-    ''' <summary>Inserts a row, the values as @v0, @v1...; answers its first column (the key).</summary>
-    Private Shared Function Insert(text As String, ParamArray values As Object()) As Integer
-        Return SQL.Q(SQL.Base.InovarSisoDal, text & " returning *", values.Select(Function(v, i) SQL.Parameter("v" & i, v)).ToArray()).Rows(0)(0)
-    End Function
-
     ''' <summary>A pupil with the process number, enrolled in a class of the course on each date given.</summary>
     Private Shared Sub Aluno(processo As Integer, ParamArray matriculas As (curso As Integer, data As Date)())
-        SQL.Q(SQL.Base.InovarSisoDal, "delete from i_identaluno where numeroprocesso = @p", SQL.Parameter("p", processo))
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
         Dim pkAluno = Insert("insert into i_identaluno (numeroprocesso, nome) values (@v0, 'Aluno')", processo)
         For Each m In matriculas
             Dim pkCurso = Insert("insert into c_curso (codigo_interno) values (@v0)", m.curso)
@@ -31,7 +26,7 @@ Public Class CurriculoHelperTests
     Public Sub UltimoCurso_SemMatriculaDaZeroEProcessoDesconhecidoFalha()
         Aluno(990002)
         Assert.Equal(0, CurriculoHelper.GetUltimoCursoDoAluno(990002))
-        SQL.Q(SQL.Base.InovarSisoDal, "delete from i_identaluno where numeroprocesso = @p", SQL.Parameter("p", 990003))
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", 990003)
         Assert.ThrowsAny(Of Exception)(Function() CurriculoHelper.GetUltimoCursoDoAluno(990003))
     End Sub
 End Class

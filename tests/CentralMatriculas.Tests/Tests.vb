@@ -1,1 +1,0 @@
-' Tests of the first commit's code, as the program joins it.

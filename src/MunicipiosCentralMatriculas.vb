@@ -365,7 +365,7 @@ Public Class MunicipiosCentralMatriculas
                             If Not hasIn Then Continue For
                         Case 4
                             If c.OriginalObject.LinhasCandidatura.Count > 1 Then Continue For
-                            If c.OriginalObject.LinhasCandidatura.First.CodigoAgrupamento = GetCodAgrupamento Then Continue For
+                            If c.OriginalObject.LinhasCandidatura.First.CodigoAgrupamento <> GetCodAgrupamento Then Continue For
                         Case 5
                             If Not String.IsNullOrEmpty(c.OriginalObject.Anotacoes) Then
                             Else
@@ -381,6 +381,7 @@ Public Class MunicipiosCentralMatriculas
                                   c.NomeEscola,
                                   c.NomeCurso.ReduzNomeCursoMunicipio,
                                   c.Disciplinas,
+                                  Nothing,
                                   InovarAlunos.EmbeddedResources.MyResources.GetIcon(InovarAlunos.EmbeddedResources.MyResourcesIcons.Eye_Green)
                                   )
                     dgMatriculas.LastRow.Tag = c

@@ -93,6 +93,14 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Class DataGridViewRow
         Inherits SWF.DataGridViewRow
+
+        ' Mono's clone shares the template's cell style with every row: each row gets its own
+        ' copy, so colouring one row leaves the others as they were.
+        Public Overrides Function Clone() As Object
+            Dim row = DirectCast(MyBase.Clone(), SWF.DataGridViewRow)
+            row.DefaultCellStyle = New SWF.DataGridViewCellStyle(DefaultCellStyle)
+            Return row
+        End Function
     End Class
 
     Public Class DataGridViewCellStyle

@@ -139,9 +139,9 @@ Public Class MunicipiosCentralMatriculas
                 ' Kept for AtualizaCandidatura, which the dialog raises and which recolours or
                 ' removes this row.
                 rowIndexEdicao = e.RowIndex
-                ' Collects the candidatures that have a sibling-flagged line in this agrupamento.
-                ' They are listed after the clicked one in the siblings view.
-                Dim candidaturasRemover = lCandidaturas.Select(Function(x) x.OriginalObject).ToList
+                ' Collects copies of the candidatures that have a sibling-flagged line in this agrupamento.
+                ' They are listed after the clicked one in the siblings view; the loaded rows keep their lines.
+                Dim candidaturasRemover = lCandidaturas.Select(Function(x) x.OriginalObject).ToList.DeepClone
 
                 candidaturasRemover.ForEach(Sub(x) x.LinhasCandidatura.RemoveAll(Function(f) f.TemIrmaosNaEscola = False))
 

@@ -134,7 +134,7 @@ Friend Module Dados
 
     Public Function Linha(ordem As Integer, escola As Integer, agrupamento As Integer, Optional anoCurricular As Integer = 5, Optional curso As Integer = 521) As CandidaturaLinha
         Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .CodigoAgrupamento = agrupamento, .AnoCurricular = anoCurricular,
-                                          .CodigoCurso = curso, .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
+                                          .CodigoCurso = curso, .NomeCurso = CentralCandidaturasService.Cursos().First(Function(x) x.Item1 = curso).Item2, .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
     End Function
 
     ''' <summary>A portal application (portal number "P" + id) of a pupil; answers its id at the central.</summary>
@@ -142,7 +142,7 @@ Friend Module Dados
         criadas += 1
         Dim c As New CandidaturaCab With {.NomeAluno = nome, .NumeroDeIdentificacao = "CC " & (1000000 + criadas), .AnoLetivo = Ano, .CodigoMunicipio = 1105,
             .IdMatriculaDoPortal = "P" & criadas, .ImportadaDoPortal = True, .DataNascimento = #2019-03-10#, .NomeEncEduc = "Rosa " & nome.Split(" "c).Last(),
-            .ParentescoEncEduc = 2, .CodigoPostalAluno = "2750-001", .CodigoPostalResidenciaEncEduc = "2750-001", .CodigoPostalTrabalhoEncEduc = "1000-001",
+            .ParentescoEncEduc = 2, .CodigoAgrupamentoAnoAnterior = Agr, .CodigoEscolaAnoAnterior = Escola1, .CodigoPostalAluno = "2750-001", .CodigoPostalResidenciaEncEduc = "2750-001", .CodigoPostalTrabalhoEncEduc = "1000-001",
             .LinhasCandidatura = linhas.ToList()}
         preencher?.Invoke(c)
         Dim r = CentralCandidaturasService.EnviaCandidaturas(1105, Ano, Agr, c, "/api/candidaturas/NovaCandidatura")
@@ -199,6 +199,86 @@ Public Class Tab1Tests
                 Assert.Equal(esperado(f - 1), t.Nomes())
                 Assert.Equal("N.º de candidatos: " & esperado(f - 1).Length, Membro(Of SWF.Label)(t.Ctl, "Label6").Text)
             Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J19_ExcelComAsLinhasVisiveis()
+        Candidatura("Ana Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola1, Agr))
+        Candidatura("Bruno Sem", Nothing, Linha(1, Escola1, Agr))
+        Using t As New Tab1(5)
+            Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 2
+            Membro(Of SWF.Button)(t.Ctl, "btExcel").PerformClick()
+            Dim ficheiro = IO.Path.GetFullPath("downloads/Candidaturas.xls")
+            Assert.Contains(ficheiro, Aviso())
+            Dim folha = ManageExcel.ExportFirstSheetToDataTable(ficheiro)
+            Assert.Equal({"Ana Nee"}, folha.Rows.Cast(Of DataRow).Select(Function(r) r("Nome")))
+            Assert.Equal("P1", folha.Rows(0)("ID portal"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J20_AbrirEditarGravar()
+        Candidatura("Gil Guardar", Nothing, Linha(1, Escola1, Agr))
+        Using t As New Tab1(5)
+            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Gil Guardar")
+            Assert.Equal("Gil Guardar", Membro(Of SWF.TextBox)(f, "txtNomeAluno").Text)
+            ' A group of last year without its school is refused.
+            Membro(Of SWF.ComboBox)(f, "cmbAgrupamento").SelectedValue = OutroAgr
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.Equal("Tem de escolher a escola de frequência do ano anterior", Aviso())
+            Responde("OK")
+            Membro(Of SWF.ComboBox)(f, "cmbEscola").SelectedValue = EscolaOutro
+            Membro(Of SWF.CheckBox)(f, "ckbRepetente").Checked = True
+            Membro(Of SWF.ComboBox)(f, "cmbAbonoFam").SelectedValue = 2
+            ' Closing with changes not saved asks first; "Não" keeps the form.
+            f.Close()
+            Assert.StartsWith("Os dados não foram guardados.", Aviso())
+            Responde("Não")
+            Assert.True(f.Visible)
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.Equal("Candidatura atualizada com sucesso.", Aviso())
+            Dim c = NaCentral(1)
+            Assert.Equal({EscolaOutro, OutroAgr, 2}, {c.CodigoEscolaAnoAnterior, c.CodigoAgrupamentoAnoAnterior, c.EscalaoAbonoFamilia})
+            Assert.True(c.Repetente)
+            f.Close()
+            Assert.False(f.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J21_MarcarVerificada()
+        Candidatura("Ana Validada", Nothing, Linha(1, Escola1, Agr))
+        Candidatura("Hugo Verificar", Nothing, Linha(1, EscolaOutro, OutroAgr), Linha(2, Escola1, Agr))
+        Assert.True(New CandidaturasController().MarcaCandidatura(1, True))
+        Using t As New Tab1(5)
+            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Hugo Verificar")
+            Membro(Of SWF.CheckBox)(f, "ckbValidada").Checked = True
+            Assert.True(NaCentral(2).LinhasCandidatura.Single(Function(l) l.CodigoAgrupamento = Agr).Validada)
+            Assert.False(NaCentral(2).LinhasCandidatura.Single(Function(l) l.CodigoAgrupamento = OutroAgr).Validada)
+            Assert.Equal(Color.MediumAquamarine, t.Linha("Hugo Verificar").DefaultCellStyle.BackColor)
+            ' Opening an application leaves the other rows' data as loaded.
+            Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 1
+            Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 0
+            Assert.Equal(Color.MediumAquamarine, t.Linha("Ana Validada").DefaultCellStyle.BackColor)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J22_ExcluirComJustificacao()
+        Candidatura("Ines Excluir", Nothing, Linha(1, Escola1, Agr))
+        Using t As New Tab1(5)
+            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Ines Excluir")
+            Membro(Of SWF.CheckBox)(f, "ckbExcluirDaSeriacao").Checked = True
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.StartsWith("Tem de selecionar uma justificação para excluir a candidatura.", Aviso())
+            Responde("OK")
+            Membro(Of SWF.ComboBox)(f, "cmbMotivoDaExclusao").SelectedIndex = 2
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.Equal("Candidatura atualizada com sucesso.", Aviso())
+            Assert.Equal("Candidatura criada por engano", NaCentral(1).JustificacaoDaExclusao)
+            Assert.True(NaCentral(1).ExcluidaDaSeriacao)
+            Assert.Equal(Color.LightPink, t.Linha("Ines Excluir").DefaultCellStyle.BackColor)
         End Using
     End Sub
 

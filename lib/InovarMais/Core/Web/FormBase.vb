@@ -11,7 +11,8 @@ Namespace InovarMais.Core.Web
 
         ' Sends a file to the user. The desktop stands in for the browser download: the bytes are
         ' written to the download folder (appSetting "PastaDownloads", relative to the current
-        ' directory) under the file's name, and the user is told where.
+        ' directory) under the file's name, and the user is told where (without blocking, as a
+        ' browser download does not).
         Public Sub SendFile(data As Byte(), fileName As String, Optional type As DownloadContentType = DownloadContentType.Pdf)
             SaveDownload(data, fileName)
         End Sub
@@ -22,7 +23,7 @@ Namespace InovarMais.Core.Web
             Directory.CreateDirectory(folder)
             Dim file = Path.Combine(folder, Path.GetFileName(fileName))
             IO.File.WriteAllBytes(file, If(data, {}))
-            MessageBox.Show("O ficheiro foi gravado em:" & vbCrLf & file, "Download")
+            Global.EnsinoBasico.MyMsg.W("O ficheiro foi gravado em:" & vbCrLf & file)
         End Sub
 
     End Class

@@ -167,6 +167,8 @@ Public Class JEditarAreasInfluencia
                 End If
             End If
         End If
+        ' After the postal-code question the click's own refresh has already run.
+        PopulateGrid()
     End Sub
 
     Private Sub ReclamaAreaInfluenciaResidenciaTrabalhoEE()
@@ -216,6 +218,8 @@ Public Class JEditarAreasInfluencia
                 End If
             End If
         End If
+        ' After the postal-code question the click's own refresh has already run.
+        PopulateGrid()
     End Sub
 
     Private Sub ReclamaAreaInfluenciaResidenciaMoradaEE()
@@ -265,6 +269,8 @@ Public Class JEditarAreasInfluencia
                 End If
             End If
         End If
+        ' After the postal-code question the click's own refresh has already run.
+        PopulateGrid()
     End Sub
 
     Private Sub ReclamaAreaInfluenciaResidenciaAluno()

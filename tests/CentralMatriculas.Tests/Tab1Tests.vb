@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Drawing
 Imports InovarSisoDal.CentralCandidaturas
 Imports SWF = System.Windows.Forms
+Imports ServiceStack
 
 ' Tab 1 (MunicipiosCentralMatriculas) and the application form, driven as the program opens them:
 ' Form1 → MenuCM → year → grid → edit icon, against the database and the central replacement.
@@ -22,11 +23,21 @@ Friend Module Ecra
         Throw New MissingMemberException(nome)
     End Function
 
-    ''' <summary>A click on a grid cell, as the user's.</summary>
-    Public Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer)
-        grelha.GetType().GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(grelha, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
+    ''' <summary>Raises a control's event as the user's action does (e.g. OnCellClick, OnLinkClicked).</summary>
+    Public Sub Dispara(controlo As Object, metodo As String, args As EventArgs)
+        controlo.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(controlo, {args})
         SWF.Application.DoEvents()
+    End Sub
+
+    Public Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer)
+        Dispara(grelha, "OnCellClick", New SWF.DataGridViewCellEventArgs(coluna, linha))
+    End Sub
+
+    ''' <summary>The user picks the file in the upload dialog (what follows its choice).</summary>
+    Public Sub Escolhe(dialogo As Gizmox.WebGUI.Forms.OpenFileDialog, caminho As String)
+        dialogo.GetType().GetField("_Files", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(dialogo, {New Gizmox.WebGUI.Common.Resources.HttpPostedFileHandle(caminho)})
+        Dim ok = DirectCast(dialogo.GetType().GetField("FileOkEvent", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialogo), ComponentModel.CancelEventHandler)
+        ok.Invoke(dialogo, New ComponentModel.CancelEventArgs())
     End Sub
 
     ''' <summary>The newest open dialog of the type.</summary>
@@ -121,9 +132,17 @@ Friend Module Dados
         End Get
     End Property
 
+    '''<summary>The central's settings: every curricular year of the school year open, except editing of those given; postal codes of 1105 starting "2750".</summary>
+    Public Sub Configura(ParamArray edicaoFechada As Integer())
+        Dim periodos = Listas.AnosCurricularesV2().Select(Function(a) New With {.AnoLetivo = Ano, .AnoCurricular = a.Item1, .Edicao = Not edicaoFechada.Contains(a.Item1), .Envio = True})
+        IO.File.WriteAllText(IO.Path.Combine(Central.Pasta, "configuracao.json"),
+                             New With {.Periodos = periodos.ToList(), .CodigosPostais = New Dictionary(Of Integer, String()) From {{1105, {"2750"}}}}.ToJson())
+    End Sub
+
     ''' <summary>Empties the central and (again) enters the groups and schools of the municipality (1105) and one outside it.</summary>
     Public Sub Prepara()
         Central.Limpa()
+        Configura()
         criadas = 0
         Db.Exec("delete from agrupamentos_misi where cod_agrupamento in (@v0, @v1, @v2)", Agr, OutroAgr, ForaAgr)
         Db.Exec("delete from escolas_misi where cod_escola in (@v0, @v1, @v2, @v3)", Escola1, Escola2, EscolaOutro, EscolaFora)
@@ -279,6 +298,69 @@ Public Class Tab1Tests
             Assert.Equal("Candidatura criada por engano", NaCentral(1).JustificacaoDaExclusao)
             Assert.True(NaCentral(1).ExcluidaDaSeriacao)
             Assert.Equal(Color.LightPink, t.Linha("Ines Excluir").DefaultCellStyle.BackColor)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J23_ReduzTurmaComComprovativo()
+        Candidatura("Joao Rtp", Nothing, Linha(1, Escola1, Agr))
+        Dim prova = IO.Path.Combine(IO.Path.GetTempPath(), "relatorio.pdf")
+        IO.File.WriteAllText(prova, "relatorio tecnico-pedagogico")
+        Using t As New Tab1(5)
+            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Joao Rtp")
+            Escolhe(Membro(Of Gizmox.WebGUI.Forms.OpenFileDialog)(f, "OpenFileDialog1"), prova)
+            Assert.True(Membro(Of SWF.CheckBox)(f, "CKBReduzTurma").Checked)
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.True(NaCentral(1).NeeReduzTurma)
+            f.Close()
+            ' Opened again, "Consultar RTP" brings the proof from the central.
+            f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Joao Rtp")
+            Dim link = Membro(Of SWF.LinkLabel)(f, "lblRTP")
+            Assert.True(link.Visible)
+            IO.File.Delete("downloads/relatorio.pdf")
+            Dispara(link, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(link.Links(0)))
+            Assert.Equal("relatorio tecnico-pedagogico", IO.File.ReadAllText("downloads/relatorio.pdf"))
+            ' Unticked and saved, the proof is deleted.
+            Membro(Of SWF.CheckBox)(f, "CKBReduzTurma").Checked = False
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.False(NaCentral(1).NeeReduzTurma)
+            Assert.Equal("", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/1").Item1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J24_AreasDeInfluencia()
+        Candidatura("Luis Areas", Sub(c) c.ParentescoEncEduc = 3, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr), Linha(3, EscolaOutro, OutroAgr))
+        Using t As New Tab1(5)
+            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Luis Areas")
+            Membro(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+            ' The guardian is not a parent: the legal warning comes first.
+            Dim conf = Dialogo(Of JConfirmacaoAreas)()
+            Assert.StartsWith("O encarregado de educação indicado não é o pai nem a mãe", Membro(Of SWF.Label)(conf, "Label1").Text)
+            Membro(Of SWF.Button)(conf, "btConfirmar").PerformClick()
+            Dim a = Dialogo(Of JEditarAreasInfluencia)()
+            Dim dg = Membro(Of SWF.DataGridView)(a, "dg")
+            Dim ree = Membro(Of SWF.DataGridViewColumn)(a, "colREE").Index, eee = Membro(Of SWF.DataGridViewColumn)(a, "colEEE").Index
+            Dim estado = Function(col As Integer) dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(col).Value)).ToArray()
+            Clica(dg, ree, 0)
+            Assert.Equal({"Sim", "", ""}, estado(ree))
+            ' Another school of the group takes the mark over.
+            Clica(dg, ree, 1)
+            Assert.Equal({"", "Sim", ""}, estado(ree))
+            ' A workplace outside the municipality is marked only after confirming.
+            Clica(dg, eee, 0)
+            Assert.StartsWith("O código postal '1000-001' não foi detetado", Aviso())
+            Responde("Sim")
+            Assert.Equal({"Sim", "", ""}, estado(eee))
+            Clica(dg, eee, 0)
+            Assert.Equal("Deseja remover a área de influência?", Aviso())
+            Responde("Sim")
+            Assert.Equal({"", "", ""}, estado(eee))
+            Dim c = NaCentral(1)
+            Assert.Equal({0, 1, 0}, c.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
+            ' Rows of another group cannot be changed.
+            Clica(dg, ree, 2)
+            Assert.Equal(0, NaCentral(1).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 3).SitInfluenciaMoradaResidenciaEncEduc)
         End Using
     End Sub
 

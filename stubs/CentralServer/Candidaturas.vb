@@ -237,6 +237,8 @@ Public Module Candidaturas
             If l.CodigoMunicipio <= 0 Then l.CodigoMunicipio = n.CodigoMunicipio
             If l.AnoLetivo <= 0 Then l.AnoLetivo = n.AnoLetivo
             If l.DisciplinasDesejadas Is Nothing Then l.DisciplinasDesejadas = New List(Of String)
+            ' The siblings' years are a comma list, empty when none.
+            If l.AnosFreqIrmaos Is Nothing Then l.AnosFreqIrmaos = ""
         Next
         Dim fechado = n.LinhasCandidatura.Select(Function(l) l.AnoCurricular).Distinct().FirstOrDefault(Function(a) Not EnvioAberto(n.AnoLetivo, a))
         If fechado <> 0 Then Return Resposta.Recusa("O envio de candidaturas ao " & DescricaoAno(fechado) & " em " & n.AnoLetivo & " está fechado na central.")
@@ -447,6 +449,7 @@ Public Module Candidaturas
             .NomeEscola = NomeDaEscola(c.CodigoEscolaAnoAnterior, ""),
             .AnoCurricular = 1,
             .AnoDescricao = DescricaoAno(1),
+            .AnosFreqIrmaos = "",
             .CodigoCurso = curso.Item1,
             .NomeCurso = curso.Item2,
             .OrdemPreferencia = If(c.LinhasCandidatura.Any(), c.LinhasCandidatura.Max(Function(l) l.OrdemPreferencia), 0) + 1}

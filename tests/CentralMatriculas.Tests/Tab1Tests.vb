@@ -110,6 +110,16 @@ Friend Class Tab1
     End Function
 
     ''' <summary>Clicks the edit icon of the pupil's row and answers the form it opens.</summary>
+    Public Function Ficha(nome As String) As JMunicipiosFichaDeCandidatura
+        Return Abre(Of JMunicipiosFichaDeCandidatura)(nome)
+    End Function
+
+    ''' <summary>In the application form, clicks the icon of the preference line given (0 = first).</summary>
+    Public Shared Function Preferencia(Of T As SWF.Form)(ficha As JMunicipiosFichaDeCandidatura, linha As Integer) As T
+        Clica(Membro(Of SWF.DataGridView)(ficha, "dgEscolas"), Membro(Of SWF.DataGridViewColumn)(ficha, "dgtImagem").Index, linha)
+        Return Dialogo(Of T)()
+    End Function
+
     Public Function Abre(Of T As SWF.Form)(nome As String) As T
         Clica(Grelha, Membro(Of SWF.DataGridViewColumn)(Ctl, "dgtEditar").Index, Linha(nome).Index)
         Return Dialogo(Of T)()
@@ -168,6 +178,17 @@ Friend Module Dados
         Assert.Contains("sucesso", r.Mensagem)
         Return criadas
     End Function
+
+    ''' <summary>A pupil enrolled last school year in the year (D_NomeAnoEscolar designation) and class given.</summary>
+    Public Sub Aluno(processo As Integer, nome As String, pkAno As Integer, designacao As String, Optional ee As String = Nothing)
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
+        Db.Exec("delete from d_nomeanoescolar where pk_nomeanoescolar = @v0", pkAno)
+        Db.Exec("insert into d_nomeanoescolar values (@v0, @v1, @v1)", pkAno, designacao)
+        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome, pai, mae) values (@v0, @v1, 'Pai', 'Mae')", processo, nome)
+        Dim turma = Insert("insert into m_turma (anolectivo, fk_ano, designacao) values (@v0, @v1, 'A')", Ano - 1, pkAno)
+        Dim pkEE = Insert("insert into d_encarregadoeducacao (nome) values (@v0)", If(ee, "Encarregado"))
+        Insert("insert into m_matricula (fk_aluno, fk_turma, fk_situacaodamatricula, fk_encarregadoeducacao, datamatricula) values (@v0, @v1, 1, @v2, @v3)", pk, turma, pkEE, New Date(Ano - 1, 9, 10))
+    End Sub
 
     ''' <summary>The application as the central now holds it.</summary>
     Public Function NaCentral(id As Integer) As CandidaturaCab
@@ -361,6 +382,92 @@ Public Class Tab1Tests
             ' Rows of another group cannot be changed.
             Clica(dg, ree, 2)
             Assert.Equal(0, NaCentral(1).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 3).SitInfluenciaMoradaResidenciaEncEduc)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J25_EditarUmaPreferencia()
+        Candidatura("Nuno Linha", Sub(c)
+                                      c.CandidaturaManual = True
+                                      c.ImportadaDoPortal = False
+                                      c.IdMatriculaDoPortal = Nothing
+                                  End Sub, Linha(1, Escola1, Agr), Linha(2, EscolaFora, ForaAgr))
+        Using t As New Tab1(5)
+            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Nuno Linha"), 0)
+            Dim escola = Membro(Of SWF.ComboBox)(w, "cmbEscola")
+            Assert.Equal(Escola1, escola.SelectedValue)
+            escola.SelectedIndex = 0
+            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Assert.Equal(vbCrLf & "Tem que selecionar uma escola", Aviso())
+            Responde("OK")
+            escola.SelectedValue = Escola2
+            Membro(Of SWF.CheckBox)(w, "ckbELI").Checked = True
+            Membro(Of SWF.CheckBox)(w, "ckbIPSS").Checked = True
+            Membro(Of SWF.TextBox)(w, "txtNomeIrmao").Text = "Olga Linha"
+            Membro(Of SWF.CheckBox)(w, "ckb3").Checked = True
+            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Assert.Contains("CC 1000001 - Linha da candidatura atualizada com sucesso.", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
+            Dim l = NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1)
+            Assert.Equal({Escola2, Agr}, {l.CodigoEscola, l.CodigoAgrupamento})
+            Assert.True(l.IntegraUnidadeELI AndAlso l.FrequentouIpssDaArea AndAlso l.TemIrmaosNaEscola)
+            Assert.Equal({"Olga Linha", "3,"}, {l.NomesIrmaos, l.AnosFreqIrmaos})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J26_PreSelecaoArtistico()
+        Candidatura("Paula Artes", Nothing, Linha(1, Escola1, Agr, 9, 276), Linha(2, Escola2, Agr, 9, 276))
+        Using t As New Tab1(9)
+            Dim f = t.Ficha("Paula Artes")
+            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 1)
+            Dim ps = Membro(Of SWF.CheckBox)(w, "ckbPreSelecionado")
+            ' Not on a preference below another one.
+            ps.Focus()
+            ps.Checked = True
+            Assert.StartsWith("Não é possível marcar esta opção", Aviso())
+            Responde("OK")
+            w.Close()
+            w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 0)
+            ps = Membro(Of SWF.CheckBox)(w, "ckbPreSelecionado")
+            ps.Focus()
+            ps.Checked = True
+            Assert.Equal("Pré-seleção da linha de candidatura feita com sucesso.", Aviso())
+            Responde("OK")
+            Assert.True(NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1).ColocadaPorForcaMaior)
+            ps.Focus()
+            ps.Checked = False
+            Assert.Equal("Deseja remover a pré-seleção?", Aviso())
+            Responde("Sim")
+            Assert.Equal("Remoção da pré-seleção da linha de candidatura feita com sucesso.", Aviso())
+            Assert.False(NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1).ColocadaPorForcaMaior)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J27_PesquisaDeIrmaos()
+        Aluno(990201, "Pedro Sousa Lima", 95, "5")
+        Aluno(990202, "Rita Lima", 94, "P4")
+        Aluno(990203, "Zeca Alves", 93, "3")
+        Candidatura("Marta Sousa Lima", Nothing, Linha(1, Escola1, Agr))
+        Using t As New Tab1(5)
+            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Marta Sousa Lima"), 0)
+            Membro(Of SWF.Button)(w, "btPesquisa").PerformClick()
+            Dim p = Dialogo(Of JPesquisaIrmaos)()
+            Assert.StartsWith("São listados os alunos matriculados no ano letivo anterior", Membro(Of SWF.Label)(p, "Label19").Text)
+            Dim dg = Membro(Of SWF.DataGridView)(p, "DG")
+            Assert.Equal({"Pedro Sousa Lima", "Rita Lima"}, dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).OrderBy(Function(x) x))
+            Membro(Of SWF.TextBox)(p, "txtProcesso").Text = "990299"
+            Membro(Of SWF.Button)(p, "btAdd").PerformClick()
+            Assert.Equal("Processo inválido.", Aviso())
+            Responde("OK")
+            Membro(Of SWF.TextBox)(p, "txtProcesso").Text = "990203"
+            Membro(Of SWF.Button)(p, "btAdd").PerformClick()
+            dg.Rows.Cast(Of SWF.DataGridViewRow).Single(Function(r) CStr(r.Cells(2).Value) = "Pedro Sousa Lima").Cells(0).Value = True
+            Membro(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+            Assert.Equal("Zeca Alves; Pedro Sousa Lima", Membro(Of SWF.TextBox)(w, "txtNomeIrmao").Text)
+            Assert.True(Membro(Of SWF.CheckBox)(w, "ckb3").Checked AndAlso Membro(Of SWF.CheckBox)(w, "ckb5").Checked)
+            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Assert.Equal({990203, 990201}, NaCentral(1).LinhasCandidatura(0).ProcessosDosIrmaos)
         End Using
     End Sub
 

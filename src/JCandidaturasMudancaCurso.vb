@@ -133,7 +133,7 @@ Public Class JCandidaturasMudancaCurso
         dt.Rows.Add(0, "<Escola>")
 
         For Each item In New InovarServices.GLOBAL_.EscolaService().DaListaEscolasAgrupamento(SessionHelper.IdEscola)
-            dt.Rows.Add(item.PK_EscolaAgrupamento, item.NomeEscola)
+            dt.Rows.Add(item.CodigoEscolaMISI, item.NomeEscola)
         Next
         dt.AcceptChanges()
 

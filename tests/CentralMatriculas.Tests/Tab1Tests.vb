@@ -190,6 +190,21 @@ Friend Module Dados
         Insert("insert into m_matricula (fk_aluno, fk_turma, fk_situacaodamatricula, fk_encarregadoeducacao, datamatricula) values (@v0, @v1, 1, @v2, @v3)", pk, turma, pkEE, New Date(Ano - 1, 9, 10))
     End Sub
 
+    ''' <summary>A pupil of the group's school (I_EscolasAgrupamento of MISI school Escola1) enrolled this school year (2025 for the program) in a course.</summary>
+    Public Function AlunoSecundario(processo As Integer, cursoInterno As Integer) As Integer
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
+        Db.Exec("delete from i_escolasagrupamento")
+        Dim escola = Insert("insert into i_escolasagrupamento (codigoescolamisi, nomeescola) values (@v0, 'Escola Básica do Teste')", CStr(Escola1))
+        Dim cp = Insert("insert into t_codigos_postais (codigo, cp3, localidade) values ('2750', '001', 'Cascais')")
+        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome, nfiscal, residencia, id_codigo_postal, nascimento) values (@v0, 'Wilson Muda', @v1, 'Rua A', @v2, '2010-05-05')", processo, "299" & processo, cp)
+        Dim turma = Insert("insert into m_turma (fk_escola, anolectivo, fk_ano, designacao) values (@v0, 2025, 14, '10B')", escola)
+        Insert("insert into m_ofertacurricular (fk_turma, fk_matrizcurricular) values (@v0, @v1)", turma,
+               Insert("insert into c_matrizcurricular (fk_curso) values (@v0)", Insert("insert into c_curso (codigo_interno) values (@v0)", cursoInterno)))
+        Dim ee = Insert("insert into d_encarregadoeducacao (nome, nif, residencia, fk_codigopostal) values ('Zita Muda', '188000001', 'Rua A', @v0)", cp)
+        Insert("insert into m_matricula (fk_aluno, fk_turma, fk_situacaodamatricula, fk_encarregadoeducacao, datamatricula) values (@v0, @v1, 1, @v2, '2025-09-10')", pk, turma, ee)
+        Return pk
+    End Function
+
     ''' <summary>The application as the central now holds it.</summary>
     Public Function NaCentral(id As Integer) As CandidaturaCab
         Return New CandidaturasController().getCandidaturaByID(id)
@@ -468,6 +483,142 @@ Public Class Tab1Tests
             Assert.True(Membro(Of SWF.CheckBox)(w, "ckb3").Checked AndAlso Membro(Of SWF.CheckBox)(w, "ckb5").Checked)
             Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
             Assert.Equal({990203, 990201}, NaCentral(1).LinhasCandidatura(0).ProcessosDosIrmaos)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J28_NaoColocadoForaDoMunicipio()
+        Candidatura("Rui Fora", Nothing, Linha(1, EscolaFora, ForaAgr), Linha(2, Escola1, Agr))
+        Using t As New Tab1(5)
+            Dim w = Tab1.Preferencia(Of JSinalizarNaoColocado)(t.Ficha("Rui Fora"), 0)
+            Membro(Of SWF.CheckBox)(w, "ckbNaoColocado").Checked = True
+            Membro(Of SWF.Button)(w, "btnGuardar").PerformClick()
+            Assert.True(NaCentral(1).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 1).ConfirmadoComoNaoColocado)
+            Assert.False(w.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J29_AdiarIngresso()
+        Candidatura("Sara Adiar", Nothing, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr))
+        Using t As New Tab1(5)
+            Dim f = t.Ficha("Sara Adiar")
+            Membro(Of SWF.Button)(f, "btnAdiarIngresso").PerformClick()
+            Assert.StartsWith("Ao adiar o ingresso serão invalidadas as linhas ao 1.º ano", Aviso())
+            Responde("Sim")
+            Assert.False(f.Visible)
+            Dim c = NaCentral(1)
+            Assert.Equal("Adiamento de ingresso aceite.", c.JustificacaoDaExclusao)
+            Assert.True(c.LinhasCandidatura.Where(Function(l) l.AnoCurricular = 5).All(Function(l) l.InvalidadaPorForcaMaior))
+            Assert.Equal(Escola1, c.LinhasCandidatura.Single(Function(l) l.AnoCurricular = 1).CodigoEscola)
+            ' Opened again: the deferral notice instead of the exclusion.
+            f = t.Ficha("Sara Adiar")
+            Assert.True(Membro(Of SWF.Label)(f, "lblAvisoAdiamento").Visible)
+            Assert.False(Membro(Of SWF.CheckBox)(f, "ckbExcluirDaSeriacao").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J30_OpcaoCondicionalParaOJI()
+        Candidatura("Tiago Condicional", Sub(c) c.DataNascimento = New Date(Ano - 6, 11, 10), Linha(1, Escola2, Agr))
+        Using t As New Tab1(5)
+            Dim f = t.Ficha("Tiago Condicional")
+            Dim bt = Membro(Of SWF.Button)(f, "btCondicional")
+            Assert.True(bt.Visible)
+            bt.PerformClick()
+            Dim l = NaCentral(1).LinhasCandidatura.Single(Function(x) x.AnoCurricular = 1)
+            Assert.Equal({Escola1, 2}, {l.CodigoEscola, l.OrdemPreferencia})
+            Dim escolas = Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value))
+            Assert.Equal({"EB da Ribeira", "EB do Teste"}, escolas)
+            Assert.False(bt.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J31_OpcaoParaOCursoQueFrequenta()
+        Db.Exec("delete from i_identaluno where numeroprocesso = 990301")
+        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome) values (990301, 'Ulisses Repete')")
+        Dim turma = Insert("insert into m_turma (anolectivo, designacao) values (@v0, '10A')", Ano - 1)
+        Insert("insert into m_ofertacurricular (fk_turma, fk_matrizcurricular) values (@v0, @v1)", turma,
+               Insert("insert into c_matrizcurricular (fk_curso) values (@v0)", Insert("insert into c_curso (codigo_interno) values (278)")))
+        Insert("insert into m_matricula (fk_aluno, fk_turma, datamatricula) values (@v0, @v1, @v2)", pk, turma, New Date(Ano - 1, 9, 10))
+        Candidatura("Ulisses Repete", Sub(c)
+                                          c.Repetente = True
+                                          c.Processo = 990301
+                                      End Sub, Linha(1, Escola1, Agr, 14, 279))
+        Using t As New Tab1(14)
+            Dim f = t.Ficha("Ulisses Repete")
+            Dim bt = Membro(Of SWF.Button)(f, "btCondicionalSecundario")
+            Assert.True(bt.Visible)
+            bt.PerformClick()
+            Assert.Equal({279, 278}, NaCentral(1).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso))
+            Assert.Equal(2, Membro(Of SWF.DataGridView)(f, "dgEscolas").RowCount)
+            Assert.False(bt.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J32_IrmaosDeVariasCandidaturas()
+        Aluno(990401, "Bruno Costa Reis", 97, "7")
+        Dim comIrmaos = Function(escola As Integer)
+                            Dim l = Linha(1, escola, Agr)
+                            l.TemIrmaosNaEscola = True
+                            Return l
+                        End Function
+        Candidatura("Vera Costa Reis", Nothing, comIrmaos(Escola1))
+        Candidatura("Xavier Lopes", Nothing, comIrmaos(Escola2))
+        Candidatura("Yara Sem", Nothing, Linha(1, Escola1, Agr))
+        Using t As New Tab1(5)
+            Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 3
+            Dim j = t.Abre(Of JIrmaosGeral)("Vera Costa Reis")
+            Assert.Equal("1/2 - Escola Básica do Teste", Membro(Of SWF.Label)(j, "lblCandAtual").Text)
+            Dim dg = Membro(Of SWF.DataGridView)(j, "DG")
+            Assert.Equal("Bruno Costa Reis", dg.Rows.Cast(Of SWF.DataGridViewRow).Single().Cells(2).Value)
+            dg.Rows(0).Cells(0).Value = True
+            Membro(Of SWF.Button)(j, "btnAreaInfluencia").PerformClick()
+            Assert.Equal("2/2 - Escola Básica da Ribeira", Membro(Of SWF.Label)(j, "lblCandAtual").Text)
+            Assert.Equal("Xavier Lopes", Membro(Of SWF.TextBox)(j, "txtAluno").Text)
+            Dim l = NaCentral(1).LinhasCandidatura.Single()
+            Assert.Equal({"Bruno Costa Reis", "7,"}, {l.NomesIrmaos, l.AnosFreqIrmaos})
+            Assert.Equal({990401}, l.ProcessosDosIrmaos)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J33_CandidaturaMudancaDeCurso()
+        AlunoSecundario(990501, 278)
+        Using t As New Tab1(14, inovar:=True)
+            Dim abre = Function()
+                           Membro(Of SWF.Button)(t.Ctl, "btnNovasCandidaturas").PerformClick()
+                           Dim j = Dialogo(Of JCandidaturasMudancaCurso)()
+                           Membro(Of SWF.TextBox)(j, "txtProcesso").Text = "990501"
+                           Membro(Of SWF.Button)(j, "btnProcurar").PerformClick()
+                           Membro(Of SWF.ComboBox)(j, "cmbcurso").SelectedValue = 279
+                           Membro(Of SWF.ComboBox)(j, "cmbEscolas").SelectedIndex = 1
+                           Return j
+                       End Function
+            Assert.True(Membro(Of SWF.Button)(t.Ctl, "btnNovasCandidaturas").Visible)
+            Dim f = abre()
+            Assert.Equal({"Wilson Muda", "299990501"}, {Membro(Of SWF.TextBox)(f, "txtNome").Text, Membro(Of SWF.TextBox)(f, "txtNrID").Text})
+            ' The course attended is not offered.
+            Assert.DoesNotContain(Membro(Of SWF.ComboBox)(f, "cmbcurso").Items.Cast(Of Tuple(Of Integer, String)), Function(x) x.Item1 = 278)
+            Dim dg = Membro(Of SWF.DataGridView)(f, "dg")
+            dg.Rows(0).Cells(Membro(Of SWF.DataGridViewColumn)(f, "colSel").Index).Value = True
+            Dim disciplina = CStr(dg.Rows(0).Cells(0).Value)
+            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Assert.StartsWith("Candidaturas enviadas com sucesso : 1", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
+            Dim c = NaCentral(1)
+            Assert.Equal({"299990501", "Wilson Muda"}, {c.NumeroDeIdentificacao, c.NomeAluno})
+            Dim l = c.LinhasCandidatura.Single()
+            Assert.Equal({14, 279, Escola1, Agr}, {l.AnoCurricular, l.CodigoCurso, l.CodigoEscola, l.CodigoAgrupamento})
+            Assert.Equal({disciplina}, l.DisciplinasDesejadas)
+            ' A pupil whose application listed in the tab has the same number is refused.
+            Candidatura("Wilson Portal", Sub(x) x.NumeroDeIdentificacao = "299990501", Linha(1, Escola1, Agr, 14, 280))
+            Dim ano = Membro(Of SWF.ComboBox)(t.Menu, "cmbAno")
+            ano.SelectedValue = 0
+            ano.SelectedValue = 14
+            Membro(Of SWF.Button)(abre(), "btnGuardar").PerformClick()
+            Assert.Equal("Já existe uma candidatura com este número de identificação", Aviso())
         End Using
     End Sub
 

@@ -49,6 +49,9 @@ Namespace Gizmox.WebGUI.Forms
         Public Sub New()
             ' Rows added to the grid are clones of the template, so they are stand-in rows.
             RowTemplate = New DataGridViewRow()
+            ' No new-row placeholder unless a form asks for one: a row added from code is then the
+            ' last row (JComparadorCandidaturas fills Rows(Rows.Count - 1) after Rows.Add()).
+            AllowUserToAddRows = False
         End Sub
 
         Public Overloads Sub Update(redraw As Boolean)

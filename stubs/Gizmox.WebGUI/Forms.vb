@@ -12,6 +12,17 @@ Namespace Gizmox.WebGUI.Forms
 
         Public Property CustomTemplate As String = "" Implements Control.CustomTemplate
 
+        ' The designers' form size is the area the web page gives the form's controls: here the
+        ' client area, so that no control is cut off by the desktop window's frame.
+        Public Shadows Property Size As Size
+            Get
+                Return ClientSize
+            End Get
+            Set(value As Size)
+                ClientSize = value
+            End Set
+        End Property
+
         ' The web framework's dialogs do not block: the form is shown and the call returns at once;
         ' the caller goes on (e.g. filling the form) and the dialog reports back through events.
         Public Shadows Function ShowDialog() As SWF.DialogResult

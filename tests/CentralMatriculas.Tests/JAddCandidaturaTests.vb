@@ -1,5 +1,4 @@
 Imports System.Windows.Forms
-Imports InovarMais.Core
 
 ' "Candidatura manual" (JAddCandidatura) as MenuCM opens it, with the lines made in its line editor
 ' (JAdicionarEscolaCandidatura), against the database and the central server replacement.
@@ -8,10 +7,10 @@ Public Class JAddCandidaturaTests
     Private Const Agrupamento = 172261 ' the school record's agrupamento (db/02_escola.sql)
 
     Private Shared Sub Escolas()
-        SQL.Q(SQL.Base.InovarSisoDal, "delete from agrupamentos_misi where cod_agrupamento = @a", SQL.Parameter("a", Agrupamento))
-        SQL.Q(SQL.Base.InovarSisoDal, "delete from escolas_misi where agrup_id = @a", SQL.Parameter("a", Agrupamento))
-        SQL.Q(SQL.Base.InovarSisoDal, "insert into agrupamentos_misi (cod_agrupamento, nome_agrupamento, concelho) values (@a, 'Agrupamento de Escolas de Teste', '1105')", SQL.Parameter("a", Agrupamento))
-        SQL.Q(SQL.Base.InovarSisoDal, "insert into escolas_misi (cod_escola, agrup_id, nome, freguesia) values (401001, @a, 'Escola Básica Um', '110501'), (402002, @a, 'Escola Básica Dois', '110501')", SQL.Parameter("a", Agrupamento))
+        Db.Exec("delete from agrupamentos_misi where cod_agrupamento = @v0", Agrupamento)
+        Db.Exec("delete from escolas_misi where agrup_id = @v0", Agrupamento)
+        Db.Exec("insert into agrupamentos_misi (cod_agrupamento, nome_agrupamento, concelho) values (@v0, 'Agrupamento de Escolas de Teste', '1105')", Agrupamento)
+        Db.Exec("insert into escolas_misi (cod_escola, agrup_id, nome, freguesia) values (401001, @v0, 'Escola Básica Um', '110501'), (402002, @v0, 'Escola Básica Dois', '110501')", Agrupamento)
     End Sub
 
     Private Shared Function Ctl(Of T As System.Windows.Forms.Control)(f As Form, nome As String) As T
@@ -19,13 +18,14 @@ Public Class JAddCandidaturaTests
     End Function
 
     ''' <summary>Opens the form as MenuCM.NovaCandidatura does, for the 1.º ano, with the pupil's name and document.</summary>
-    Private Shared Function Abre(numero As String) As JAddCandidatura
+    Private Shared Function Abre() As JAddCandidatura
         Escolas()
+        Central.Limpa()
         Dim f As New JAddCandidatura
         f.Populate(5)
         f.ShowDialog()
         Ctl(Of TextBox)(f, "txtNomeAluno").Text = "Aluno Manual"
-        Ctl(Of TextBox)(f, "txtDocIndAluno").Text = numero
+        Ctl(Of TextBox)(f, "txtDocIndAluno").Text = "12345678"
         Return f
     End Function
 
@@ -41,14 +41,13 @@ Public Class JAddCandidaturaTests
 
     <Fact>
     Public Sub GuardarSemOpcoes_ERecusadoComAMensagem()
-        Dim numero = Now.ToString("HHmmssfff")
-        Dim f = Abre(numero)
+        Dim f = Abre()
         Try
             Ctl(Of Button)(f, "btnGuardar").PerformClick()
 
             Assert.Contains("Não adicionou nenhuma opção à candidatura.", Mensagens())
             Assert.False(f.IsDisposed)
-            Assert.DoesNotContain(New CandidaturasController().getCandidaturas(5), Function(c) c.NumeroDeIdentificacao = "CC " & numero)
+            Assert.DoesNotContain(New CandidaturasController().getCandidaturas(5), Function(c) c.NumeroDeIdentificacao = "CC 12345678")
         Finally
             FechaTudo()
         End Try
@@ -56,8 +55,7 @@ Public Class JAddCandidaturaTests
 
     <Fact>
     Public Sub CandidaturaComDuasOpcoes_ChegaACentralComoManualPelaOrdem()
-        Dim numero = Now.ToString("HHmmssfff")
-        Dim f = Abre(numero)
+        Dim f = Abre()
         Dim atualizou = 0
         AddHandler f.AtualizaCandidaturas, Sub() atualizou += 1
         Try
@@ -73,7 +71,7 @@ Public Class JAddCandidaturaTests
 
             Assert.Equal(1, atualizou)
             Assert.True(f.IsDisposed)
-            Dim cab = New CandidaturasController().getCandidaturas(5).Single(Function(c) c.NumeroDeIdentificacao = "CC " & numero)
+            Dim cab = New CandidaturasController().getCandidaturas(5).Single(Function(c) c.NumeroDeIdentificacao = "CC 12345678")
             Assert.True(cab.CandidaturaManual)
             Assert.Equal("Aluno Manual", cab.NomeAluno)
             Dim linhas = cab.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).ToList()

@@ -12,6 +12,16 @@ Namespace Gizmox.WebGUI.Forms
 
         Public Property CustomTemplate As String = "" Implements Control.CustomTemplate
 
+        ' The web framework's form size is the size of its content: the desktop window grows by its frame.
+        Public Shadows Property Size As Drawing.Size
+            Get
+                Return ClientSize
+            End Get
+            Set(value As Drawing.Size)
+                ClientSize = value
+            End Set
+        End Property
+
         ' The web framework's dialogs do not block: the form is shown and the call returns at once;
         ' the caller goes on (e.g. filling the form) and the dialog reports back through events.
         Public Shadows Function ShowDialog() As SWF.DialogResult

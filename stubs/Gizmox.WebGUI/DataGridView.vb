@@ -93,6 +93,13 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Class DataGridViewRow
         Inherits SWF.DataGridViewRow
+
+        ' Mono's clone shares the template's style object, so colouring one row coloured them all.
+        Public Overrides Function Clone() As Object
+            Dim row = CType(MyBase.Clone(), SWF.DataGridViewRow)
+            If HasDefaultCellStyle Then row.DefaultCellStyle = New SWF.DataGridViewCellStyle(DefaultCellStyle)
+            Return row
+        End Function
     End Class
 
     Public Class DataGridViewCellStyle

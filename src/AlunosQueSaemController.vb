@@ -138,7 +138,7 @@ Public Class AlunosQueSaemController
                     .processo = aluno.NumeroProcesso,
                     .nif = aluno.NFiscal,
                     .nome = aluno.Nome,
-                    .cabecalhoCentral = cabCentral.FirstOrDefault(Function(x) Me.CheckId(x.NumeroDeIdentificacao, aluno.OutroDocIdentX, aluno.OutroDocIdent)),
+                    .cabecalhoCentral = cabCentral.FirstOrDefault(Function(x) Me.CheckId(x.NumeroDeIdentificacao, aluno.OutroDocIdentX, aluno.OutroDocIdent) OrElse (x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") And x.Processo > 0 And x.Processo = aluno.NumeroProcesso)),
                     .turma = InovarServices.NomeAnoEscolarService.GetNomeAnoAbreviadoTurma(anoAluno) & " " & desTurma,
                     .escola = dcEscs.Try(idEsc, "")
                                  })

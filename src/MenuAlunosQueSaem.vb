@@ -74,7 +74,7 @@ Public Class MenuAlunosQueSaem
         If cand.turma IsNot Nothing Then lista.AddRange(cand.turma.StripAccents().ToUpper().Split(" "c))
 
         ' Zero counts as no identification number, so it is not offered as a searchable word.
-        If cand.cabecalhoCentral.NumeroDeIdentificacao <> 0 Then lista.Add(cand.cabecalhoCentral.NumeroDeIdentificacao.ToString)
+        If cand.cabecalhoCentral.NumeroDeIdentificacao <> "0" Then lista.Add(cand.cabecalhoCentral.NumeroDeIdentificacao.ToString)
 
         Return lista
 

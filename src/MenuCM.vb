@@ -237,7 +237,7 @@ Public Class MenuCM
 
         Dim term As String = txtFiltro.Text.StripAccents()
 
-        If term = marcaAguaPesquisa Then term = ""
+        If txtFiltro.Text = marcaAguaPesquisa Then term = ""
 
         If ctrlCandidatos IsNot Nothing Then ctrlCandidatos.btnFiltro_Click(term)
         If ctrlQueSaem IsNot Nothing Then ctrlQueSaem.btnFiltro_Click(term)

@@ -177,6 +177,16 @@ Namespace Gizmox.WebGUI.Forms
         Public Property AllowDrag As Boolean
         Public Property CustomStyle As String = ""
 
+        ' Nothing empties the box, as on .NET (Mono's masked box throws on it).
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(value As String)
+                MyBase.Text = If(value, "")
+            End Set
+        End Property
+
         Private Property C_Enabled As Boolean Implements Control.Enabled
             Get
                 Return Enabled

@@ -12,13 +12,12 @@ Namespace Gizmox.WebGUI.Forms
 
         Public Property CustomTemplate As String = "" Implements Control.CustomTemplate
 
-        ' The designers' form size is the area the web page gives the form's controls: here the
-        ' client area, so that no control is cut off by the desktop window's frame.
-        Public Shadows Property Size As Size
+        ' The web framework's form size is the size of its content: the desktop window grows by its frame.
+        Public Shadows Property Size As Drawing.Size
             Get
                 Return ClientSize
             End Get
-            Set(value As Size)
+            Set(value As Drawing.Size)
                 ClientSize = value
             End Set
         End Property

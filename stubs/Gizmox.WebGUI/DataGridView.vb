@@ -54,6 +54,18 @@ Namespace Gizmox.WebGUI.Forms
             AllowUserToAddRows = False
         End Sub
 
+        ' Mono paints a cell's text on one line whatever its WrapMode (JGerarCandidaturasRepetentes puts
+        ' the reason a pupil is refused on a second line): such a cell's text is painted here.
+        Protected Overrides Sub OnCellPainting(e As SWF.DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            Dim texto = TryCast(e.FormattedValue, String)
+            If e.Handled OrElse e.RowIndex < 0 OrElse e.CellStyle.WrapMode <> SWF.DataGridViewTriState.True OrElse texto Is Nothing OrElse Not texto.Contains(vbLf) Then Return
+            e.Paint(e.CellBounds, SWF.DataGridViewPaintParts.All And Not SWF.DataGridViewPaintParts.ContentForeground)
+            Dim cor = If((e.State And SWF.DataGridViewElementStates.Selected) <> 0, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor)
+            SWF.TextRenderer.DrawText(e.Graphics, texto, e.CellStyle.Font, e.CellBounds, cor, SWF.TextFormatFlags.WordBreak Or SWF.TextFormatFlags.VerticalCenter)
+            e.Handled = True
+        End Sub
+
         Public Overloads Sub Update(redraw As Boolean)
             Refresh()
         End Sub

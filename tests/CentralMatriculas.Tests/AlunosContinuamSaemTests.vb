@@ -11,7 +11,7 @@ Public Class AlunosContinuamSaemTests
     Private Const Agr = 172261, Fora = 999999, Ano5 = 9
     Private Shared ReadOnly AnoCentral As Integer = SharedFunctions.GetAnoLetivoCentral()
 
-    ''' <summary>Last year's 4.º ano class A of the group's school 300001, every pupil passed; pupils born 5 May 2015.</summary>
+    ''' <summary>Last year's 4.º ano class A of the group's school 300001, every pupil passed, born 5 May 2015, NIF "2" and the process number.</summary>
     Private Shared Sub Turma(ParamArray alunos As (processo As Integer, nome As String, tipoDoc As Integer, doc As String)())
         Db.Exec("delete from m_matricula where fk_nivel = 8")
         Db.Exec("delete from i_escolasagrupamento where codigoescolamisi = '300001'")

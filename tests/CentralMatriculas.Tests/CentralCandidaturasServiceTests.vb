@@ -1,3 +1,4 @@
+Imports CentralMatriculas.Tests.Escolaridade
 Imports InovarSisoDal.CentralCandidaturas
 
 ' CentralCandidaturasService against the database, with rows each test inserts: the names and lists of
@@ -49,6 +50,25 @@ Public Class CentralCandidaturasServiceTests
         Assert.DoesNotContain(930211, fora)
         Assert.DoesNotContain(9302001, fora)
         Assert.DoesNotContain(930212, fora)
+    End Sub
+
+    <Fact>
+    Public Sub DaEscolaAgrupamentoEProveniencia_GrupoEscolaSemGrupoPrivada()
+        Escola(930401, "EB Um do grupo", 930400, "930401")
+        Escola(930402, "EB Dois do grupo", 930400, "930401")
+        Escola(930411, "EB sem grupo", freguesia:="930411")
+        Privada("9304001", "Colégio Delta")
+        Dim escolas = Function(cod As Integer) CentralCandidaturasService.DaEscolaAgrupamento(cod).Select(Function(e) (e.Cod_Escola, e.Agrup_Id))
+        ' A blank entry first, then by name: the group's schools, the ungrouped school itself, the private school as its own group.
+        Assert.Equal({(0, 0), (930402, 930400), (930401, 930400)}, escolas(930400))
+        Assert.Equal({(0, 0), (930411, 0)}, escolas(930411))
+        Assert.Equal({(0, 0), (9304001, 9304001)}, escolas(9304001))
+        Assert.Equal({(0, 0), (999999, 999999)}, escolas(999999))
+
+        ' Public or private, in the municipality or outside it (first four characters of parish or code).
+        Dim proveniencia = Function(municipio As Integer, cod As Integer) CentralCandidaturasService.Proveniencia()(CentralCandidaturasService.DaCodigoProveniencia(municipio, cod)).Item2
+        Assert.Equal({"Escola pública do concelho", "Escola pública do concelho", "Escola pública fora do concelho", "Escola privada do concelho", "Escola privada fora do concelho", "Sem proveniência"},
+                     {proveniencia(9304, 930400), proveniencia(9304, 930411), proveniencia(9399, 930400), proveniencia(9304, 9304001), proveniencia(9399, 9304001), proveniencia(9304, 930499)})
     End Sub
 
     ' ---- Renewal applications (DaCandidaturasAlunosReprovados → TrataAlunosParaRenovacoes) ----

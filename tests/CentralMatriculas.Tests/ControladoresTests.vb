@@ -1,3 +1,4 @@
+Imports CentralMatriculas.Tests.Escolaridade
 Imports System.Reflection
 Imports InovarDal.DALMISI
 Imports InovarSisoDal.CentralCandidaturas

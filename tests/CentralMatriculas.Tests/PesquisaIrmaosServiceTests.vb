@@ -1,3 +1,4 @@
+Imports CentralMatriculas.Tests.Escolaridade
 ' PesquisaIrmaosService against the database: the surname search over the year's regular and vocational
 ' enrolments (school year 2084, which only these tests use), and the look-up of one pupil.
 Public Class PesquisaIrmaosServiceTests

@@ -1,3 +1,4 @@
+Imports CentralMatriculas.Tests.Escolaridade
 Imports System.Configuration
 Imports System.Reflection
 

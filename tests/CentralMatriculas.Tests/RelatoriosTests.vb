@@ -101,6 +101,7 @@ Public Class RelatoriosTests
         Misi()
         Dim tiago = Cand("Tiago", Beta, Agr, Agr), beatriz = Cand("Beatriz", Agr)
         tiago.LinhasCandidatura(1).NomeEscola = "Escola Secundária do Mar, Cascais"
+        tiago.LinhasCandidatura.Reverse()
         beatriz.Processo = 1234
         Dim b As New MLR(New List(Of CandidaturaCab) From {tiago, Cand("Outro", Beta), beatriz}, Agr, "1.º ano")
         Dim folha = MiniExcel.Query(New IO.MemoryStream(Publica(b, Sub(f) AddHandler b.PodesImprimir, Sub() f(), True)), excelType:=ExcelType.XLSX).

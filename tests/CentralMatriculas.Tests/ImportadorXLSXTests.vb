@@ -60,6 +60,7 @@ Public Class ImportadorXLSXTests
                   "P2 Nome Escola", "Escola Básica da Vila", "P2 Ano / Tipo", "6º Ano",
                   "P4  Nome Escola", "Escola Basica da vila", "P4 Ano / Tipo", "5º Ano"),
             Linha("P-2", "Bruno", "Documento estrangeiro", "X77", "PM Matrícula fora de prazo", "Sim",
+                  "EE Tipo Relação com o aluno", "Avó", "EE Endereço Residência", "Rua do Sol 3",
                   "P1 Nome Escola", "Colégio Desconhecido", "P1 Ano / Tipo", "5º Ano"),
             Linha("P-3", "Carla", "Cartão de Cidadão", "33333333", "P1 Nome Escola", "Escola Básica da Vila", "P1 Ano / Tipo", "6º Ano"),
             Linha("", "Sem Processo", "Cartão de Cidadão", "44444444", "P1 Nome Escola", "Escola Básica da Vila", "P1 Ano / Tipo", "5º Ano"),
@@ -68,10 +69,12 @@ Public Class ImportadorXLSXTests
 
         Assert.Equal({"Ana", "Bruno"}, lidas.Select(Function(c) c.NomeAluno).OrderBy(Function(n) n).ToArray())
         Dim ana = lidas.Single(Function(c) c.NomeAluno = "Ana"), bruno = lidas.Single(Function(c) c.NomeAluno = "Bruno")
-        Assert.Equal({"CC 11111111", "P-1", "False", "2019-03-04"}, {ana.NumeroDeIdentificacao, ana.IdMatriculaDoPortal, ana.CandidaturaTardia.ToString(), ana.DataNascimento.ToString("yyyy-MM-dd")})
+        Assert.Equal({"CC 11111111", "P-1", "False", "2019-03-04", "2 False"}, {ana.NumeroDeIdentificacao, ana.IdMatriculaDoPortal, ana.CandidaturaTardia.ToString(),
+                     ana.DataNascimento.ToString("yyyy-MM-dd"), ana.ParentescoEncEduc & " " & ana.EncarregadoDelegadoNaoResidente})
         Assert.Equal({"1 9 172261 990201 1105 276", "4 9 172261 990201 1105 276"},
                      ana.LinhasCandidatura.Select(Function(l) String.Join(" ", l.OrdemPreferencia, l.AnoCurricular, l.CodigoAgrupamento, l.CodigoEscola, l.CodigoMunicipio, l.CodigoCurso)).ToArray())
-        Assert.Equal({"OD X77", "True"}, {bruno.NumeroDeIdentificacao, bruno.CandidaturaTardia.ToString()})
+        ' A guardian other than father or mother, living elsewhere than the pupil, is a delegate.
+        Assert.Equal({"OD X77", "True", "0 True"}, {bruno.NumeroDeIdentificacao, bruno.CandidaturaTardia.ToString(), bruno.ParentescoEncEduc & " " & bruno.EncarregadoDelegadoNaoResidente})
         Assert.Equal(0, bruno.LinhasCandidatura.Single().CodigoAgrupamento)
         Assert.Empty(CentralCandidaturasService.GetHashes({"P-8", "P-9"}.ToList()))
     End Sub
@@ -86,10 +89,10 @@ Public Class ImportadorXLSXTests
         Assert.Empty(Importa(hugo))
 
         hugo("P1 Tem Irmãos na escola") = "Sim"
-        Assert.Equal("P-20", Importa(hugo).Single().IdMatriculaDoPortal)
+        Assert.Equal("P-20", Assert.Single(Importa(hugo)).IdMatriculaDoPortal)
         hugo.Remove("P1 Tem Irmãos na escola")
         hugo("EE Nome Completo") = "Outro EE"
-        Assert.Equal("Outro EE", Importa(hugo).Single().NomeEncEduc)
+        Assert.Equal("Outro EE", Assert.Single(Importa(hugo)).NomeEncEduc)
     End Sub
 
 End Class

@@ -49,6 +49,21 @@ Namespace Gizmox.WebGUI.Forms
         Public Sub New()
             ' Rows added to the grid are clones of the template, so they are stand-in rows.
             RowTemplate = New DataGridViewRow()
+            ' No new-row placeholder unless a form asks for one: a row added from code is then the
+            ' last row (JComparadorCandidaturas fills Rows(Rows.Count - 1) after Rows.Add()).
+            AllowUserToAddRows = False
+        End Sub
+
+        ' Mono paints a cell's text on one line whatever its WrapMode (JGerarCandidaturasRepetentes puts
+        ' the reason a pupil is refused on a second line): such a cell's text is painted here.
+        Protected Overrides Sub OnCellPainting(e As SWF.DataGridViewCellPaintingEventArgs)
+            MyBase.OnCellPainting(e)
+            Dim texto = TryCast(e.FormattedValue, String)
+            If e.Handled OrElse e.RowIndex < 0 OrElse e.CellStyle.WrapMode <> SWF.DataGridViewTriState.True OrElse texto Is Nothing OrElse Not texto.Contains(vbLf) Then Return
+            e.Paint(e.CellBounds, SWF.DataGridViewPaintParts.All And Not SWF.DataGridViewPaintParts.ContentForeground)
+            Dim cor = If((e.State And SWF.DataGridViewElementStates.Selected) <> 0, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor)
+            SWF.TextRenderer.DrawText(e.Graphics, texto, e.CellStyle.Font, e.CellBounds, cor, SWF.TextFormatFlags.WordBreak Or SWF.TextFormatFlags.VerticalCenter)
+            e.Handled = True
         End Sub
 
         Public Overloads Sub Update(redraw As Boolean)
@@ -94,11 +109,10 @@ Namespace Gizmox.WebGUI.Forms
     Public Class DataGridViewRow
         Inherits SWF.DataGridViewRow
 
-        ' Mono's clone shares the template's cell style with every row: each row gets its own
-        ' copy, so colouring one row leaves the others as they were.
+        ' Mono's clone shares the template's style object, so colouring one row coloured them all.
         Public Overrides Function Clone() As Object
-            Dim row = DirectCast(MyBase.Clone(), SWF.DataGridViewRow)
-            row.DefaultCellStyle = New SWF.DataGridViewCellStyle(DefaultCellStyle)
+            Dim row = CType(MyBase.Clone(), SWF.DataGridViewRow)
+            If HasDefaultCellStyle Then row.DefaultCellStyle = New SWF.DataGridViewCellStyle(DefaultCellStyle)
             Return row
         End Function
     End Class

@@ -1,92 +1,31 @@
 Imports System.Reflection
 Imports System.Drawing
 Imports InovarSisoDal.CentralCandidaturas
-Imports SWF = System.Windows.Forms
 Imports ServiceStack
+Imports CentralMatriculas.Tests.Escolaridade
+Imports CentralMatriculas.Tests.Tab1
+Imports SWF = System.Windows.Forms
 
-' Tab 1 (MunicipiosCentralMatriculas) and the application form, driven as the program opens them:
-' Form1 → MenuCM → year → grid → edit icon, against the database and the central replacement.
-Friend Module Ecra
+' Tab 1 (MunicipiosCentralMatriculas) and the application form, driven as the program opens them
+' (Form1 → MenuCM → year → grid → edit icon), against the database and the central replacement, with
+' the schools, pupils and applications each test enters; then the rules under those jobs.
 
-    Private Const Membros = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-
-    ''' <summary>A control or field of a form, user control or dialog, by its name in the code.</summary>
-    Public Function Membro(Of T)(dono As Object, nome As String) As T
-        Dim tipo = dono.GetType()
-        Do While tipo IsNot Nothing
-            Dim p = tipo.GetProperty(nome, Membros)
-            If p IsNot Nothing Then Return CType(p.GetValue(dono), T)
-            Dim f = tipo.GetField(nome, Membros)
-            If f IsNot Nothing Then Return CType(f.GetValue(dono), T)
-            tipo = tipo.BaseType
-        Loop
-        Throw New MissingMemberException(nome)
-    End Function
-
-    ''' <summary>Raises a control's event as the user's action does (e.g. OnCellClick, OnLinkClicked).</summary>
-    Public Sub Dispara(controlo As Object, metodo As String, args As EventArgs)
-        controlo.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(controlo, {args})
-        SWF.Application.DoEvents()
-    End Sub
-
-    Public Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer)
-        Dispara(grelha, "OnCellClick", New SWF.DataGridViewCellEventArgs(coluna, linha))
-    End Sub
-
-    ''' <summary>The user picks the file in the upload dialog (what follows its choice).</summary>
-    Public Sub Escolhe(dialogo As Gizmox.WebGUI.Forms.OpenFileDialog, caminho As String)
-        dialogo.GetType().GetField("_Files", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(dialogo, {New Gizmox.WebGUI.Common.Resources.HttpPostedFileHandle(caminho)})
-        Dim ok = DirectCast(dialogo.GetType().GetField("FileOkEvent", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialogo), ComponentModel.CancelEventHandler)
-        ok.Invoke(dialogo, New ComponentModel.CancelEventArgs())
-    End Sub
-
-    ''' <summary>The newest open dialog of the type.</summary>
-    Public Function Dialogo(Of T As SWF.Form)() As T
-        SWF.Application.DoEvents()
-        Return SWF.Application.OpenForms.OfType(Of T)().LastOrDefault()
-    End Function
-
-    Private Function Caixa() As SWF.Form
-        SWF.Application.DoEvents()
-        Return SWF.Application.OpenForms.Cast(Of SWF.Form).LastOrDefault(Function(f) f.Text = "Aviso" OrElse f.Text = "Confirmação")
-    End Function
-
-    ''' <summary>The text of the newest message box (MyMsg) still open; "" when none.</summary>
-    Public Function Aviso() As String
-        Dim f = Caixa()
-        Return If(f Is Nothing, "", f.Controls.OfType(Of SWF.Label)().First().Text)
-    End Function
-
-    ''' <summary>Presses a button ("Sim", "Não", "OK") of the newest message box.</summary>
-    Public Sub Responde(botao As String)
-        Caixa().Controls.OfType(Of SWF.Button)().First(Function(b) b.Text = botao).PerformClick()
-        SWF.Application.DoEvents()
-    End Sub
-
-    Public Sub FechaTudo()
-        For Each f In SWF.Application.OpenForms.Cast(Of SWF.Form).ToList()
-            f.Hide()
-            f.Dispose()
-        Next
-    End Sub
-End Module
-
-''' <summary>Tab 1 opened in the program's window for one curricular year.</summary>
-Friend Class Tab1
+''' <summary>Tab 1 in the program's window for one curricular year; the data and screen helpers as Shared members.</summary>
+Public Class Tab1
     Implements IDisposable
 
     Public ReadOnly Janela As New Form1
     Public Menu As MenuCM
     Public ReadOnly Ctl As MunicipiosCentralMatriculas
 
+    ''' <param name="inovar">The shell of a user of the maker (MenuCM's last-but-one argument).</param>
     Public Sub New(anoCurricular As Integer, Optional inovar As Boolean = False)
         Janela.Show()
         Menu = Janela.Controls.OfType(Of MenuCM)().Single()
         If inovar Then
-            ' The shell of a user of the maker (MenuCM's last-but-one argument).
             Janela.Controls.Remove(Menu)
             Menu = New MenuCM With {.Dock = SWF.DockStyle.Left}
-            Menu.PopulateForm(1, 1105, 2025, Dados.Agr, True, "teste")
+            Menu.PopulateForm(1, 1105, 2025, Agr, True, "teste")
             Janela.Controls.Add(Menu)
         End If
         Ctl = Membro(Of MunicipiosCentralMatriculas)(Menu, "ctrlCandidatos")
@@ -100,202 +39,256 @@ Friend Class Tab1
         End Get
     End Property
 
-    ''' <summary>The names shown, in the grid's order.</summary>
     Public Function Nomes() As List(Of String)
         Return Grelha.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
     End Function
 
-    Public Function Linha(nome As String) As SWF.DataGridViewRow
+    Public Function Fila(nome As String) As SWF.DataGridViewRow
         Return Grelha.Rows.Cast(Of SWF.DataGridViewRow).Single(Function(r) CStr(r.Cells(1).Value) = nome)
     End Function
 
-    ''' <summary>Clicks the edit icon of the pupil's row and answers the form it opens.</summary>
+    ''' <summary>Clicks the edit icon of the pupil's row; answers the form it opens.</summary>
+    Public Function Abre(Of T As SWF.Form)(nome As String) As T
+        Clica(Grelha, Coluna(Ctl, "dgtEditar"), Fila(nome).Index)
+        Return Dialogo(Of T)()
+    End Function
+
     Public Function Ficha(nome As String) As JMunicipiosFichaDeCandidatura
         Return Abre(Of JMunicipiosFichaDeCandidatura)(nome)
     End Function
 
-    ''' <summary>In the application form, clicks the icon of the preference line given (0 = first).</summary>
+    ''' <summary>In the application form, clicks the icon of a preference line (0 = first).</summary>
     Public Shared Function Preferencia(Of T As SWF.Form)(ficha As JMunicipiosFichaDeCandidatura, linha As Integer) As T
-        Clica(Membro(Of SWF.DataGridView)(ficha, "dgEscolas"), Membro(Of SWF.DataGridViewColumn)(ficha, "dgtImagem").Index, linha)
-        Return Dialogo(Of T)()
-    End Function
-
-    Public Function Abre(Of T As SWF.Form)(nome As String) As T
-        Clica(Grelha, Membro(Of SWF.DataGridViewColumn)(Ctl, "dgtEditar").Index, Linha(nome).Index)
+        Clica(Membro(Of SWF.DataGridView)(ficha, "dgEscolas"), Coluna(ficha, "dgtImagem"), linha)
         Return Dialogo(Of T)()
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        FechaTudo()
+        For Each f In SWF.Application.OpenForms.Cast(Of SWF.Form).ToList()
+            f.Hide()
+            f.Dispose()
+        Next
     End Sub
-End Class
 
-''' <summary>The schools and applications the tests enter.</summary>
-Friend Module Dados
+#Region "Screen"
+
+    Private Const Membros = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+
+    ''' <summary>A control or field of a form or user control, by its name in the code.</summary>
+    Public Shared Function Membro(Of T)(dono As Object, nome As String) As T
+        Dim tipo = dono.GetType()
+        Do While tipo IsNot Nothing
+            Dim p = tipo.GetProperty(nome, Membros)
+            If p IsNot Nothing Then Return CType(p.GetValue(dono), T)
+            Dim f = tipo.GetField(nome, Membros)
+            If f IsNot Nothing Then Return CType(f.GetValue(dono), T)
+            tipo = tipo.BaseType
+        Loop
+        Throw New MissingMemberException(nome)
+    End Function
+
+    Public Shared Sub Prime(dono As Object, botao As String)
+        Membro(Of SWF.Button)(dono, botao).PerformClick()
+        SWF.Application.DoEvents()
+    End Sub
+
+    Public Shared Function Coluna(dono As Object, nome As String) As Integer
+        Return Membro(Of SWF.DataGridViewColumn)(dono, nome).Index
+    End Function
+
+    ''' <summary>Raises a control's event as the user's action does (OnCellClick, OnLinkClicked).</summary>
+    Public Shared Sub Dispara(controlo As Object, metodo As String, args As EventArgs)
+        controlo.GetType().GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(controlo, {args})
+        SWF.Application.DoEvents()
+    End Sub
+
+    Public Shared Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer)
+        Dispara(grelha, "OnCellClick", New SWF.DataGridViewCellEventArgs(coluna, linha))
+    End Sub
+
+    ''' <summary>The user picks a file in the upload dialog (what follows the choice).</summary>
+    Public Shared Sub Escolhe(dialogo As Gizmox.WebGUI.Forms.OpenFileDialog, caminho As String)
+        Const f = BindingFlags.Instance Or BindingFlags.NonPublic
+        dialogo.GetType().GetField("_Files", f).SetValue(dialogo, {New Gizmox.WebGUI.Common.Resources.HttpPostedFileHandle(caminho)})
+        DirectCast(dialogo.GetType().GetField("FileOkEvent", f).GetValue(dialogo), ComponentModel.CancelEventHandler).Invoke(dialogo, New ComponentModel.CancelEventArgs())
+    End Sub
+
+    Public Shared Function Dialogo(Of T As SWF.Form)() As T
+        SWF.Application.DoEvents()
+        Return SWF.Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+
+    Private Shared Function Caixa() As SWF.Form
+        SWF.Application.DoEvents()
+        Return SWF.Application.OpenForms.Cast(Of SWF.Form).LastOrDefault(Function(f) f.Text = "Aviso" OrElse f.Text = "Confirmação")
+    End Function
+
+    ''' <summary>The text of the newest message box (MyMsg) still open; "" when none.</summary>
+    Public Shared Function Aviso() As String
+        Dim f = Caixa()
+        Return If(f Is Nothing, "", f.Controls.OfType(Of SWF.Label)().First().Text)
+    End Function
+
+    ''' <summary>Presses "Sim", "Não" or "OK" in the newest message box.</summary>
+    Public Shared Sub Responde(botao As String)
+        Caixa().Controls.OfType(Of SWF.Button)().First(Function(b) b.Text = botao).PerformClick()
+        SWF.Application.DoEvents()
+    End Sub
+
+#End Region
+
+#Region "Data"
+
     Public Const Agr = 172261, OutroAgr = 170161, ForaAgr = 990001
     Public Const Escola1 = 401001, Escola2 = 401002, EscolaOutro = 402001, EscolaFora = 403001
-    Private criadas As Integer
+    Private Shared criadas As Integer
 
-    Public ReadOnly Property Ano As Integer
+    Public Shared ReadOnly Property Ano As Integer
         Get
             Return SharedFunctions.GetAnoLetivoCentral()
         End Get
     End Property
 
-    '''<summary>The central's settings: every curricular year of the school year open, except editing of those given; postal codes of 1105 starting "2750".</summary>
-    Public Sub Configura(ParamArray edicaoFechada As Integer())
+    ''' <summary>The central's settings: every curricular year open but editing of those given; postal codes of 1105 start "2750".</summary>
+    Public Shared Sub Configura(ParamArray edicaoFechada As Integer())
         Dim periodos = Listas.AnosCurricularesV2().Select(Function(a) New With {.AnoLetivo = Ano, .AnoCurricular = a.Item1, .Edicao = Not edicaoFechada.Contains(a.Item1), .Envio = True})
         IO.File.WriteAllText(IO.Path.Combine(Central.Pasta, "configuracao.json"),
                              New With {.Periodos = periodos.ToList(), .CodigosPostais = New Dictionary(Of Integer, String()) From {{1105, {"2750"}}}}.ToJson())
     End Sub
 
-    ''' <summary>Empties the central and (again) enters the groups and schools of the municipality (1105) and one outside it.</summary>
-    Public Sub Prepara()
+    ''' <summary>An empty central, and the groups and schools of municipality 1105 and one outside it.</summary>
+    Public Shared Sub Prepara()
         Central.Limpa()
         Configura()
         criadas = 0
         Db.Exec("delete from agrupamentos_misi where cod_agrupamento in (@v0, @v1, @v2)", Agr, OutroAgr, ForaAgr)
         Db.Exec("delete from escolas_misi where cod_escola in (@v0, @v1, @v2, @v3)", Escola1, Escola2, EscolaOutro, EscolaFora)
-        Db.Exec("insert into agrupamentos_misi (cod_agrupamento, nome_agrupamento, concelho) values (@v0, 'Agrupamento de Escolas do Teste', '1105'), (@v1, 'Agrupamento Vizinho', '1105'), (@v2, 'Agrupamento de Fora', '1106')", Agr, OutroAgr, ForaAgr)
+        Db.Exec("insert into agrupamentos_misi (cod_agrupamento, nome_agrupamento, concelho) values (@v0, 'Agrupamento do Teste', '1105'), (@v1, 'Agrupamento Vizinho', '1105'), (@v2, 'Agrupamento de Fora', '1106')", Agr, OutroAgr, ForaAgr)
         Db.Exec("insert into escolas_misi (cod_escola, agrup_id, nome, freguesia) values (@v0, @v4, 'Escola Básica do Teste', '110501'), (@v1, @v4, 'Escola Básica da Ribeira', '110501'), (@v2, @v5, 'Escola Básica Vizinha', '110502'), (@v3, @v6, 'Escola Básica de Fora', '110601')",
                 Escola1, Escola2, EscolaOutro, EscolaFora, Agr, OutroAgr, ForaAgr)
     End Sub
 
-    Public Function Linha(ordem As Integer, escola As Integer, agrupamento As Integer, Optional anoCurricular As Integer = 5, Optional curso As Integer = 521) As CandidaturaLinha
-        Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .CodigoAgrupamento = agrupamento, .AnoCurricular = anoCurricular,
-                                          .CodigoCurso = curso, .NomeCurso = CentralCandidaturasService.Cursos().First(Function(x) x.Item1 = curso).Item2, .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
+    Public Shared Function Linha(ordem As Integer, escola As Integer, agrupamento As Integer, Optional anoCurricular As Integer = 5, Optional curso As Integer = 521) As CandidaturaLinha
+        Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .CodigoAgrupamento = agrupamento, .AnoCurricular = anoCurricular, .CodigoCurso = curso,
+            .NomeCurso = CentralCandidaturasService.Cursos().First(Function(x) x.Item1 = curso).Item2, .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
     End Function
 
-    ''' <summary>A portal application (portal number "P" + id) of a pupil; answers its id at the central.</summary>
-    Public Function Candidatura(nome As String, preencher As Action(Of CandidaturaCab), ParamArray linhas As CandidaturaLinha()) As Integer
+    ''' <summary>A portal application ("P" + id; last year in Escola1) sent to the central as the import does; answers its id there.</summary>
+    Public Shared Function Envia(nome As String, preencher As Action(Of CandidaturaCab), ParamArray linhas As CandidaturaLinha()) As Integer
         criadas += 1
         Dim c As New CandidaturaCab With {.NomeAluno = nome, .NumeroDeIdentificacao = "CC " & (1000000 + criadas), .AnoLetivo = Ano, .CodigoMunicipio = 1105,
             .IdMatriculaDoPortal = "P" & criadas, .ImportadaDoPortal = True, .DataNascimento = #2019-03-10#, .NomeEncEduc = "Rosa " & nome.Split(" "c).Last(),
-            .ParentescoEncEduc = 2, .CodigoAgrupamentoAnoAnterior = Agr, .CodigoEscolaAnoAnterior = Escola1, .CodigoPostalAluno = "2750-001", .CodigoPostalResidenciaEncEduc = "2750-001", .CodigoPostalTrabalhoEncEduc = "1000-001",
-            .LinhasCandidatura = linhas.ToList()}
+            .ParentescoEncEduc = 2, .CodigoAgrupamentoAnoAnterior = Agr, .CodigoEscolaAnoAnterior = Escola1, .CodigoPostalAluno = "2750-001",
+            .CodigoPostalResidenciaEncEduc = "2750-001", .CodigoPostalTrabalhoEncEduc = "1000-001", .LinhasCandidatura = linhas.ToList()}
         preencher?.Invoke(c)
-        Dim r = CentralCandidaturasService.EnviaCandidaturas(1105, Ano, Agr, c, "/api/candidaturas/NovaCandidatura")
-        Assert.Contains("sucesso", r.Mensagem)
+        Assert.Contains("sucesso", CentralCandidaturasService.EnviaCandidaturas(1105, Ano, Agr, c, "/api/candidaturas/NovaCandidatura").Mensagem)
         Return criadas
     End Function
 
-    ''' <summary>A pupil enrolled last school year in the year (D_NomeAnoEscolar designation) and class given.</summary>
-    Public Sub Aluno(processo As Integer, nome As String, pkAno As Integer, designacao As String, Optional ee As String = Nothing)
-        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
-        Db.Exec("delete from d_nomeanoescolar where pk_nomeanoescolar = @v0", pkAno)
-        Db.Exec("insert into d_nomeanoescolar values (@v0, @v1, @v1)", pkAno, designacao)
-        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome, pai, mae) values (@v0, @v1, 'Pai', 'Mae')", processo, nome)
-        Dim turma = Insert("insert into m_turma (anolectivo, fk_ano, designacao) values (@v0, @v1, 'A')", Ano - 1, pkAno)
-        Dim pkEE = Insert("insert into d_encarregadoeducacao (nome) values (@v0)", If(ee, "Encarregado"))
-        Insert("insert into m_matricula (fk_aluno, fk_turma, fk_situacaodamatricula, fk_encarregadoeducacao, datamatricula) values (@v0, @v1, 1, @v2, @v3)", pk, turma, pkEE, New Date(Ano - 1, 9, 10))
-    End Sub
-
-    ''' <summary>A pupil of the group's school (I_EscolasAgrupamento of MISI school Escola1) enrolled this school year (2025 for the program) in a course.</summary>
-    Public Function AlunoSecundario(processo As Integer, cursoInterno As Integer) As Integer
-        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
-        Db.Exec("delete from i_escolasagrupamento")
-        Dim escola = Insert("insert into i_escolasagrupamento (codigoescolamisi, nomeescola) values (@v0, 'Escola Básica do Teste')", CStr(Escola1))
-        Dim cp = Insert("insert into t_codigos_postais (codigo, cp3, localidade) values ('2750', '001', 'Cascais')")
-        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome, nfiscal, residencia, id_codigo_postal, nascimento) values (@v0, 'Wilson Muda', @v1, 'Rua A', @v2, '2010-05-05')", processo, "299" & processo, cp)
-        Dim turma = Insert("insert into m_turma (fk_escola, anolectivo, fk_ano, designacao) values (@v0, 2025, 14, '10B')", escola)
-        Insert("insert into m_ofertacurricular (fk_turma, fk_matrizcurricular) values (@v0, @v1)", turma,
-               Insert("insert into c_matrizcurricular (fk_curso) values (@v0)", Insert("insert into c_curso (codigo_interno) values (@v0)", cursoInterno)))
-        Dim ee = Insert("insert into d_encarregadoeducacao (nome, nif, residencia, fk_codigopostal) values ('Zita Muda', '188000001', 'Rua A', @v0)", cp)
-        Insert("insert into m_matricula (fk_aluno, fk_turma, fk_situacaodamatricula, fk_encarregadoeducacao, datamatricula) values (@v0, @v1, 1, @v2, '2025-09-10')", pk, turma, ee)
-        Return pk
-    End Function
-
-    ''' <summary>The application as the central now holds it.</summary>
-    Public Function NaCentral(id As Integer) As CandidaturaCab
+    Public Shared Function NaCentral(id As Integer) As CandidaturaCab
         Return New CandidaturasController().getCandidaturaByID(id)
     End Function
-End Module
+
+    ''' <summary>A pupil enrolled last school year in a year whose designation is its number.</summary>
+    Public Shared Sub Inscrito(processo As Integer, nome As String, nivel As Integer)
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
+        Db.Exec("insert into d_nomeanoescolar values (@v0, @v1, @v1) on conflict do nothing", nivel, nivel.ToString())
+        Matricula(Escolaridade.Aluno(nome, processo), Ano - 1, nivel, ee:=Insert("insert into d_encarregadoeducacao (nome) values ('EE')"))
+    End Sub
+
+    ''' <summary>A 10.º ano pupil of the group's school (MISI Escola1) in school year 2025 (the program's), in a course, with guardian.</summary>
+    Public Shared Sub AlunoSecundario(processo As Integer, curso As Integer)
+        Db.Exec("delete from i_identaluno where numeroprocesso = @v0", processo)
+        Dim escola = Db.Exec("select pk_escolaagrupamento from i_escolasagrupamento where codigoescolamisi = @v0", CStr(Escola1)).Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0))).FirstOrDefault()
+        If escola = 0 Then escola = Insert("insert into i_escolasagrupamento (codigoescolamisi, nomeescola) values (@v0, 'EB Teste')", CStr(Escola1))
+        Dim cp = Insert("insert into t_codigos_postais (codigo, cp3, localidade) values ('2750', '001', 'Cascais')")
+        Dim pk = Escolaridade.Aluno("Wilson Muda", processo, codigoPostal:=cp)
+        Db.Exec("update i_identaluno set nfiscal = @v0 where pk_identaluno = @v1", "299" & processo, pk)
+        Dim ee = Insert("insert into d_encarregadoeducacao (nome, nif, residencia, fk_codigopostal) values ('Zita Muda', '188000001', 'Rua A', @v0)", cp)
+        Matricula(pk, 2025, 14, escola, curso, ee:=ee)
+    End Sub
+
+#End Region
+End Class
 
 Public Class Tab1Tests
     Implements IDisposable
 
     Public Sub New()
-        Dados.Prepara()
+        Prepara()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        FechaTudo()
+        Configura()
     End Sub
 
     <Fact>
     Public Sub J18_FiltrosCoresEContagem()
-        Candidatura("Ana Validada", Nothing, Linha(1, Escola1, Agr))
-        Candidatura("Bruno Excluido", Sub(c) c.ExcluidaDaSeriacao = True, Linha(1, Escola1, Agr), Linha(2, EscolaOutro, OutroAgr))
-        Candidatura("Carla Manual", Sub(c)
+        Envia("Ana Validada", Nothing, Linha(1, Escola1, Agr))
+        Envia("Bruno Excluido", Sub(c) c.ExcluidaDaSeriacao = True, Linha(1, Escola1, Agr), Linha(2, EscolaOutro, OutroAgr))
+        Envia("Carla Manual", Sub(c)
                                         c.CandidaturaManual = True
                                         c.IdMatriculaDoPortal = Nothing
                                     End Sub, Linha(1, EscolaOutro, OutroAgr), Linha(2, Escola2, Agr))
-        Candidatura("Duarte Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola2, Agr), Linha(2, EscolaOutro, OutroAgr))
-        Dim irmaos = Linha(1, Escola1, Agr)
-        irmaos.TemIrmaosNaEscola = True
-        Candidatura("Eva Irmaos", Nothing, irmaos, Linha(2, Escola2, Agr))
-        Candidatura("Fora do ano", Nothing, Linha(1, Escola1, Agr, 9, 276))
+        Envia("Duarte Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola2, Agr), Linha(2, EscolaOutro, OutroAgr))
+        Envia("Eva Irmaos", Sub(c) c.LinhasCandidatura(0).TemIrmaosNaEscola = True, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr))
+        Envia("Fora do ano", Nothing, Linha(1, Escola1, Agr, 9, 276))
         Assert.True(New CandidaturasController().MarcaCandidatura(1, True))
-
         Using t As New Tab1(5)
+            Dim contagem = Membro(Of SWF.Label)(t.Ctl, "Label6")
             Assert.Equal({"Ana Validada", "Bruno Excluido", "Carla Manual", "Duarte Nee", "Eva Irmaos"}, t.Nomes())
-            Assert.Equal("N.º de candidatos: 5", Membro(Of SWF.Label)(t.Ctl, "Label6").Text)
-            Assert.Equal(Color.MediumAquamarine, t.Linha("Ana Validada").DefaultCellStyle.BackColor)
-            Assert.Equal(Color.LightPink, t.Linha("Bruno Excluido").DefaultCellStyle.BackColor)
-            Assert.Equal(Color.Yellow, t.Linha("Carla Manual").DefaultCellStyle.BackColor)
-            ' The edit icon sits in the edit column; the first preference of this group and its order are shown.
-            Assert.IsAssignableFrom(Of Image)(t.Linha("Eva Irmaos").Cells(Membro(Of SWF.DataGridViewColumn)(t.Ctl, "dgtEditar").Index).Value)
-            Assert.Equal("2ª Opção - EB da Ribeira", t.Linha("Carla Manual").Cells(4).Value)
-
-            Dim filtros = Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros")
+            Assert.Equal("N.º de candidatos: 5", contagem.Text)
+            Assert.Equal({Color.MediumAquamarine, Color.LightPink, Color.Yellow}, {"Ana Validada", "Bruno Excluido", "Carla Manual"}.Select(Function(n) t.Fila(n).DefaultCellStyle.BackColor))
+            ' The edit icon sits in the edit column; the group's first preference shows with its order.
+            Assert.IsAssignableFrom(Of Image)(t.Fila("Eva Irmaos").Cells(Coluna(t.Ctl, "dgtEditar")).Value)
+            Assert.Equal("2ª Opção - EB da Ribeira", t.Fila("Carla Manual").Cells(4).Value)
+            ' Not verified, NEE, siblings, a single preference.
             Dim esperado = {({"Bruno Excluido", "Carla Manual", "Duarte Nee", "Eva Irmaos"}), ({"Duarte Nee"}), ({"Eva Irmaos"}), ({"Ana Validada"})}
             For f = 1 To 4
-                filtros.SelectedValue = f
+                Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = f
                 Assert.Equal(esperado(f - 1), t.Nomes())
-                Assert.Equal("N.º de candidatos: " & esperado(f - 1).Length, Membro(Of SWF.Label)(t.Ctl, "Label6").Text)
+                Assert.Equal("N.º de candidatos: " & esperado(f - 1).Length, contagem.Text)
             Next
         End Using
     End Sub
 
     <Fact>
     Public Sub J19_ExcelComAsLinhasVisiveis()
-        Candidatura("Ana Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola1, Agr))
-        Candidatura("Bruno Sem", Nothing, Linha(1, Escola1, Agr))
+        Envia("Ana Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola1, Agr))
+        Envia("Bruno Sem", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 2
-            Membro(Of SWF.Button)(t.Ctl, "btExcel").PerformClick()
+            Prime(t.Ctl, "btExcel")
             Dim ficheiro = IO.Path.GetFullPath("downloads/Candidaturas.xls")
             Assert.Contains(ficheiro, Aviso())
             Dim folha = ManageExcel.ExportFirstSheetToDataTable(ficheiro)
-            Assert.Equal({"Ana Nee"}, folha.Rows.Cast(Of DataRow).Select(Function(r) r("Nome")))
-            Assert.Equal("P1", folha.Rows(0)("ID portal"))
+            Assert.Equal({"P1 Ana Nee"}, folha.Rows.Cast(Of DataRow).Select(Function(r) r("ID portal") & " " & r("Nome")))
         End Using
     End Sub
 
     <Fact>
     Public Sub J20_AbrirEditarGravar()
-        Candidatura("Gil Guardar", Nothing, Linha(1, Escola1, Agr))
+        Envia("Gil Guardar", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
-            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Gil Guardar")
+            Dim f = t.Ficha("Gil Guardar")
             Assert.Equal("Gil Guardar", Membro(Of SWF.TextBox)(f, "txtNomeAluno").Text)
-            ' A group of last year without its school is refused.
+            ' Last year's group without its school is refused.
             Membro(Of SWF.ComboBox)(f, "cmbAgrupamento").SelectedValue = OutroAgr
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.Equal("Tem de escolher a escola de frequência do ano anterior", Aviso())
             Responde("OK")
             Membro(Of SWF.ComboBox)(f, "cmbEscola").SelectedValue = EscolaOutro
             Membro(Of SWF.CheckBox)(f, "ckbRepetente").Checked = True
             Membro(Of SWF.ComboBox)(f, "cmbAbonoFam").SelectedValue = 2
-            ' Closing with changes not saved asks first; "Não" keeps the form.
+            ' Closing with changes not saved asks; "Não" keeps the form.
             f.Close()
             Assert.StartsWith("Os dados não foram guardados.", Aviso())
             Responde("Não")
             Assert.True(f.Visible)
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.Equal("Candidatura atualizada com sucesso.", Aviso())
             Dim c = NaCentral(1)
-            Assert.Equal({EscolaOutro, OutroAgr, 2}, {c.CodigoEscolaAnoAnterior, c.CodigoAgrupamentoAnoAnterior, c.EscalaoAbonoFamilia})
-            Assert.True(c.Repetente)
+            Assert.Equal({EscolaOutro, OutroAgr, 2, 1}, {c.CodigoEscolaAnoAnterior, c.CodigoAgrupamentoAnoAnterior, c.EscalaoAbonoFamilia, -CInt(c.Repetente)})
             f.Close()
             Assert.False(f.Visible)
         End Using
@@ -303,62 +296,59 @@ Public Class Tab1Tests
 
     <Fact>
     Public Sub J21_MarcarVerificada()
-        Candidatura("Ana Validada", Nothing, Linha(1, Escola1, Agr))
-        Candidatura("Hugo Verificar", Nothing, Linha(1, EscolaOutro, OutroAgr), Linha(2, Escola1, Agr))
+        Envia("Ana Validada", Nothing, Linha(1, Escola1, Agr))
+        Envia("Hugo Verificar", Nothing, Linha(1, EscolaOutro, OutroAgr), Linha(2, Escola1, Agr))
         Assert.True(New CandidaturasController().MarcaCandidatura(1, True))
         Using t As New Tab1(5)
-            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Hugo Verificar")
-            Membro(Of SWF.CheckBox)(f, "ckbValidada").Checked = True
-            Assert.True(NaCentral(2).LinhasCandidatura.Single(Function(l) l.CodigoAgrupamento = Agr).Validada)
-            Assert.False(NaCentral(2).LinhasCandidatura.Single(Function(l) l.CodigoAgrupamento = OutroAgr).Validada)
-            Assert.Equal(Color.MediumAquamarine, t.Linha("Hugo Verificar").DefaultCellStyle.BackColor)
+            Membro(Of SWF.CheckBox)(t.Ficha("Hugo Verificar"), "ckbValidada").Checked = True
+            Assert.Equal({False, True}, NaCentral(2).LinhasCandidatura.Select(Function(l) l.Validada))
+            Assert.Equal(Color.MediumAquamarine, t.Fila("Hugo Verificar").DefaultCellStyle.BackColor)
             ' Opening an application leaves the other rows' data as loaded.
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 1
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 0
-            Assert.Equal(Color.MediumAquamarine, t.Linha("Ana Validada").DefaultCellStyle.BackColor)
+            Assert.Equal(Color.MediumAquamarine, t.Fila("Ana Validada").DefaultCellStyle.BackColor)
         End Using
     End Sub
 
     <Fact>
     Public Sub J22_ExcluirComJustificacao()
-        Candidatura("Ines Excluir", Nothing, Linha(1, Escola1, Agr))
+        Envia("Ines Excluir", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
-            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Ines Excluir")
+            Dim f = t.Ficha("Ines Excluir")
             Membro(Of SWF.CheckBox)(f, "ckbExcluirDaSeriacao").Checked = True
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.StartsWith("Tem de selecionar uma justificação para excluir a candidatura.", Aviso())
             Responde("OK")
             Membro(Of SWF.ComboBox)(f, "cmbMotivoDaExclusao").SelectedIndex = 2
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.Equal("Candidatura atualizada com sucesso.", Aviso())
-            Assert.Equal("Candidatura criada por engano", NaCentral(1).JustificacaoDaExclusao)
             Assert.True(NaCentral(1).ExcluidaDaSeriacao)
-            Assert.Equal(Color.LightPink, t.Linha("Ines Excluir").DefaultCellStyle.BackColor)
+            Assert.Equal("Candidatura criada por engano", NaCentral(1).JustificacaoDaExclusao)
+            Assert.Equal(Color.LightPink, t.Fila("Ines Excluir").DefaultCellStyle.BackColor)
         End Using
     End Sub
 
     <Fact>
     Public Sub J23_ReduzTurmaComComprovativo()
-        Candidatura("Joao Rtp", Nothing, Linha(1, Escola1, Agr))
+        Envia("Joao Rtp", Nothing, Linha(1, Escola1, Agr))
         Dim prova = IO.Path.Combine(IO.Path.GetTempPath(), "relatorio.pdf")
         IO.File.WriteAllText(prova, "relatorio tecnico-pedagogico")
         Using t As New Tab1(5)
-            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Joao Rtp")
+            Dim f = t.Ficha("Joao Rtp")
             Escolhe(Membro(Of Gizmox.WebGUI.Forms.OpenFileDialog)(f, "OpenFileDialog1"), prova)
             Assert.True(Membro(Of SWF.CheckBox)(f, "CKBReduzTurma").Checked)
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.True(NaCentral(1).NeeReduzTurma)
             f.Close()
             ' Opened again, "Consultar RTP" brings the proof from the central.
-            f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Joao Rtp")
+            f = t.Ficha("Joao Rtp")
             Dim link = Membro(Of SWF.LinkLabel)(f, "lblRTP")
-            Assert.True(link.Visible)
             IO.File.Delete("downloads/relatorio.pdf")
             Dispara(link, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(link.Links(0)))
             Assert.Equal("relatorio tecnico-pedagogico", IO.File.ReadAllText("downloads/relatorio.pdf"))
-            ' Unticked and saved, the proof is deleted.
+            ' Unticked and saved, the proof goes.
             Membro(Of SWF.CheckBox)(f, "CKBReduzTurma").Checked = False
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.False(NaCentral(1).NeeReduzTurma)
             Assert.Equal("", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/1").Item1)
         End Using
@@ -366,24 +356,23 @@ Public Class Tab1Tests
 
     <Fact>
     Public Sub J24_AreasDeInfluencia()
-        Candidatura("Luis Areas", Sub(c) c.ParentescoEncEduc = 3, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr), Linha(3, EscolaOutro, OutroAgr))
+        Envia("Luis Areas", Sub(c) c.ParentescoEncEduc = 3, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr), Linha(3, EscolaOutro, OutroAgr))
         Using t As New Tab1(5)
-            Dim f = t.Abre(Of JMunicipiosFichaDeCandidatura)("Luis Areas")
-            Membro(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+            Prime(t.Ficha("Luis Areas"), "btnAreaInfluencia")
             ' The guardian is not a parent: the legal warning comes first.
             Dim conf = Dialogo(Of JConfirmacaoAreas)()
             Assert.StartsWith("O encarregado de educação indicado não é o pai nem a mãe", Membro(Of SWF.Label)(conf, "Label1").Text)
-            Membro(Of SWF.Button)(conf, "btConfirmar").PerformClick()
+            Prime(conf, "btConfirmar")
             Dim a = Dialogo(Of JEditarAreasInfluencia)()
             Dim dg = Membro(Of SWF.DataGridView)(a, "dg")
-            Dim ree = Membro(Of SWF.DataGridViewColumn)(a, "colREE").Index, eee = Membro(Of SWF.DataGridViewColumn)(a, "colEEE").Index
+            Dim ree = Coluna(a, "colREE"), eee = Coluna(a, "colEEE")
             Dim estado = Function(col As Integer) dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(col).Value)).ToArray()
             Clica(dg, ree, 0)
             Assert.Equal({"Sim", "", ""}, estado(ree))
             ' Another school of the group takes the mark over.
             Clica(dg, ree, 1)
             Assert.Equal({"", "Sim", ""}, estado(ree))
-            ' A workplace outside the municipality is marked only after confirming.
+            ' A workplace outside the municipality is marked once confirmed.
             Clica(dg, eee, 0)
             Assert.StartsWith("O código postal '1000-001' não foi detetado", Aviso())
             Responde("Sim")
@@ -392,27 +381,25 @@ Public Class Tab1Tests
             Assert.Equal("Deseja remover a área de influência?", Aviso())
             Responde("Sim")
             Assert.Equal({"", "", ""}, estado(eee))
-            Dim c = NaCentral(1)
-            Assert.Equal({0, 1, 0}, c.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
-            ' Rows of another group cannot be changed.
+            ' The other group's row cannot be changed.
             Clica(dg, ree, 2)
-            Assert.Equal(0, NaCentral(1).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 3).SitInfluenciaMoradaResidenciaEncEduc)
+            Assert.Equal({0, 1, 0}, NaCentral(1).LinhasCandidatura.Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
         End Using
     End Sub
 
     <Fact>
     Public Sub J25_EditarUmaPreferencia()
-        Candidatura("Nuno Linha", Sub(c)
+        Envia("Nuno Linha", Sub(c)
                                       c.CandidaturaManual = True
                                       c.ImportadaDoPortal = False
                                       c.IdMatriculaDoPortal = Nothing
                                   End Sub, Linha(1, Escola1, Agr), Linha(2, EscolaFora, ForaAgr))
         Using t As New Tab1(5)
-            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Nuno Linha"), 0)
+            Dim w = Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Nuno Linha"), 0)
             Dim escola = Membro(Of SWF.ComboBox)(w, "cmbEscola")
             Assert.Equal(Escola1, escola.SelectedValue)
             escola.SelectedIndex = 0
-            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Prime(w, "btnEnviar")
             Assert.Equal(vbCrLf & "Tem que selecionar uma escola", Aviso())
             Responde("OK")
             escola.SelectedValue = Escola2
@@ -420,9 +407,9 @@ Public Class Tab1Tests
             Membro(Of SWF.CheckBox)(w, "ckbIPSS").Checked = True
             Membro(Of SWF.TextBox)(w, "txtNomeIrmao").Text = "Olga Linha"
             Membro(Of SWF.CheckBox)(w, "ckb3").Checked = True
-            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Prime(w, "btnEnviar")
             Assert.Contains("CC 1000001 - Linha da candidatura atualizada com sucesso.", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
-            Dim l = NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1)
+            Dim l = NaCentral(1).LinhasCandidatura(0)
             Assert.Equal({Escola2, Agr}, {l.CodigoEscola, l.CodigoAgrupamento})
             Assert.True(l.IntegraUnidadeELI AndAlso l.FrequentouIpssDaArea AndAlso l.TemIrmaosNaEscola)
             Assert.Equal({"Olga Linha", "3,"}, {l.NomesIrmaos, l.AnosFreqIrmaos})
@@ -431,85 +418,84 @@ Public Class Tab1Tests
 
     <Fact>
     Public Sub J26_PreSelecaoArtistico()
-        Candidatura("Paula Artes", Nothing, Linha(1, Escola1, Agr, 9, 276), Linha(2, Escola2, Agr, 9, 276))
+        Envia("Paula Artes", Nothing, Linha(1, Escola1, Agr, 9, 276), Linha(2, Escola2, Agr, 9, 276))
         Using t As New Tab1(9)
             Dim f = t.Ficha("Paula Artes")
-            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 1)
-            Dim ps = Membro(Of SWF.CheckBox)(w, "ckbPreSelecionado")
+            Dim marca = Sub(w As JMunicipiosInserirEscolaCandidatura, v As Boolean)
+                            Dim ps = Membro(Of SWF.CheckBox)(w, "ckbPreSelecionado")
+                            ps.Focus()
+                            ps.Checked = v
+                        End Sub
             ' Not on a preference below another one.
-            ps.Focus()
-            ps.Checked = True
+            marca(Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 1), True)
             Assert.StartsWith("Não é possível marcar esta opção", Aviso())
             Responde("OK")
-            w.Close()
-            w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 0)
-            ps = Membro(Of SWF.CheckBox)(w, "ckbPreSelecionado")
-            ps.Focus()
-            ps.Checked = True
+            Dim w1 = Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 0)
+            marca(w1, True)
             Assert.Equal("Pré-seleção da linha de candidatura feita com sucesso.", Aviso())
             Responde("OK")
-            Assert.True(NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1).ColocadaPorForcaMaior)
-            ps.Focus()
-            ps.Checked = False
+            Assert.True(NaCentral(1).LinhasCandidatura(0).ColocadaPorForcaMaior)
+            marca(w1, False)
             Assert.Equal("Deseja remover a pré-seleção?", Aviso())
             Responde("Sim")
             Assert.Equal("Remoção da pré-seleção da linha de candidatura feita com sucesso.", Aviso())
-            Assert.False(NaCentral(1).LinhasCandidatura.Single(Function(x) x.OrdemPreferencia = 1).ColocadaPorForcaMaior)
+            Assert.False(NaCentral(1).LinhasCandidatura(0).ColocadaPorForcaMaior)
         End Using
     End Sub
 
     <Fact>
     Public Sub J27_PesquisaDeIrmaos()
-        Aluno(990201, "Pedro Sousa Lima", 95, "5")
-        Aluno(990202, "Rita Lima", 94, "P4")
-        Aluno(990203, "Zeca Alves", 93, "3")
-        Candidatura("Marta Sousa Lima", Nothing, Linha(1, Escola1, Agr))
+        Inscrito(990201, "Pedro Sousa Lima", 5)
+        Inscrito(990202, "Rita Lima", 7)
+        Inscrito(990203, "Zeca Alves", 3)
+        Envia("Marta Sousa Lima", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
-            Dim w = Tab1.Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Marta Sousa Lima"), 0)
-            Membro(Of SWF.Button)(w, "btPesquisa").PerformClick()
+            Dim w = Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Marta Sousa Lima"), 0)
+            Prime(w, "btPesquisa")
             Dim p = Dialogo(Of JPesquisaIrmaos)()
             Assert.StartsWith("São listados os alunos matriculados no ano letivo anterior", Membro(Of SWF.Label)(p, "Label19").Text)
             Dim dg = Membro(Of SWF.DataGridView)(p, "DG")
-            Assert.Equal({"Pedro Sousa Lima", "Rita Lima"}, dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).OrderBy(Function(x) x))
+            Dim nomes = Function() dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).ToList()
+            Assert.Equal({"Pedro Sousa Lima", "Rita Lima"}, nomes().OrderBy(Function(x) x))
             Membro(Of SWF.TextBox)(p, "txtProcesso").Text = "990299"
-            Membro(Of SWF.Button)(p, "btAdd").PerformClick()
+            Prime(p, "btAdd")
             Assert.Equal("Processo inválido.", Aviso())
             Responde("OK")
             Membro(Of SWF.TextBox)(p, "txtProcesso").Text = "990203"
-            Membro(Of SWF.Button)(p, "btAdd").PerformClick()
-            dg.Rows.Cast(Of SWF.DataGridViewRow).Single(Function(r) CStr(r.Cells(2).Value) = "Pedro Sousa Lima").Cells(0).Value = True
-            Membro(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+            Prime(p, "btAdd")
+            dg.Rows(nomes().IndexOf("Pedro Sousa Lima")).Cells(0).Value = True
+            Prime(p, "btnAreaInfluencia")
             Assert.Equal("Zeca Alves; Pedro Sousa Lima", Membro(Of SWF.TextBox)(w, "txtNomeIrmao").Text)
             Assert.True(Membro(Of SWF.CheckBox)(w, "ckb3").Checked AndAlso Membro(Of SWF.CheckBox)(w, "ckb5").Checked)
-            Membro(Of SWF.Button)(w, "btnEnviar").PerformClick()
+            Prime(w, "btnEnviar")
             Assert.Equal({990203, 990201}, NaCentral(1).LinhasCandidatura(0).ProcessosDosIrmaos)
         End Using
     End Sub
 
     <Fact>
     Public Sub J28_NaoColocadoForaDoMunicipio()
-        Candidatura("Rui Fora", Nothing, Linha(1, EscolaFora, ForaAgr), Linha(2, Escola1, Agr))
+        Envia("Rui Fora", Nothing, Linha(1, EscolaFora, ForaAgr), Linha(2, Escola1, Agr))
         Using t As New Tab1(5)
-            Dim w = Tab1.Preferencia(Of JSinalizarNaoColocado)(t.Ficha("Rui Fora"), 0)
+            Dim w = Preferencia(Of JSinalizarNaoColocado)(t.Ficha("Rui Fora"), 0)
             Membro(Of SWF.CheckBox)(w, "ckbNaoColocado").Checked = True
-            Membro(Of SWF.Button)(w, "btnGuardar").PerformClick()
-            Assert.True(NaCentral(1).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 1).ConfirmadoComoNaoColocado)
+            Prime(w, "btnGuardar")
+            Assert.True(NaCentral(1).LinhasCandidatura(0).ConfirmadoComoNaoColocado)
             Assert.False(w.Visible)
         End Using
     End Sub
 
     <Fact>
     Public Sub J29_AdiarIngresso()
-        Candidatura("Sara Adiar", Nothing, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr))
+        Envia("Sara Adiar", Nothing, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Sara Adiar")
-            Membro(Of SWF.Button)(f, "btnAdiarIngresso").PerformClick()
+            Prime(f, "btnAdiarIngresso")
             Assert.StartsWith("Ao adiar o ingresso serão invalidadas as linhas ao 1.º ano", Aviso())
             Responde("Sim")
             Assert.False(f.Visible)
             Dim c = NaCentral(1)
             Assert.Equal("Adiamento de ingresso aceite.", c.JustificacaoDaExclusao)
-            Assert.True(c.LinhasCandidatura.Where(Function(l) l.AnoCurricular = 5).All(Function(l) l.InvalidadaPorForcaMaior))
+            Assert.Equal({True, True}, c.LinhasCandidatura.Where(Function(l) l.AnoCurricular = 5).Select(Function(l) l.InvalidadaPorForcaMaior))
             Assert.Equal(Escola1, c.LinhasCandidatura.Single(Function(l) l.AnoCurricular = 1).CodigoEscola)
             ' Opened again: the deferral notice instead of the exclusion.
             f = t.Ficha("Sara Adiar")
@@ -520,16 +506,15 @@ Public Class Tab1Tests
 
     <Fact>
     Public Sub J30_OpcaoCondicionalParaOJI()
-        Candidatura("Tiago Condicional", Sub(c) c.DataNascimento = New Date(Ano - 6, 11, 10), Linha(1, Escola2, Agr))
+        Envia("Tiago Condicional", Sub(c) c.DataNascimento = New Date(Ano - 6, 11, 10), Linha(1, Escola2, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Tiago Condicional")
             Dim bt = Membro(Of SWF.Button)(f, "btCondicional")
             Assert.True(bt.Visible)
-            bt.PerformClick()
+            Prime(f, "btCondicional")
             Dim l = NaCentral(1).LinhasCandidatura.Single(Function(x) x.AnoCurricular = 1)
             Assert.Equal({Escola1, 2}, {l.CodigoEscola, l.OrdemPreferencia})
-            Dim escolas = Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value))
-            Assert.Equal({"EB da Ribeira", "EB do Teste"}, escolas)
+            Assert.Equal({"EB da Ribeira", "EB do Teste"}, Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
             Assert.False(bt.Visible)
         End Using
     End Sub
@@ -537,12 +522,8 @@ Public Class Tab1Tests
     <Fact>
     Public Sub J31_OpcaoParaOCursoQueFrequenta()
         Db.Exec("delete from i_identaluno where numeroprocesso = 990301")
-        Dim pk = Insert("insert into i_identaluno (numeroprocesso, nome) values (990301, 'Ulisses Repete')")
-        Dim turma = Insert("insert into m_turma (anolectivo, designacao) values (@v0, '10A')", Ano - 1)
-        Insert("insert into m_ofertacurricular (fk_turma, fk_matrizcurricular) values (@v0, @v1)", turma,
-               Insert("insert into c_matrizcurricular (fk_curso) values (@v0)", Insert("insert into c_curso (codigo_interno) values (278)")))
-        Insert("insert into m_matricula (fk_aluno, fk_turma, datamatricula) values (@v0, @v1, @v2)", pk, turma, New Date(Ano - 1, 9, 10))
-        Candidatura("Ulisses Repete", Sub(c)
+        Matricula(Escolaridade.Aluno("Ulisses Repete", 990301), Ano - 1, 14, curso:=278)
+        Envia("Ulisses Repete", Sub(c)
                                           c.Repetente = True
                                           c.Processo = 990301
                                       End Sub, Linha(1, Escola1, Agr, 14, 279))
@@ -550,8 +531,8 @@ Public Class Tab1Tests
             Dim f = t.Ficha("Ulisses Repete")
             Dim bt = Membro(Of SWF.Button)(f, "btCondicionalSecundario")
             Assert.True(bt.Visible)
-            bt.PerformClick()
-            Assert.Equal({279, 278}, NaCentral(1).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso))
+            Prime(f, "btCondicionalSecundario")
+            Assert.Equal({279, 278}, NaCentral(1).LinhasCandidatura.Select(Function(l) l.CodigoCurso))
             Assert.Equal(2, Membro(Of SWF.DataGridView)(f, "dgEscolas").RowCount)
             Assert.False(bt.Visible)
         End Using
@@ -559,15 +540,10 @@ Public Class Tab1Tests
 
     <Fact>
     Public Sub J32_IrmaosDeVariasCandidaturas()
-        Aluno(990401, "Bruno Costa Reis", 97, "7")
-        Dim comIrmaos = Function(escola As Integer)
-                            Dim l = Linha(1, escola, Agr)
-                            l.TemIrmaosNaEscola = True
-                            Return l
-                        End Function
-        Candidatura("Vera Costa Reis", Nothing, comIrmaos(Escola1))
-        Candidatura("Xavier Lopes", Nothing, comIrmaos(Escola2))
-        Candidatura("Yara Sem", Nothing, Linha(1, Escola1, Agr))
+        Inscrito(990401, "Bruno Costa Reis", 7)
+        Envia("Vera Costa Reis", Sub(c) c.LinhasCandidatura(0).TemIrmaosNaEscola = True, Linha(1, Escola1, Agr))
+        Envia("Xavier Lopes", Sub(c) c.LinhasCandidatura(0).TemIrmaosNaEscola = True, Linha(1, Escola2, Agr))
+        Envia("Yara Sem", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 3
             Dim j = t.Abre(Of JIrmaosGeral)("Vera Costa Reis")
@@ -575,7 +551,7 @@ Public Class Tab1Tests
             Dim dg = Membro(Of SWF.DataGridView)(j, "DG")
             Assert.Equal("Bruno Costa Reis", dg.Rows.Cast(Of SWF.DataGridViewRow).Single().Cells(2).Value)
             dg.Rows(0).Cells(0).Value = True
-            Membro(Of SWF.Button)(j, "btnAreaInfluencia").PerformClick()
+            Prime(j, "btnAreaInfluencia")
             Assert.Equal("2/2 - Escola Básica da Ribeira", Membro(Of SWF.Label)(j, "lblCandAtual").Text)
             Assert.Equal("Xavier Lopes", Membro(Of SWF.TextBox)(j, "txtAluno").Text)
             Dim l = NaCentral(1).LinhasCandidatura.Single()
@@ -589,12 +565,12 @@ Public Class Tab1Tests
         AlunoSecundario(990501, 278)
         Using t As New Tab1(14, inovar:=True)
             Dim abre = Function()
-                           Membro(Of SWF.Button)(t.Ctl, "btnNovasCandidaturas").PerformClick()
+                           Prime(t.Ctl, "btnNovasCandidaturas")
                            Dim j = Dialogo(Of JCandidaturasMudancaCurso)()
                            Membro(Of SWF.TextBox)(j, "txtProcesso").Text = "990501"
-                           Membro(Of SWF.Button)(j, "btnProcurar").PerformClick()
+                           Prime(j, "btnProcurar")
                            Membro(Of SWF.ComboBox)(j, "cmbcurso").SelectedValue = 279
-                           Membro(Of SWF.ComboBox)(j, "cmbEscolas").SelectedIndex = 1
+                           Membro(Of SWF.ComboBox)(j, "cmbEscolas").SelectedValue = Escola1
                            Return j
                        End Function
             Assert.True(Membro(Of SWF.Button)(t.Ctl, "btnNovasCandidaturas").Visible)
@@ -603,9 +579,9 @@ Public Class Tab1Tests
             ' The course attended is not offered.
             Assert.DoesNotContain(Membro(Of SWF.ComboBox)(f, "cmbcurso").Items.Cast(Of Tuple(Of Integer, String)), Function(x) x.Item1 = 278)
             Dim dg = Membro(Of SWF.DataGridView)(f, "dg")
-            dg.Rows(0).Cells(Membro(Of SWF.DataGridViewColumn)(f, "colSel").Index).Value = True
+            dg.Rows(0).Cells(Coluna(f, "colSel")).Value = True
             Dim disciplina = CStr(dg.Rows(0).Cells(0).Value)
-            Membro(Of SWF.Button)(f, "btnGuardar").PerformClick()
+            Prime(f, "btnGuardar")
             Assert.StartsWith("Candidaturas enviadas com sucesso : 1", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
             Dim c = NaCentral(1)
             Assert.Equal({"299990501", "Wilson Muda"}, {c.NumeroDeIdentificacao, c.NomeAluno})
@@ -613,13 +589,93 @@ Public Class Tab1Tests
             Assert.Equal({14, 279, Escola1, Agr}, {l.AnoCurricular, l.CodigoCurso, l.CodigoEscola, l.CodigoAgrupamento})
             Assert.Equal({disciplina}, l.DisciplinasDesejadas)
             ' A pupil whose application listed in the tab has the same number is refused.
-            Candidatura("Wilson Portal", Sub(x) x.NumeroDeIdentificacao = "299990501", Linha(1, Escola1, Agr, 14, 280))
+            Envia("Wilson Portal", Sub(x) x.NumeroDeIdentificacao = "299990501", Linha(1, Escola1, Agr, 14, 280))
             Dim ano = Membro(Of SWF.ComboBox)(t.Menu, "cmbAno")
             ano.SelectedValue = 0
             ano.SelectedValue = 14
-            Membro(Of SWF.Button)(abre(), "btnGuardar").PerformClick()
+            Prime(abre(), "btnGuardar")
             Assert.Equal("Já existe uma candidatura com este número de identificação", Aviso())
         End Using
     End Sub
 
+    ' ---- The rules under the jobs ----
+
+    <Fact>
+    Public Sub AreasInfluencia_ReclamacaoERecusasDaCentral()
+        Dim outra = Linha(2, EscolaOutro, OutroAgr)
+        outra.SitInfluenciaMoradaAluno = 1
+        Envia("Alice Regras", Nothing, Linha(1, Escola1, Agr), outra)
+        Dim ctl As New CandidaturasController, c = NaCentral(1)
+        Dim sit = Function() NaCentral(1).LinhasCandidatura(0).SitInfluenciaMoradaAluno
+        ' Nobody holds the guardian's home area: nothing to claim.
+        Assert.False(ctl.ReclamaAreaInfluenciaResidenciaEE(Escola1, 5, c))
+        ' Another group's preference holds the pupil's home area: marking is refused, claiming is not (once).
+        Assert.False(ctl.SetAreaInfluenciaResidenciaAluno(Escola1, 5, c))
+        Assert.Equal(0, c.LinhasCandidatura(0).SitInfluenciaMoradaAluno)
+        Assert.True(ctl.ReclamaAreaInfluenciaResidenciaAluno(Escola1, 5, c))
+        Assert.Equal({2, 2}, {c.LinhasCandidatura(0).SitInfluenciaMoradaAluno, sit()})
+        Assert.False(ctl.ReclamaAreaInfluenciaResidenciaAluno(Escola1, 5, c))
+        Assert.True(ctl.RemoveAreaInfluenciaResidenciaEReclamacaoAluno(Escola1, 5, c))
+        Assert.Equal(0, sit())
+        ' Editing closed at the central: refused, nothing changes.
+        Configura(5)
+        Assert.False(ctl.SetAreaInfluenciaTrabalhoEE(Escola1, 5, c))
+        Assert.Equal(0, NaCentral(1).LinhasCandidatura(0).SitInfluenciaMoradaTrabalhoEncEduc)
+        ' Postal codes of the municipality.
+        Assert.Equal({True, False, False}, {"2750-001", "1000-001", "0000-000"}.Select(AddressOf CentralCandidaturasService.CodigoPostalValidoNoMunicipio))
+    End Sub
+
+    <Fact>
+    Public Sub Condicional_CincoAnosEm15DeSetembroQueMudamAte1DeJaneiro()
+        Dim nascidos = {New Date(Ano - 6, 9, 15), New Date(Ano - 6, 9, 16), New Date(Ano - 5, 1, 1), New Date(Ano - 5, 1, 2)}
+        For i = 0 To 3
+            Dim d = nascidos(i)
+            Envia("Crianca " & i, Sub(c) c.DataNascimento = d, Linha(1, Escola1, Agr))
+        Next
+        Envia("Crianca 6 opcoes", Sub(c) c.DataNascimento = nascidos(1), Enumerable.Range(1, 6).Select(Function(o) Linha(o, Escola1, Agr)).ToArray())
+        Using t As New Tab1(5)
+            Dim visivel = Function(f As JMunicipiosFichaDeCandidatura) Membro(Of SWF.Button)(f, "btCondicional").Visible
+            Assert.Equal({False, True, True, False, False}, {0, 1, 2, 3}.Select(Function(i) "Crianca " & i).Concat({"Crianca 6 opcoes"}).Select(Function(n) visivel(t.Ficha(n))))
+            ' Only while this group is last year's.
+            Dim f1 = t.Ficha("Crianca 1")
+            Membro(Of SWF.ComboBox)(f1, "cmbAgrupamento").SelectedValue = OutroAgr
+            Assert.False(visivel(f1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MudancaCurso_VerificacoesDoControladorEDoEcra()
+        AlunoSecundario(990501, 278)
+        Db.Exec("delete from i_identaluno where numeroprocesso = 990502")
+        Escolaridade.Aluno("Sem Matricula", 990502)
+        Dim ctl As New CandidaturasMudancaCursoController
+        Assert.Equal("Número de processo em falta", ctl.LoadProcesso(0, 2025, 1105, "").Mensagem)
+        Assert.Equal("Ano letivo em falta", ctl.LoadProcesso(990501, 0, 1105, "").Mensagem)
+        SessionHelper.AnoLetivo = 2025
+        Assert.Equal("Aluno sem matrícula no ano letivo 2025/2026", ctl.LoadProcesso(990502, 2025, 1105, "").Mensagem)
+        ' The questionnaire's guardian addresses win over the guardian record's.
+        Dim pk = CInt(Db.Exec("select pk_identaluno from i_identaluno where numeroprocesso = 990501").Rows(0)(0))
+        Db.Exec("insert into m_matriculadadosencedu (fk_aluno, anolectivo, morada, codpostal, moradatrabalho, codpostaltrabalho) values (@v0, 2025, 'Rua B', '2765-123 Estoril', 'Av. C', 'Lisboa 1100-200')", pk)
+        Assert.True(ctl.LoadProcesso(990501, 2025, 1105, "").Sucesso)
+        Dim c = ctl.Candidatura
+        Assert.Equal({"2026", CStr(Escola1), CStr(Agr), "2750-001", "Zita Muda", "188000001"},
+                     {CStr(c.AnoLetivo), CStr(c.CodigoEscolaAnoAnterior), CStr(c.CodigoAgrupamentoAnoAnterior), c.CodigoPostalAluno, c.NomeEncEduc, c.DocumentoIDEncEduc})
+        Assert.Equal({"Rua B", "2765-123", "Estoril", "Av. C", "1100-200", "Lisboa"},
+                     {c.MoaradaResidenciaEncEduc, c.CodigoPostalResidenciaEncEduc, c.LocalidadeResidenciaEncEduc, c.MoaradaTrabalhoEncEduc, c.CodigoPostalTrabalhoEncEduc, c.LocalidadeTrabalhoEncEduc})
+        Assert.Equal("Curso de candiatura igual ao curso frequentado pelo aluno.", ctl.AtribuirCursoEEnviar(278, "", New List(Of String), Escola1).Mensagem)
+        ' The screen: only from the 10.º ano, and a process number that is a number.
+        Using t As New Tab1(5, inovar:=True)
+            Prime(t.Ctl, "btnNovasCandidaturas")
+            Assert.StartsWith("Deve ter selecionado o 10.º ano", Aviso())
+        End Using
+        Using t As New Tab1(14, inovar:=True)
+            Prime(t.Ctl, "btnNovasCandidaturas")
+            Dim f = Dialogo(Of JCandidaturasMudancaCurso)()
+            Prime(f, "btnProcurar")
+            Assert.Equal("Número de processo em falta", Aviso())
+            Membro(Of SWF.TextBox)(f, "txtProcesso").Text = "12a"
+            Prime(f, "btnProcurar")
+            Assert.Equal("Número de processo inválido", Aviso())
+        End Using
+    End Sub
 End Class

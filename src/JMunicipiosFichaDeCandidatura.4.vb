@@ -415,6 +415,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
         Dim linha1 = candidatura.LinhasCandidatura.FirstOrDefault(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento()).DeepClone()
         linha1.CodigoCurso = ultimoCurso
+        linha1.NomeCurso = If(CentralCandidaturasService.CursosPorCodigo(ultimoCurso).FirstOrDefault()?.Item2, "")
         linha1.DisciplinasDesejadas = New List(Of String)
         linha1.OrdemPreferencia = (From x In candidatura.LinhasCandidatura Select x.OrdemPreferencia).Max() + 1
         candidatura.LinhasCandidatura.Add(linha1)

@@ -533,7 +533,7 @@ Public Class Tab1Tests
             Assert.True(bt.Visible)
             Prime(f, "btCondicionalSecundario")
             Assert.Equal({279, 278}, NaCentral(1).LinhasCandidatura.Select(Function(l) l.CodigoCurso))
-            Assert.Equal(2, Membro(Of SWF.DataGridView)(f, "dgEscolas").RowCount)
+            Assert.EndsWith("/ Ciências e Tecnologias", CStr(Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows(1).Cells(2).Value))
             Assert.False(bt.Visible)
         End Using
     End Sub

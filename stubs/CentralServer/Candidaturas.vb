@@ -237,8 +237,9 @@ Public Module Candidaturas
             If l.CodigoMunicipio <= 0 Then l.CodigoMunicipio = n.CodigoMunicipio
             If l.AnoLetivo <= 0 Then l.AnoLetivo = n.AnoLetivo
             If l.DisciplinasDesejadas Is Nothing Then l.DisciplinasDesejadas = New List(Of String)
-            ' The siblings' years are a comma list, empty when none.
+            ' The siblings' years are a comma list, empty when none; the course is named from its code.
             If l.AnosFreqIrmaos Is Nothing Then l.AnosFreqIrmaos = ""
+            If String.IsNullOrEmpty(l.NomeCurso) Then l.NomeCurso = If(Listas.Cursos().FirstOrDefault(Function(x) x.Item1 = l.CodigoCurso)?.Item2, "")
         Next
         Dim fechado = n.LinhasCandidatura.Select(Function(l) l.AnoCurricular).Distinct().FirstOrDefault(Function(a) Not EnvioAberto(n.AnoLetivo, a))
         If fechado <> 0 Then Return Resposta.Recusa("O envio de candidaturas ao " & DescricaoAno(fechado) & " em " & n.AnoLetivo & " está fechado na central.")

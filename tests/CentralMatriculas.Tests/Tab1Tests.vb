@@ -170,7 +170,7 @@ Public Class Tab1
 
     Public Shared Function Linha(ordem As Integer, escola As Integer, agrupamento As Integer, Optional anoCurricular As Integer = 5, Optional curso As Integer = 521) As CandidaturaLinha
         Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .CodigoAgrupamento = agrupamento, .AnoCurricular = anoCurricular, .CodigoCurso = curso,
-            .NomeCurso = CentralCandidaturasService.Cursos().First(Function(x) x.Item1 = curso).Item2, .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
+            .CodigoMunicipio = 1105, .AnoLetivo = Ano, .DisciplinasDesejadas = New List(Of String)}
     End Function
 
     ''' <summary>A portal application ("P" + id; last year in Escola1) sent to the central as the import does; answers its id there.</summary>

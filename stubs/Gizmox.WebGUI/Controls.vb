@@ -360,6 +360,43 @@ Namespace Gizmox.WebGUI.Forms
         Public Property BorderColor As BorderColor
         Public Property BorderWidth As BorderWidth
 
+        ' An empty web panel (no child, no picture) is see-through: laid over other controls it
+        ' takes their clicks while they still show. Here it draws them, and again when they change.
+        Private ReadOnly vigiados As New HashSet(Of SWF.Control)
+
+        Protected Overrides Sub OnPaintBackground(e As SWF.PaintEventArgs)
+            MyBase.OnPaintBackground(e)
+            If Controls.Count > 0 OrElse BackgroundImage IsNot Nothing OrElse Parent Is Nothing Then Return
+            For i = Parent.Controls.Count - 1 To Parent.Controls.GetChildIndex(Me) + 1 Step -1
+                Dim c = Parent.Controls(i)
+                If Not c.Visible OrElse Not c.Bounds.IntersectsWith(Bounds) Then Continue For
+                Vigia(c)
+                Desenha(e.Graphics, c, c.Left - Left, c.Top - Top)
+            Next
+        End Sub
+
+        Private Shared Sub Desenha(g As Graphics, c As SWF.Control, x As Integer, y As Integer)
+            Using b As New Bitmap(c.Width, c.Height)
+                c.DrawToBitmap(b, New Rectangle(Point.Empty, c.Size))
+                g.DrawImage(b, x, y)
+            End Using
+            For i = c.Controls.Count - 1 To 0 Step -1
+                Dim f = c.Controls(i)
+                If f.Visible Then Desenha(g, f, x + f.Left, y + f.Top)
+            Next
+        End Sub
+
+        Private Sub Vigia(c As SWF.Control)
+            If Not vigiados.Add(c) Then Return
+            AddHandler c.TextChanged, Sub() Invalidate()
+            AddHandler c.EnabledChanged, Sub() Invalidate()
+            Dim ck = TryCast(c, SWF.CheckBox)
+            If ck IsNot Nothing Then AddHandler ck.CheckedChanged, Sub() Invalidate()
+            For Each filho As SWF.Control In c.Controls
+                Vigia(filho)
+            Next
+        End Sub
+
         Private Property C_Enabled As Boolean Implements Control.Enabled
             Get
                 Return Enabled

@@ -52,7 +52,8 @@ Public Class MenuCMTests
     End Sub
 
     Private Function Linha(ordem As Integer, escola As Integer, anoCurricular As Integer, curso As Integer, Optional agrupamento As Integer = 172261) As CandidaturaLinha
-        Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .AnoCurricular = anoCurricular, .CodigoCurso = curso, .CodigoAgrupamento = agrupamento}
+        Return New CandidaturaLinha With {.OrdemPreferencia = ordem, .CodigoEscola = escola, .AnoCurricular = anoCurricular, .CodigoCurso = curso,
+            .NomeCurso = Listas.Cursos().First(Function(c) c.Item1 = curso).Item2, .CodigoAgrupamento = agrupamento}
     End Function
 
     Private Function Cand(doc As String, nome As String, portal As String, escolaAnterior As Integer, ParamArray linhas As CandidaturaLinha()) As CandidaturaCab

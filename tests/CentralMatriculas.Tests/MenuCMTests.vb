@@ -83,6 +83,17 @@ Public Class MenuCMTests
         IO.File.WriteAllText(ficheiro, texto.Replace("""Reclamacoes"":[", """Reclamacoes"":[" & r.ToJson() & If(texto.Contains("""Reclamacoes"":[]"), "", ",")))
     End Sub
 
+    ''' <summary>The central's published placement lists: these files for the 10th year, nothing else.</summary>
+    Private Function Publica(ParamArray ficheiros As String()) As String
+        Dim raiz = IO.Path.Combine(Central.Pasta, "colocados")
+        If IO.Directory.Exists(raiz) Then IO.Directory.Delete(raiz, True)
+        Dim pasta = IO.Directory.CreateDirectory(IO.Path.Combine(raiz, ano.ToString(), "14")).FullName
+        For Each f In ficheiros
+            IO.File.WriteAllText(IO.Path.Combine(pasta, f), f)
+        Next
+        Return raiz
+    End Function
+
 #End Region
 
 #Region "The program"
@@ -147,9 +158,7 @@ Public Class MenuCMTests
 
     <Fact>
     Public Sub J1_ArranqueMostraAnosEListasPublicadas()
-        Dim pasta = IO.Path.Combine(Central.Pasta, "colocados", ano.ToString(), "14")
-        IO.Directory.CreateDirectory(pasta)
-        IO.File.WriteAllText(IO.Path.Combine(pasta, "colocados.pdf"), "%PDF")
+        Dim raiz = Publica("colocados.pdf")
         Try
             Dim m = Abre()
             Dim anos = Ctl(Of SWF.ComboBox)(m, "cmbAno")
@@ -159,7 +168,7 @@ Public Class MenuCMTests
             Assert.True(Ctl(Of SWF.Control)(m, "lblDocs").Visible)
             Assert.False(Ctl(Of SWF.Control)(m, "btnNovasCandidaturas").Visible)
         Finally
-            IO.Directory.Delete(IO.Path.Combine(Central.Pasta, "colocados"), True)
+            IO.Directory.Delete(raiz, True)
         End Try
         Assert.False(Ctl(Of SWF.Control)(Abre(), "lblDocs").Visible)
     End Sub
@@ -229,10 +238,7 @@ Public Class MenuCMTests
 
     <Fact>
     Public Sub J5_DescarregaListasDeColocados()
-        Dim pasta = IO.Path.Combine(Central.Pasta, "colocados", ano.ToString(), "14")
-        IO.Directory.CreateDirectory(pasta)
-        IO.File.WriteAllText(IO.Path.Combine(pasta, "lista.pdf"), "%PDF lista")
-        IO.File.WriteAllText(IO.Path.Combine(pasta, "lista.xlsx"), "folha")
+        Dim raiz = Publica("lista.pdf", "lista.xlsx")
         Dim destino = IO.Path.GetFullPath("downloads/colocados.zip")
         Try
             Dim m = Abre()
@@ -246,7 +252,7 @@ Public Class MenuCMTests
                 Assert.Equal({"lista.xlsx"}, zip.Entries.Select(Function(e) e.Name))
             End Using
         Finally
-            IO.Directory.Delete(IO.Path.Combine(Central.Pasta, "colocados"), True)
+            IO.Directory.Delete(raiz, True)
         End Try
     End Sub
 

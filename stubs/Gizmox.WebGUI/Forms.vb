@@ -39,6 +39,12 @@ Namespace Gizmox.WebGUI.Forms
             MyBase.Dispose()
         End Sub
 
+        ' The web framework's main form is the browser page: the first form fills the screen.
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If SWF.Application.OpenForms.Count <= 1 Then Bounds = SWF.Screen.PrimaryScreen.WorkingArea
+            MyBase.OnLoad(e)
+        End Sub
+
         Protected Overrides Sub OnFormClosing(e As SWF.FormClosingEventArgs)
             Dim args As New FormClosingEventArgs(e.CloseReason, e.Cancel)
             MyBase.OnFormClosing(args)

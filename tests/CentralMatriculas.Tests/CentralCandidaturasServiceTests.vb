@@ -76,6 +76,8 @@ Public Class CentralCandidaturasServiceTests
     ''' <summary>The group's school 930301 (MISI record of its own) and one registered by the group code, whose seat is 930302.</summary>
     Private Shared Function EscolasDoAgrupamento() As Integer()
         Dim propria = Escola(930301, "EB Teste", Agrupamento, "930301")
+        Db.Exec("delete from escolas_misi where cod_escola = 930302")
+        Db.Exec("delete from i_escolasagrupamento where codigoescolamisi = @v0", Agrupamento.ToString())
         Db.Insert("insert into escolas_misi (cod_escola, nome, agrup_id, freguesia, sede) values (930302, 'EB Sede', @v0, '930301', 'S')", Agrupamento)
         Dim pelaSede = Db.Insert("insert into i_escolasagrupamento (codigoescolamisi, nomeescola) values (@v0, 'Escola pelo grupo')", Agrupamento.ToString())
         Return {propria, pelaSede}

@@ -2,8 +2,10 @@
 ''' unless a test needs that one). Files that use them import this class.</summary>
 Public NotInheritable Class Escolaridade
 
-    ''' <summary>A school of the group (I_EscolasAgrupamento) with its MISI record; answers its Pk_EscolaAgrupamento.</summary>
+    ''' <summary>A school of the group (I_EscolasAgrupamento) with its MISI record, in place of any of that code; answers its Pk_EscolaAgrupamento.</summary>
     Public Shared Function Escola(codMisi As Integer, nome As String, Optional agrupamento As Integer? = Nothing, Optional freguesia As String = Nothing) As Integer
+        Db.Exec("delete from escolas_misi where cod_escola = @v0", codMisi)
+        Db.Exec("delete from i_escolasagrupamento where codigoescolamisi = @v0", codMisi.ToString())
         Db.Insert("insert into escolas_misi (cod_escola, nome, agrup_id, freguesia) values (@v0, @v1, @v2, @v3)", codMisi, nome, agrupamento, freguesia)
         Return Db.Insert("insert into i_escolasagrupamento (codigoescolamisi, nomeescola) values (@v0, @v1)", codMisi.ToString(), nome)
     End Function

@@ -39,9 +39,14 @@ Namespace Gizmox.WebGUI.Forms
             MyBase.Dispose()
         End Sub
 
-        ' The web framework's main form is the browser page: the first form fills the screen.
+        ' The web framework's main form is the browser page: the first form shown fills the screen.
+        Private Shared paginaAberta As Boolean
+
         Protected Overrides Sub OnLoad(e As EventArgs)
-            If SWF.Application.OpenForms.Count <= 1 Then Bounds = SWF.Screen.PrimaryScreen.WorkingArea
+            If Not paginaAberta Then
+                paginaAberta = True
+                Bounds = SWF.Screen.PrimaryScreen.WorkingArea
+            End If
             MyBase.OnLoad(e)
         End Sub
 

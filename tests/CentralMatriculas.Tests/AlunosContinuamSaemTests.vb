@@ -121,12 +121,6 @@ Public Class AlunosContinuamSaemTests
         caixa.Controls.OfType(Of Button).Single(Function(b) b.Text = "Sim").PerformClick()
     End Sub
 
-    Private Shared Sub FechaTudo()
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Close()
-        Next
-    End Sub
-
     ' ---- Tab 2: continuing pupils (J35, J34) ----
 
     <Fact>
@@ -145,7 +139,7 @@ Public Class AlunosContinuamSaemTests
             Assert.Equal({Color.Empty, Color.MediumAquamarine, Color.LightPink, Color.Empty}, Nomes(dg).Select(Function(n) Cor(m, n)))
             Assert.Equal({False, False, False, True}, dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) CBool(r.Cells("dgtPortal").Value)))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -176,7 +170,7 @@ Public Class AlunosContinuamSaemTests
             Assert.Equal(2, c.EscalaoAbonoFamilia)
             Assert.Equal(Color.LightPink, Cor(m, "Bruno Costa"))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -197,7 +191,7 @@ Public Class AlunosContinuamSaemTests
             Assert.False(caixa.Checked)
             Assert.Equal(Color.Empty, Cor(m, "Carla Dias"))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -216,7 +210,7 @@ Public Class AlunosContinuamSaemTests
             Assert.Equal("Adiamento de ingresso aceite.", c.JustificacaoDaExclusao)
             Assert.Contains(c.LinhasCandidatura, Function(l) l.AnoCurricular = 1)
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -250,7 +244,7 @@ Public Class AlunosContinuamSaemTests
             Assert.False(NaCentral(2).ExcluidaDaSeriacao)
             Assert.Equal(Color.LightPink, Cor(m, "Bruno Costa"))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -267,7 +261,7 @@ Public Class AlunosContinuamSaemTests
             Assert.Equal(2, NaCentral(2).Id)
             Assert.Equal({"Carla Dias"}, Nomes(Ctl(Of DataGridView)(m, "DG")))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -295,7 +289,7 @@ Public Class AlunosContinuamSaemTests
             m.btnLimpar_Click()
             Assert.Equal(2, dg.Rows.Count)
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -323,7 +317,7 @@ Public Class AlunosContinuamSaemTests
             Assert.False(IO.File.Exists(ficheiro))
         Finally
             relogio.Dispose()
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -344,7 +338,7 @@ Public Class AlunosContinuamSaemTests
             Assert.Contains("Ocorreu um erro a comunicar com a central municipal de candidaturas", Avisos())
             Assert.Single(Application.OpenForms.OfType(Of JMunicipiosFichaDeCandidatura))
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 

@@ -33,12 +33,6 @@ Public Class JAddCandidaturaTests
         Return String.Join(vbLf, Application.OpenForms.Cast(Of Form).Where(Function(f) f.Text = "Aviso").SelectMany(Function(f) f.Controls.OfType(Of Label)).Select(Function(l) l.Text))
     End Function
 
-    Private Shared Sub FechaTudo()
-        For Each f In Application.OpenForms.Cast(Of Form).ToList()
-            f.Close()
-        Next
-    End Sub
-
     <Fact>
     Public Sub GuardarSemOpcoes_ERecusadoComAMensagem()
         Dim f = Abre()
@@ -49,7 +43,7 @@ Public Class JAddCandidaturaTests
             Assert.False(f.IsDisposed)
             Assert.DoesNotContain(New CandidaturasController().getCandidaturas(5), Function(c) c.NumeroDeIdentificacao = "CC 12345678")
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 
@@ -82,7 +76,7 @@ Public Class JAddCandidaturaTests
                                    Assert.Equal(1105, l.CodigoMunicipio)
                                End Sub)
         Finally
-            FechaTudo()
+            FechaTodas()
         End Try
     End Sub
 End Class

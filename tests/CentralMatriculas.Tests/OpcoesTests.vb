@@ -35,10 +35,7 @@ Public Class OpcoesTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In SWF.Application.OpenForms.Cast(Of SWF.Form).ToList()
-            f.Close()
-        Next
-        SWF.Application.DoEvents()
+        FechaTodas()
     End Sub
 
 #Region "Data"

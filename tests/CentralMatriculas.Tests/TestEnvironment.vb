@@ -31,3 +31,14 @@ Public Module Central
         IO.File.Delete(IO.Path.Combine(Pasta, "dados.json"))
     End Sub
 End Module
+
+''' <summary>The program's windows the tests open.</summary>
+Public Module Janelas
+
+    Public Sub FechaTodas()
+        For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
+            f.Close()
+        Next
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+End Module

@@ -2,13 +2,13 @@
 # loads db/ and starts the central server replacement (stubs/CentralServer) on a free local port.
 export MONO_IOMAP=all
 need=""
-for p in mono-complete xvfb libgdiplus postgresql postgresql-contrib; do dpkg -s $p >/dev/null 2>&1 || need="$need $p"; done
+for p in mono-complete xvfb openbox libgdiplus postgresql postgresql-contrib; do dpkg -s $p >/dev/null 2>&1 || need="$need $p"; done
 if [ -n "$need" ]; then apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null; fi
 command -v dotnet >/dev/null || { echo "the dotnet SDK is needed"; exit 1; }
 
 # Xvfb
 export DISPLAY=${DISPLAY:-:99}
-pgrep -x Xvfb >/dev/null || { Xvfb $DISPLAY -screen 0 1366x768x24 >/dev/null 2>&1 & sleep 1; }
+pgrep -x Xvfb >/dev/null || { Xvfb $DISPLAY -screen 0 1366x768x24 >/dev/null 2>&1 & xvfb_started=1; sleep 1; }
 
 # PostgreSQL
 pgver=$(ls /usr/lib/postgresql | sort -n | tail -1)

@@ -171,8 +171,7 @@ Public Class JMunicipiosInserirEscolaCandidatura
         dados.CodigoCurso = candidatura.CodigoCurso
         dados.NomeCurso = candidatura.NomeCurso
         dados.CodigoEscola = selectedItem.Cod_Escola
-        ' candidatura.CodigoEscola is not updated below, so it stays the school the line had
-        ' before this send.
+        ' The school the line had before this send; the local line takes the new one below.
         dados.CodigoEscolaAntiga = candidatura.CodigoEscola
         dados.CodigoMunicipio = candidatura.CodigoMunicipio
         dados.CodigoAgrupamento = CInt(cmbAgrupamento.SelectedValue)
@@ -194,6 +193,9 @@ Public Class JMunicipiosInserirEscolaCandidatura
         candidatura.NomesIrmaos = txtNomeIrmao.Text
         candidatura.FrequentouIpssDaArea = ckbIPSS.Checked
         candidatura.DisciplinasDeOpcaoSuportadas = ckbCobreAsOfertas.Checked
+        candidatura.CodigoEscola = selectedItem.Cod_Escola
+        candidatura.NomeEscola = selectedItem.Nome
+        candidatura.IntegraUnidadeELI = ckbELI.Checked
         ' Keyed by the application number, so a later send for the same application overwrites the
         ' earlier message.
         resultadoExportacao(cab.NumeroDeIdentificacao) = CentralCandidaturasService.EnviaCandidaturas(candidatura.CodigoMunicipio, candidatura.AnoLetivo, SharedFunctions.GetCodAgrupamento(), dados, "/api/candidaturas/AtualizaDadosDaLinhaDaCandidatura", "").Mensagem

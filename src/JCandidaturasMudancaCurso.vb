@@ -36,6 +36,7 @@ Public Class JCandidaturasMudancaCurso
         Dim resultado = candidatura.LoadProcesso(nrProcesso, SessionHelper.AnoLetivo, SharedFunctions.GetCodMunicipio, SessionHelper.Username)
 
         If Not resultado.Sucesso Then
+            candidatura = Nothing
             MyMsg.W(resultado.Mensagem)
             Return
         End If

@@ -308,7 +308,8 @@ Public Class JGerarCandidaturasRepetentes
     Private Sub ckbAll_CheckedChanged(sender As Object, e As EventArgs) Handles ckbAll.CheckedChanged
         DG.Visible = False
         For Each row As DataGridViewRow In DG.Rows
-            row.Cells(ckbSelect.Index).Value = ckbAll.Checked
+            ' Read-only rows stay unticked, as a click on them leaves them.
+            row.Cells(ckbSelect.Index).Value = ckbAll.Checked AndAlso Not row.Cells(ckbSelect.Index).ReadOnly
         Next
         DG.Visible = True
 

@@ -305,13 +305,12 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     End Sub
 
     ''' <summary>
-    ''' Lines are matched by agrupamento code, so one line per agrupamento is assumed. The edited
-    ''' line is appended at the end, not in preference order.
+    ''' Lines are matched by Id. The edited line is appended at the end, not in preference order.
     ''' </summary>
     Private Sub AtualizaDados(linha As CandidaturaLinha)
 
         dirtyWarning.IsInEditMode = False
-        candidatura.LinhasCandidatura.RemoveAll(Function(x) x.CodigoAgrupamento = linha.CodigoAgrupamento)
+        candidatura.LinhasCandidatura.RemoveAll(Function(x) x.Id = linha.Id)
         candidatura.LinhasCandidatura.Add(linha)
         PreencheEscolas()
 

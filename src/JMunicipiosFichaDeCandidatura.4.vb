@@ -373,35 +373,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         btCondicionalSecundario.Visible = False
         If existeNivelSecundario Then
             If codAgrupamento AndAlso candidatura.Processo > 0 Then
-                Dim ultimoCurso = CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo)
-                ' This maps the pupil's last course code to the code used on application lines.
-                ' Codes not listed here are compared unchanged.
-                Select Case ultimoCurso
-                    Case 635
-                        ultimoCurso = 278 'ciencias e tecnologias
-                    Case 636
-                        ultimoCurso = 279 'cientifico humanisticos
-                    Case 637
-                        ultimoCurso = 280 'LInguas
-                    Case 638
-                        ultimoCurso = 281 'Artes visuais
-                    Case 639
-                        ultimoCurso = 340
-                    Case 640
-                        ultimoCurso = 341
-                    Case 641
-                        ultimoCurso = 342
-                    Case 642
-                        ultimoCurso = 343
-                    Case 643
-                        ultimoCurso = 344
-                    Case 644
-                        ultimoCurso = 345
-                    Case 645
-                        ultimoCurso = 346
-                    Case 646
-                        ultimoCurso = 347
-                End Select
+                Dim ultimoCurso = CodigoCursoDaLinha(CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo))
                 ' The button shows only while no line in one of the session's groups already has
                 ' that course.
                 Dim jaIngressouNesseCurso = candidatura.LinhasCandidatura.Any(Function(x) SharedFunctions.ListaAgrupamentos.Contains(x.CodigoAgrupamento) AndAlso x.CodigoCurso = ultimoCurso)
@@ -410,8 +382,40 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         End If
     End Sub
 
+    Private Shared Function CodigoCursoDaLinha(ultimoCurso As Integer) As Integer
+        ' This maps the pupil's last course code to the code used on application lines.
+        ' Codes not listed here are kept unchanged.
+        Select Case ultimoCurso
+            Case 635
+                ultimoCurso = 278 'ciencias e tecnologias
+            Case 636
+                ultimoCurso = 279 'cientifico humanisticos
+            Case 637
+                ultimoCurso = 280 'LInguas
+            Case 638
+                ultimoCurso = 281 'Artes visuais
+            Case 639
+                ultimoCurso = 340
+            Case 640
+                ultimoCurso = 341
+            Case 641
+                ultimoCurso = 342
+            Case 642
+                ultimoCurso = 343
+            Case 643
+                ultimoCurso = 344
+            Case 644
+                ultimoCurso = 345
+            Case 645
+                ultimoCurso = 346
+            Case 646
+                ultimoCurso = 347
+        End Select
+        Return ultimoCurso
+    End Function
+
     Private Sub btCondicionalSecundario_Click(sender As Object, e As EventArgs) Handles btCondicionalSecundario.Click
-        Dim ultimoCurso = CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo)
+        Dim ultimoCurso = CodigoCursoDaLinha(CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo))
 
         Dim linha1 = candidatura.LinhasCandidatura.FirstOrDefault(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento()).DeepClone()
         linha1.CodigoCurso = ultimoCurso

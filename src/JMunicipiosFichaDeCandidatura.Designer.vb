@@ -998,8 +998,8 @@ Partial Class JMunicipiosFichaDeCandidatura
         Me.grpOpcoes.Controls.Add(Me.btCondicional)
         Me.grpOpcoes.Controls.Add(Me.btnAdiarIngresso)
         Me.grpOpcoes.Controls.Add(Me.btnAreaInfluencia)
-        Me.grpOpcoes.Controls.Add(Me.dgEscolas)
         Me.grpOpcoes.Controls.Add(Me.btCondicionalSecundario)
+        Me.grpOpcoes.Controls.Add(Me.dgEscolas)
         Me.grpOpcoes.CustomTemplate = "TemporarioTitulo"
         Me.grpOpcoes.FlatStyle = Gizmox.WebGUI.Forms.FlatStyle.Flat
         Me.grpOpcoes.Location = New System.Drawing.Point(9, 358)

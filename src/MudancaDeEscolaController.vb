@@ -58,8 +58,8 @@ Public Class MudancaDeEscolaController
                     DadosDaLinhaDaCandidatura.NomeCurso = linha.NomeCurso
                     DadosDaLinhaDaCandidatura.CodigoEscola = codMisi
                     DadosDaLinhaDaCandidatura.CodigoEscolaAntiga = linha.CodigoEscola
-                    DadosDaLinhaDaCandidatura.CodigoMunicipio = candidatura.CodigoMunicipio
-                    DadosDaLinhaDaCandidatura.CodigoAgrupamento = candidatura.CodigoAgrupamentoMISIEnvio
+                    DadosDaLinhaDaCandidatura.CodigoMunicipio = SharedFunctions.GetCodMunicipio()
+                    DadosDaLinhaDaCandidatura.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento()
                     DadosDaLinhaDaCandidatura.AnosEscolariedadeDosIrmaos = linha.AnosFreqIrmaos
                     DadosDaLinhaDaCandidatura.NomeDosIrmaos = linha.NomesIrmaos
                     DadosDaLinhaDaCandidatura.IPSS = linha.FrequentouIpssDaArea

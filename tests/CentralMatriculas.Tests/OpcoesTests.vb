@@ -340,8 +340,11 @@ Public Class OpcoesTests
 
     <Fact>
     Public Sub MudancaDeEscolaController_MudaSoALinhaDaEscolaDeOrigemDosEscolhidos()
-        Envia(Cand("39000001", "Sara Um", "7801", Linha(1, Mafra, 5, AgrMafra), Linha(2, Norte, 5)), Cand("39000002", "Tomás Dois", "7802", Linha(1, Norte, 5)),
-              Cand("39000003", "Ulisses Tres", "7803", Linha(1, Sul, 5)))
+        ' Sara's application was sent by Mafra's group.
+        Dim sara = Cand("39000001", "Sara Um", "7801", Linha(1, Mafra, 5, AgrMafra), Linha(2, Norte, 5))
+        sara.CodigoMunicipio = 1109
+        sara.CodigoAgrupamentoMISIEnvio = AgrMafra
+        Envia(sara, Cand("39000002", "Tomás Dois", "7802", Linha(1, Norte, 5)), Cand("39000003", "Ulisses Tres", "7803", Linha(1, Sul, 5)))
         Dim c As New MudancaDeEscolaController
         c.SetCandidaturas(NaCentral(5))
         Assert.Equal({NomeNorte, NomeSul}, c.GetListaEscolas(True).Values.OrderBy(Function(x) x))
@@ -352,6 +355,8 @@ Public Class OpcoesTests
         c.SetEscolaNova(daNorte.Where(Function(x) x.Nome = "Sara Um").Append(New MudancaDeEscolaController.CandidaturaCab With {.NumIdent = "CC 39000003"}).ToList(), Sul)
         Dim escolas = NaCentral(5).ToDictionary(Function(x) x.NomeAluno, Function(x) x.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoEscola).ToArray())
         Assert.Equal({Mafra, Sul}, escolas("Sara Um"))
+        Dim movida = NaCentral(5).Single(Function(x) x.NomeAluno = "Sara Um").LinhasCandidatura.Single(Function(l) l.CodigoEscola = Sul)
+        Assert.Equal((172261, 1105), (movida.CodigoAgrupamento, movida.CodigoMunicipio))
         Assert.Equal({Norte}, escolas("Tomás Dois"))
         Assert.Equal({Sul}, escolas("Ulisses Tres"))
     End Sub
@@ -401,5 +406,9 @@ Public Class OpcoesTests
         Assert.EndsWith("* Aluno sem averbamento na matricula", CStr(porProcesso("7203").Cells(2).Value))
         Assert.False(oferecido("7204"))
         Assert.EndsWith("* Aluno com candidatura no portal com o n.º de identificação: CC 32000004", CStr(porProcesso("7204").Cells(2).Value))
+        ' "Marcar/desmarcar todos" ticks only the rows offered.
+        Ctl(Of SWF.CheckBox)(f, "ckbAll").Checked = True
+        Responde("OK")
+        Assert.Equal({"7201", "7202", "7205"}, porProcesso.Where(Function(x) CBool(x.Value.Cells("ckbSelect").Value)).Select(Function(x) x.Key).OrderBy(Function(x) x))
     End Sub
 End Class

@@ -395,7 +395,8 @@ Public Class Tab1Tests
                                       c.IdMatriculaDoPortal = Nothing
                                   End Sub, Linha(1, Escola1, Agr), Linha(2, EscolaFora, ForaAgr))
         Using t As New Tab1(5)
-            Dim w = Preferencia(Of JMunicipiosInserirEscolaCandidatura)(t.Ficha("Nuno Linha"), 0)
+            Dim f = t.Ficha("Nuno Linha")
+            Dim w = Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 0)
             Dim escola = Membro(Of SWF.ComboBox)(w, "cmbEscola")
             Assert.Equal(Escola1, escola.SelectedValue)
             escola.SelectedIndex = 0
@@ -413,6 +414,10 @@ Public Class Tab1Tests
             Assert.Equal({Escola2, Agr}, {l.CodigoEscola, l.CodigoAgrupamento})
             Assert.True(l.IntegraUnidadeELI AndAlso l.FrequentouIpssDaArea AndAlso l.TemIrmaosNaEscola)
             Assert.Equal({"Olga Linha", "3,"}, {l.NomesIrmaos, l.AnosFreqIrmaos})
+            ' The open form shows the new school, and the line is saved again from it.
+            Assert.Equal("EB da Ribeira", Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows(0).Cells(1).Value)
+            Prime(Preferencia(Of JMunicipiosInserirEscolaCandidatura)(f, 0), "btnEnviar")
+            Assert.Contains("CC 1000001 - Linha da candidatura atualizada com sucesso.", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
         End Using
     End Sub
 
@@ -435,6 +440,8 @@ Public Class Tab1Tests
             Assert.Equal("Pré-seleção da linha de candidatura feita com sucesso.", Aviso())
             Responde("OK")
             Assert.True(NaCentral(1).LinhasCandidatura(0).ColocadaPorForcaMaior)
+            ' The other preference of the group stays in the form.
+            Assert.Equal(2, Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows.Count)
             marca(w1, False)
             Assert.Equal("Deseja remover a pré-seleção?", Aviso())
             Responde("Sim")
@@ -522,18 +529,21 @@ Public Class Tab1Tests
     <Fact>
     Public Sub J31_OpcaoParaOCursoQueFrequenta()
         Db.Exec("delete from i_identaluno where numeroprocesso = 990301")
-        Matricula(Escolaridade.Aluno("Ulisses Repete", 990301), Ano - 1, 14, curso:=278)
+        Matricula(Escolaridade.Aluno("Ulisses Repete", 990301), Ano - 1, 14, curso:=636)
         Envia("Ulisses Repete", Sub(c)
                                           c.Repetente = True
                                           c.Processo = 990301
-                                      End Sub, Linha(1, Escola1, Agr, 14, 279))
+                                      End Sub, Linha(1, Escola1, Agr, 14, 278))
         Using t As New Tab1(14)
             Dim f = t.Ficha("Ulisses Repete")
             Dim bt = Membro(Of SWF.Button)(f, "btCondicionalSecundario")
             Assert.True(bt.Visible)
+            ' It lies over the options grid, where the user clicks it.
+            Assert.Same(bt, bt.Parent.GetChildAtPoint(New Point(bt.Left + 5, bt.Top + 5), SWF.GetChildAtPointSkip.Invisible))
             Prime(f, "btCondicionalSecundario")
-            Assert.Equal({279, 278}, NaCentral(1).LinhasCandidatura.Select(Function(l) l.CodigoCurso))
-            Assert.EndsWith("/ Ciências e Tecnologias", CStr(Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows(1).Cells(2).Value))
+            ' The local course 636 is the lines' 279.
+            Assert.Equal({278, 279}, NaCentral(1).LinhasCandidatura.Select(Function(l) l.CodigoCurso))
+            Assert.EndsWith("/ Ciências Socioeconómicas", CStr(Membro(Of SWF.DataGridView)(f, "dgEscolas").Rows(1).Cells(2).Value))
             Assert.False(bt.Visible)
         End Using
     End Sub
@@ -676,6 +686,12 @@ Public Class Tab1Tests
             Membro(Of SWF.TextBox)(f, "txtProcesso").Text = "12a"
             Prime(f, "btnProcurar")
             Assert.Equal("Número de processo inválido", Aviso())
+            ' After a search that fails there is no pupil to send.
+            Membro(Of SWF.TextBox)(f, "txtProcesso").Text = "990502"
+            Prime(f, "btnProcurar")
+            Responde("OK")
+            Prime(f, "btnGuardar")
+            Assert.Equal("Número de processo em falta", Aviso())
         End Using
     End Sub
 End Class

@@ -8,7 +8,7 @@ command -v dotnet >/dev/null || { echo "the dotnet SDK is needed"; exit 1; }
 
 # Xvfb
 export DISPLAY=${DISPLAY:-:99}
-pgrep -x Xvfb >/dev/null || { Xvfb $DISPLAY -screen 0 1366x768x24 >/dev/null 2>&1 & xvfb_started=1; sleep 1; }
+pgrep -x Xvfb >/dev/null || { Xvfb $DISPLAY -screen 0 1366x768x24 >/dev/null 2>&1 & sleep 1; }
 
 # PostgreSQL
 pgver=$(ls /usr/lib/postgresql | sort -n | tail -1)

@@ -3,8 +3,8 @@
 set -e
 cd "$(dirname "$0")/.."
 source scripts/services.sh
-# On the Xvfb started here, a window manager gives dialogs a frame, a close box and the focus back.
-[ -n "$xvfb_started" ] && { openbox >/dev/null 2>&1 & }
+# A window manager gives dialogs a frame, a close box and the focus back; openbox ends by itself if the display has one.
+openbox >/dev/null 2>&1 &
 dotnet build CentralMatriculas.sln -v q -nologo
 services_load
 mono src/bin/Debug/net48/CentralMatriculas.exe

@@ -8,6 +8,8 @@ Public Class AlunosQueContinuamController
     Public Function GetAlunos(ByVal idAno As Integer) As List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab)
         Dim lc = New CandidaturasController().getCandidaturas(idAno)
         Dim idsCandidatos = DataTables.Distinct(SharedFunctions.DTAlunosDoNivel(idAno), DALENSINOBASICO.Matricula.Columns.Fk_Aluno)
+        ' With no enrolled students there is no one to leave out (and no empty IN list to build).
+        If Not idsCandidatos.Any Then Return lc
         Dim dt = DALIDENT.DB.Select(DALIDENT.IdentAluno.Columns.Id_TipoDocIdent, DALIDENT.IdentAluno.Columns.OutroDocIdent, DALIDENT.IdentAluno.Columns.NFiscal, DALIDENT.IdentAluno.Columns.NumeroProcesso, DALIDENT.IdentAluno.Columns.Nome, DALIDENT.IdentAluno.Columns.Nascimento).From(DALIDENT.IdentAluno.Schema).Where(DALIDENT.IdentAluno.Columns.Pk_IdentAluno).In(idsCandidatos).ExecuteDataSet().Tables(0)
         'lista de docs de identificação dos alunos do nivel cuja matricula já foi deferida
         Dim listaDocIdentDeAlunosJaInscritosNestaAnoLetivo As New List(Of String)
@@ -31,13 +33,13 @@ Public Class AlunosQueContinuamController
             Dim nome = row.Try(DALIDENT.IdentAluno.Columns.Nome), nasc = row.Try(Of Date)(DALIDENT.IdentAluno.Columns.Nascimento, New Date(1900, 1, 1))
             dnas.Add(nome.Trim.ToUpper.StripAccents & "#" & nasc.ToSqlDate)
         Next
-        ' AndAlso binds tighter than OrElse, so a candidate is kept when neither id nor process
-        ' matches, or its process is 0 or less, or its id lacks the "CI" prefix and its name and
-        ' birth date match nobody.
+        ' A candidate is kept when its id matches no enrolled student and, besides, its process
+        ' matches none, or is 0 or less, or its id lacks the "CI" prefix and its name and birth
+        ' date match nobody.
         Return (From x As InovarSisoDal.CentralCandidaturas.CandidaturaCab In lc
                                          Where Not listaDocIdentDeAlunosJaInscritosNestaAnoLetivo.Contains(GetId(x.NumeroDeIdentificacao)) AndAlso
-                                                 Not lp.Contains(x.Processo) OrElse x.Processo <= 0 OrElse Not x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") AndAlso
-                                         Not dnas.Contains(x.NomeAluno.Trim.ToUpper.StripAccents & "#" & x.DataNascimento.ToSqlDate)
+                                                 (Not lp.Contains(x.Processo) OrElse x.Processo <= 0 OrElse Not x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") AndAlso
+                                         Not dnas.Contains(x.NomeAluno.Trim.ToUpper.StripAccents & "#" & x.DataNascimento.ToSqlDate))
                                         Select x).ToList
     End Function
 

@@ -55,7 +55,7 @@ Public Class AlunosQueSaemController
         Dim ia = DALIDENT.DB.Select(DALIDENT.IdentAluno.Columns.Pk_IdentAluno, DALIDENT.IdentAluno.Columns.Id_TipoDocIdent,
                                     "substring(isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", ''), 1, 8) OutroDocIdent",
                                     "isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", '') OutroDocIdentX",
-                                    DALIDENT.IdentAluno.Columns.NumeroProcesso, DALIDENT.IdentAluno.Columns.Nome).
+                                    DALIDENT.IdentAluno.Columns.NumeroProcesso, DALIDENT.IdentAluno.Columns.Nome, DALIDENT.IdentAluno.Columns.NFiscal).
             From(DALIDENT.IdentAluno.Schema).Where(DALIDENT.IdentAluno.Columns.Pk_IdentAluno).In(idsMatriculas).ExecuteTypedList(Of Identificacao)()
 
 
@@ -106,7 +106,7 @@ Public Class AlunosQueSaemController
         ' Processo is positive.
         Dim prCentral = cabCentral.Where(Function(x) x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") And x.Processo > 0).Select(Function(x) x.Processo).Distinct.ToList
 
-        Dim alunosQueSai = ia.Where(Function(x) noCentral.Contains(x.OutroDocIdent) OrElse noCentral.Contains(x.OutroDocIdentX)).Select(Function(x) x.Pk_IdentAluno).ToList
+        Dim alunosQueSai = ia.Where(Function(x) noCentral.Any(Function(n) Me.CheckId(n, x.OutroDocIdentX, x.OutroDocIdent))).Select(Function(x) x.Pk_IdentAluno).ToList
         ' A student matched both by document and by process number appears twice here. That only
         ' repeats a value in the IN list below.
         alunosQueSai.AddRange(ia.Where(Function(x) prCentral.Contains(x.NumeroProcesso)).Select(Function(x) x.Pk_IdentAluno).ToList)

@@ -235,10 +235,9 @@ Public Class CandidaturasController
                 Dim rows As DataRow() = Nothing
                 Dim outroDocIdentComParteNumerica As String = ""
                 Dim PartesDoDocIdent = cand.NumeroDeIdentificacao.Split(" "c)
-                ' Only identifiers with exactly two parts are looked up. With any other count,
-                ' rows stays Nothing and the candidate is handled as unmatched below, although the
-                ' first loop accepted two or more parts.
-                If (PartesDoDocIdent.Length = 2) Then
+                ' Identifiers with two or more parts are looked up by the second, as the first loop
+                ' queried them; with one part, rows stays Nothing and the candidate is unmatched.
+                If (PartesDoDocIdent.Length >= 2) Then
                     If cand.NumeroDeIdentificacao.StartsWith("CC") OrElse cand.NumeroDeIdentificacao.StartsWith("BI") Then
                         outroDocIdentComParteNumerica = PartesDoDocIdent(1).Substring(0, {PartesDoDocIdent(1).Length, 8}.Min())
                         rows = alunos.Select(IdentAluno.Columns.OutroDocIdent + " = '" + outroDocIdentComParteNumerica.Replace("'", "''") + "'")
@@ -597,10 +596,8 @@ Public Class CandidaturasController
     End Function
 
     Private Function GetNomeAnoCurricular(codigoAno As Integer)
-        ' This query is never Nothing, so the check always passes, and First throws when codigoAno
-        ' is not in AnosCurricularesV2.
         Dim cur As IEnumerable(Of Tuple(Of Integer, String)) = From c In Listas.AnosCurricularesV2 Where c.Item1 = codigoAno
-        If (cur IsNot Nothing) Then
+        If (cur IsNot Nothing AndAlso cur.Count > 0) Then
             Return cur.First().Item2
         End If
         Return ""
@@ -725,7 +722,7 @@ Public Class CandidaturasController
 
     Public Shared Sub UpdateAbono(idPortal As String, abono As Integer)
 
-        Dim endereco As String = SharedFunctions.GetUrlCentral() + "/" + String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
+        Dim endereco As String = SharedFunctions.GetUrlCentral() + String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
         Dim client = New RestClient(endereco)
         Dim request = New RestRequest(Method.GET)
         request.AddCentralHeaders()

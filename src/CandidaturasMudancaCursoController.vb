@@ -39,7 +39,7 @@ Public Class CandidaturasMudancaCursoController
             Return New ResultadoOperacao(False, "Número de processo inválido")
         End If
 
-        Dim matricula As DTOMatriculaTurma = New MatriculasNovoLayoutService().DaMatriculaETurma(_identAluno.Pk_IdentAluno, SessionHelper.AnoLetivo, False)
+        Dim matricula As DTOMatriculaTurma = New MatriculasNovoLayoutService().DaMatriculaETurma(_identAluno.Pk_IdentAluno, AnoLetivo, False)
 
         If matricula Is Nothing Then
             ' For year 2023 the message reads "2023/2024".
@@ -69,6 +69,7 @@ Public Class CandidaturasMudancaCursoController
         Candidatura.DataNascimento = _identAluno.Nascimento
         ' The application targets the following school year.
         Candidatura.AnoLetivo = AnoLetivo + 1
+        Candidatura.CodigoMunicipio = CodigoMunicipio
 
         Dim _codigoEscolaAnoAnterior As Integer = New InovarDal.DALIDENT.EscolasAgrupamento(matricula.Fk_Escola).CodigoEscolaMISI
         Dim _codigAgrupamentoEnvio As Integer = New Escolas_Misi(Escolas_Misi.Columns.Cod_Escola, _codigoEscolaAnoAnterior).Agrup_Id
@@ -91,7 +92,7 @@ Public Class CandidaturasMudancaCursoController
         Candidatura.NomeEncEduc = encedu.Nome
         Candidatura.DocumentoIDEncEduc = encedu.Nif
 
-        Dim enc As MatriculaDadosEncEdu = MatriculasDadosExtra_Service.GetRegistoDadosEE(_identAluno.Pk_IdentAluno, SessionHelper.AnoLetivo)
+        Dim enc As MatriculaDadosEncEdu = MatriculasDadosExtra_Service.GetRegistoDadosEE(_identAluno.Pk_IdentAluno, AnoLetivo)
         ' Postcode and locality come from one free-text field: the normalised postcode is cut out
         ' and the rest is the locality. For example, "4700-123 Braga" gives "4700-123" and
         ' "Braga".

@@ -436,9 +436,9 @@ Public Class CentralCandidaturasService
 
 
                     Dim idEscola As Integer = DataRows.Try(dr, "PKESCOLA", 0)
-                    ' The Dictionary indexer throws KeyNotFoundException when PKESCOLA has no
-                    ' entry. RetornaEscolasMisiDoAgrupamento leaves out portal schools whose MISI
-                    ' code resolves to nothing.
+                    ' RetornaEscolasMisiDoAgrupamento leaves out portal schools whose MISI code
+                    ' resolves to nothing; their pupils get no application.
+                    If Not escolasAgrupamento.ContainsKey(idEscola) Then Continue For
                     Dim escolaMisi As Escolas_Misi = escolasAgrupamento(idEscola)
 
                     Dim nanomejar = New CandidaturaCab
@@ -1105,7 +1105,7 @@ Public Class CentralCandidaturasService
         result.Add(Tuple.Create(201, 16, "Alemão"))
         result.Add(Tuple.Create(201, 16, "Mandarim"))
         result.Add(Tuple.Create(201, 16, "Psicologia B"))
-        result.Add(Tuple.Create(201, 14, "Educação Moral e Religiosa"))
+        result.Add(Tuple.Create(201, 16, "Educação Moral e Religiosa"))
 
 
         '--------------------------------------------------------------------------------------------------------------------------

@@ -159,10 +159,11 @@ Public Class JMunicipiosInserirEscolaCandidatura
         Dim selectedItem = DirectCast(cmbEscola.SelectedItem, Escolas_Misi)
         Dim s As String = ""
         ' Years are read in Controls order (Pre, 9, 8, 10, 7, 11, 6, 12, 5, 4, 3, 2, 1), not
-        ' numeric order, and each tag ends with a comma.
+        ' numeric order, and each tag ends with a comma; a box with no tag yet gives its year the
+        ' same way.
         For Each c As Control In FlowLayoutPanel1.Controls
             Dim ck = TryCast(c, CheckBox)
-            If Not ck Is Nothing AndAlso ck.Checked Then s &= ck.Tag.ToString()
+            If Not ck Is Nothing AndAlso ck.Checked Then s &= If(ck.Tag, ck.Name.Replace("ckb", "") & ",").ToString()
         Next
         Dim dados As New DadosDaLinhaDaCandidatura
         dados.Fk_CandidaturasCab = candidatura.Fk_CandidaturaCab
@@ -263,8 +264,8 @@ Public Class JMunicipiosInserirEscolaCandidatura
     ''' </summary>
     Private Sub btPesquisa_Click(sender As Object, e As EventArgs) Handles btPesquisa.Click, Panel1.Click
         Using popup = New JPesquisaIrmaos()
-            popup.ShowDialog()
             popup.Populate(cab, candidatura, AddressOf RecebeIrmanos)
+            popup.ShowDialog()
         End Using
     End Sub
 

@@ -47,14 +47,14 @@ Public Class JEditarAreasInfluencia
         PopulateGrid()
 
         If CandidaturaCtrl.CodigoAnoCurricular.IsIn(14, 15, 16) Then 'Secundário
-            colRA.ReadOnly = True
+            colRA.ReadOnly = False
             txtMoradaResidenciaAluno.Visible = True
             lblMoradaAluno.Visible = True
             ' The title spans the status columns shown; with the designer widths of 150 this is
             ' 450 for secondary and 300 otherwise.
             lblTitulo.Width = colEEE.Width + colREE.Width + colRA.Width
         Else
-            colRA.ReadOnly = False
+            colRA.ReadOnly = True
             txtMoradaResidenciaAluno.Visible = False
             lblMoradaAluno.Visible = False
             lblTitulo.Width = colEEE.Width + colREE.Width
@@ -97,6 +97,7 @@ Public Class JEditarAreasInfluencia
     Private Sub dg_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dg.CellClick
         ' Reset first so that a rejected click leaves no stale row for the callbacks.
         Me.indexSelecionado = -1
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim escola As CandidaturaLinha = Me.dg.Rows(e.RowIndex).Tag
 

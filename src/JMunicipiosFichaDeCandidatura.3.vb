@@ -277,6 +277,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     ''' Any other line does nothing.
     ''' </summary>
     Private Sub dgEscolas_CellClick(sender As Object, e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dgEscolas.CellClick
+        If e.RowIndex < 0 Then Exit Sub
 
         Dim tv = DirectCast(dgEscolas.Rows(e.RowIndex).Tag, CandidaturaLinha)
 

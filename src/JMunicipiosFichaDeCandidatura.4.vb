@@ -368,8 +368,9 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         btCondicional.Visible = visibilidadeCondicional
 
         ' The secondary button needs a line with curricular year 14 and a repeating pupil. It also
-        ' needs the session's group selected and a known process number.
-        Dim existeNivelSecundario = candidatura.LinhasCandidatura.Any(Function(x) x.AnoCurricular = 14) AndAlso candidatura.Repetente()
+        ' needs the session's group selected, a line of that group to copy and a known process number.
+        Dim existeNivelSecundario = candidatura.LinhasCandidatura.Any(Function(x) x.AnoCurricular = 14) AndAlso candidatura.Repetente() AndAlso
+            candidatura.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento())
         btCondicionalSecundario.Visible = False
         If existeNivelSecundario Then
             If codAgrupamento AndAlso candidatura.Processo > 0 Then

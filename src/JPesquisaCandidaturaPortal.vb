@@ -28,7 +28,7 @@ Public Class JPesquisaCandidaturaPortal
             MyMsg.W("N.º candidatura do portal inválido.")
             Return
         End If
-        Dim client = New RestClient(SharedFunctions.GetUrlCentral & "/" & "/api/candidaturas/GetCandidaturaByIdPortal/{0}".FormatWith(txtNumCand.Text))
+        Dim client = New RestClient(SharedFunctions.GetUrlCentral & "/api/candidaturas/GetCandidaturaByIdPortal/{0}".FormatWith(txtNumCand.Text))
 
         Dim Request = New RestRequest(Method.GET)
         Request.AddCentralHeaders()

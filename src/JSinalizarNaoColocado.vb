@@ -13,14 +13,17 @@ Public Class JSinalizarNaoColocado
     End Sub
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
-        ' The flag is set locally before the POST, so the caller receives it whatever the service
-        ' answers.
-        myValue.ConfirmadoComoNaoColocado = Me.ckbNaoColocado.Checked
-        Dim strLink = GetUrlCentral() + "/" & $"/api/candidaturas/UpdateNaoColocacao/{myValue.Id}/{Me.ckbNaoColocado.Checked}"
+        Dim strLink = GetUrlCentral() & $"/api/candidaturas/UpdateNaoColocacao/{myValue.Id}/{Me.ckbNaoColocado.Checked}"
         Dim c = New RestClient(strLink)
         Dim rq As New RestRequest(Method.POST)
         rq.AddCentralHeaders
         Dim responseAPI = c.Execute(rq)
+        ' Only a flag the central recorded is set locally and handed to the caller.
+        If Not responseAPI.IsSuccessful Then
+            MyMsg.W("Não foi possível comunicar com a central do município")
+            Return
+        End If
+        myValue.ConfirmadoComoNaoColocado = Me.ckbNaoColocado.Checked
         Me.Close
         Me.Dispose()
         myAct.Invoke(myValue)

@@ -122,15 +122,15 @@ Public Class MenuAlunosQueContinuam
 
         DG.Clear()
 
-        ' Filters remove from this deep clone so lCandidaturas keeps every loaded application and
-        ' clearing a filter needs no reload.
-        Dim lCand = lCandidaturas.DeepClone()
+        ' Filters remove from this copy of the list so lCandidaturas keeps every loaded application
+        ' and clearing a filter needs no reload; rows carry the loaded entries themselves.
+        Dim lCand = lCandidaturas.ToList()
 
         If Not String.IsNullOrEmpty(filtroTexto) Then
 
             ' Cria uma lista com as keywords
             ' e faz as remoções sempre case-insensitive
-            Dim keywords = filtroTexto.ToUpper().
+            Dim keywords = filtroTexto.StripAccents.ToUpper().
                 Split(" "c).
                 ToList()
 
@@ -216,7 +216,7 @@ Public Class MenuAlunosQueContinuam
         If cand.Disciplinas IsNot Nothing Then listAux.AddRange(cand.Disciplinas.StripAccents.ToUpper.Split(" "c))
 
         If Not String.IsNullOrEmpty(cand.OriginalObject.IdMatriculaDoPortal) Then
-            listAux.Add(cand.OriginalObject.IdMatriculaDoPortal)
+            listAux.Add(cand.OriginalObject.IdMatriculaDoPortal.ToUpper)
         End If
 
         Return listAux
@@ -249,7 +249,7 @@ Public Class MenuAlunosQueContinuam
         ' click and their return.
         rowIndexClick = e.RowIndex
 
-        If e.ColumnIndex = dgtEditar.Index Then
+        If e.ColumnIndex = dgtEditar.Index AndAlso e.RowIndex >= 0 Then
 
             Dim dgTag = CType(DG.Rows(e.RowIndex).Tag, DGRowObject)
 
@@ -307,7 +307,7 @@ Public Class MenuAlunosQueContinuam
         Dim dgcand As New DGRowObject
         With dgcand
             .NomeAluno = _candidatura.NomeAluno
-            .Processo = _candidatura.Processo
+            .Processo = If(_candidatura.Processo = 0, "", _candidatura.Processo.ToString)
             .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao
             .NomeEscola = cand.NomeEscola
             .NomeCurso = cand.NomeCurso
@@ -329,6 +329,9 @@ Public Class MenuAlunosQueContinuam
         'update dg
         Dim hasBackgroundColor As Boolean = False
         Dim row = DG.Rows(rowIndexClick)
+        row.Tag = dgcand
+        row.SetValues(dgcand.NomeAluno, dgcand.Processo, dgcand.NumeroIdentificacao, dgcand.NomeEscola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio()),
+                      dgcand.NomeCurso.ReduzNomeCursoMunicipio(), dgcand.Disciplinas, dgcand.ImportadaDoPortal)
 
         hasBackgroundColor = _candidatura.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada)
 

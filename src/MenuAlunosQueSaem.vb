@@ -57,6 +57,7 @@ Public Class MenuAlunosQueSaem
     Public Sub CmbAno_SelectedValueChanged(idAno As Integer)
 
         _idAno = idAno
+        centralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(idAno)
         Dim con = New CandidaturasController
         lblAviso.Text = con.getLastImportDate(idAno)
         CarregaEPreenche

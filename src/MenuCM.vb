@@ -315,8 +315,8 @@ Public Class MenuCM
 
     Private Sub AbreRepetentes()
         Using f As New JGerarCandidaturasRepetentes
-            f.ShowDialog()
             f.Populate(CInt(cmbAno.SelectedValue), AddressOf PreencheMenus)
+            f.ShowDialog()
         End Using
     End Sub
 

@@ -133,6 +133,7 @@ Public Class MunicipiosCentralMatriculas
 
 
     Private Sub dgMatriculas_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgMatriculas.CellClick
+        If e.RowIndex < 0 Then Exit Sub
         Select Case e.ColumnIndex
 
             Case dgtEditar.Index
@@ -184,14 +185,14 @@ Public Class MunicipiosCentralMatriculas
     Private Sub ApagarCandidatura(_candidatura As CandidaturaCab)
         Dim nRemove = (From l In _candidatura.LinhasCandidatura Select l.AnoCurricular).ToArray()
         lCandidaturas.RemoveAll(Function(c) c.OriginalObject.NumeroDeIdentificacao = _candidatura.NumeroDeIdentificacao AndAlso _
-                                    c.OriginalObject.LinhasCandidatura.Select(Function(x) x.AnoCurricular.IsIn(nRemove)).Any())
+                                    c.OriginalObject.LinhasCandidatura.Any(Function(x) x.AnoCurricular.IsIn(nRemove)))
         PreencheGrelha()
     End Sub
 
     Private Sub AtualizaCandidatura(_candidatura As CandidaturaCab)
         Dim nAtualiza = (From lin In _candidatura.LinhasCandidatura Select lin.AnoCurricular).ToArray()
         lCandidaturas.RemoveAll(Function(c) c.OriginalObject.NumeroDeIdentificacao = _candidatura.NumeroDeIdentificacao AndAlso _
-                                    c.OriginalObject.LinhasCandidatura.Select(Function(x) x.AnoCurricular.IsIn(nAtualiza)).Any())
+                                    c.OriginalObject.LinhasCandidatura.Any(Function(x) x.AnoCurricular.IsIn(nAtualiza)))
 
         ' First throws when the candidature has no line in this agrupamento.
         Dim l = _candidatura.LinhasCandidatura.First(Function(t) t.CodigoAgrupamento = GetCodAgrupamento)
@@ -203,7 +204,8 @@ Public Class MunicipiosCentralMatriculas
                     .AnoDescricao = l.AnoDescricao,
                     .Disciplinas = l.Disciplinas,
                     .ImportadaDoPortal = _candidatura.ImportadaDoPortal,
-                    .OriginalObject = _candidatura
+                    .OriginalObject = _candidatura,
+                    .Ratings = _candidatura.LinhasCandidatura.Select(Function(x) New RatingDTO With {.Escola = x.NomeEscola, .Curso = x.NomeCurso, .Rating = x.Rating}).ToList()
                     }
         If ProcessoOculto(_candidatura.NumeroDeIdentificacao) Then
             d1.Processo = ""
@@ -232,7 +234,7 @@ Public Class MunicipiosCentralMatriculas
                     dgMatriculas.Rows.Remove(row)
                 End If
             Case 2
-                If Not _candidatura.NeeCei Then
+                If Not _candidatura.NEEDeclarado Then
                     dgMatriculas.Rows.Remove(row)
                 End If
             Case 3

@@ -104,7 +104,8 @@ Public Class PesquisaIrmaosService
         End If
 
 
-        Dim dt = SQL.Q(SQL.BdItem.Alunos, query.FormatWith(apelidoQuery))
+        Dim dt As New DataTable
+        If Not String.IsNullOrEmpty(apelidoQuery) Then dt = SQL.Q(SQL.BdItem.Alunos, query.FormatWith(apelidoQuery))
 
         ' A student found by several filters gives duplicate rows; they are collapsed by student
         ' id further down.
@@ -172,7 +173,7 @@ Public Class PesquisaIrmaosService
                 misto = String.Join(" or ", apelidosEEMistoQueries)
             End If
 
-            dt.Merge(SQL.Q(SQL.BdItem.Profissional, query.FormatWith(apelidoQuery)))
+            If Not String.IsNullOrEmpty(apelidoQuery) Then dt.Merge(SQL.Q(SQL.BdItem.Profissional, query.FormatWith(apelidoQuery)))
 
             If Not String.IsNullOrEmpty(encQuery) Then
                 Dim dt2 = SQL.Q(SQL.BdItem.Profissional, query.FormatWith(encQuery))

@@ -60,8 +60,8 @@ Public Class ReclamacaoController
 
         Dim response = client.Execute(request)
 
-        ' Only BadRequest counts as a refusal; every other status, error or not, returns True.
-        If response.StatusCode = System.Net.HttpStatusCode.BadRequest Then
+        ' Only a successful reply counts; a refusal, a server error or no answer returns False.
+        If Not response.IsSuccessful Then
             Return False
         End If
 

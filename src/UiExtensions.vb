@@ -264,7 +264,7 @@ Public Module UiExtensions
         Dim n2 As Integer
         ' When either value does not parse, Handled stays False and the grid's own comparison
         ' applies.
-        If Integer.TryParse(e.CellValue1.ToString(), n1) AndAlso Integer.TryParse(e.CellValue2.ToString(), n2) Then
+        If Integer.TryParse(Convert.ToString(e.CellValue1), n1) AndAlso Integer.TryParse(Convert.ToString(e.CellValue2), n2) Then
             If n1 = n2 Then e.SortResult = 0
             If n1 > n2 Then e.SortResult = 1
             If n1 < n2 Then e.SortResult = -1
@@ -542,9 +542,9 @@ Public Module UiExtensions
             ' The order matters: a space before a line feed is collapsed first, and vbCrLf is
             ' handled before vbCr and vbLf so the pair is not split into two breaks.
             str = Replace(str, " " & vbLf, " ")
-            str = Replace(str, vbCrLf, "' + chr(10) + chr(13) + '")
-            str = Replace(str, vbCr, "' + chr(10) + '")
-            str = Replace(str, vbLf, "' + chr(13) + '")
+            str = Replace(str, vbCrLf, "' + chr(13) + chr(10) + '")
+            str = Replace(str, vbCr, "' + chr(13) + '")
+            str = Replace(str, vbLf, "' + chr(10) + '")
             Return If(ComPlicas, "'" & str & "'", str)
         End If
     End Function
@@ -582,7 +582,7 @@ Public Module UiExtensions
     <Extension()>
     Public Sub SetPage(ByRef dg As DataGridView, line As Integer)
         If dg.UseInternalPaging Then
-            dg.CurrentPage = Math.Round(CDbl(line / dg.ItemsPerPage) + 1, 0, MidpointRounding.AwayFromZero)
+            dg.CurrentPage = line \ dg.ItemsPerPage + 1
             dg.Update()
         End If
     End Sub
@@ -640,7 +640,7 @@ Public Module UiExtensions
 
         ' combo.Tag holds the last seen value and is overwritten on every call, so Tag must not
         ' carry anything else for a combo used this way.
-        Dim result As Boolean = combo.SelectedValue Is tag
+        Dim result As Boolean = Object.Equals(combo.SelectedValue, tag)
         combo.Tag = combo.SelectedValue
         Return result
 
@@ -649,7 +649,7 @@ Public Module UiExtensions
     <Extension>
     Public Function LastDisplayedRowIndex(dgv As DataGridView) As Integer
         Dim max = dgv.Rows.Count() - 1
-        Dim itemCount = (dgv.ItemsPerPage() - 1) * dgv.CurrentPage()
+        Dim itemCount = dgv.ItemsPerPage() * dgv.CurrentPage() - 1
         ' Clamped to the last row index so a partly filled last page does not point past the end.
         Dim min = Math.Min(max, itemCount)
 
@@ -806,7 +806,7 @@ Public Module UiExtensions
     <Extension>
     Public Function GetSelectedItem(Of T)(row As DataGridViewRow, cmb As DataGridViewComboBoxColumn, column As String, ifnot As T) As T
         Dim dt As DataTable = TryCast(cmb.DataSource, DataTable)
-        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView).ToTable()
+        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView)?.ToTable()
         If dt Is Nothing Then Return ifnot
 
         Dim value = row.Cells(cmb.Index).Value
@@ -833,7 +833,7 @@ Public Module UiExtensions
         Dim dataTable As DataTable = TryCast(cmb.DataSource, DataTable)
 
         If dataTable Is Nothing Then
-            dataTable = TryCast(cmb.DataSource, DataView).ToTable()
+            dataTable = TryCast(cmb.DataSource, DataView)?.ToTable()
         End If
         If dataTable Is Nothing Then Return ifCant
 
@@ -878,7 +878,7 @@ Public Module UiExtensions
         For Each dgr As DataGridViewRow In dgv.Rows
             Dim row As New List(Of Object)
             For Each dgc As DataGridViewCell In dgr.Cells
-                row.Add(dgc.Value)
+                If hiddenColumnsToo OrElse dgc.OwningColumn.Visible Then row.Add(dgc.Value)
             Next
             dt.Rows.Add(row.ToArray())
         Next
@@ -1365,7 +1365,7 @@ Public Module UiExtensions
         If dg.Rows.Count = 0 Then Return Nothing
         ' rowIndex -1 means the current row. With no row or no Tag, this returns T's default
         ' value.
-        If Not rowIndex.IsBetween(-1, dg.Rows.Count) Then Return Nothing
+        If Not rowIndex.IsBetween(-1, dg.Rows.Count - 1) Then Return Nothing
         Dim row As DataGridViewRow = dg.CurrentRow
         If rowIndex >= 0 Then row = dg.Rows(rowIndex)
         If row Is Nothing Then Return Nothing
@@ -1537,10 +1537,10 @@ Public Module UiExtensions
             If lastIndexOf < index + charsCountLimitForEachItem AndAlso
                 results.Count + 1 < listsCount Then
                 results.Add(TryMid(text, prevEndIndex + 1, lastIndexOf))
-                prevEndIndex = lastIndexOf
+                prevEndIndex += lastIndexOf
             Else
                 results.Add(temp)
-                prevEndIndex = index + charsCountLimitForEachItem
+                prevEndIndex += temp.Length
             End If
         Next
         Return results
@@ -1720,10 +1720,10 @@ Public Module UiExtensions
 
         If nomeEscola.StartsWith("Jardim de infância") Then nomeEscola = nomeEscola.Replace("Jardim de infância", "JI")
         If nomeEscola.StartsWith("Jardim de Infância") Then nomeEscola = nomeEscola.Replace("Jardim de Infância", "JI")
-        If nomeEscola.StartsWith("Escola Básica") Then nomeEscola = nomeEscola.Replace("Escola Básica", "EB")
         ' Replace acts on every occurrence of the phrase, not only the leading one. The StartsWith
         ' check only decides whether the replacement runs at all.
         If nomeEscola.StartsWith("Escola Básica Integrada") Then nomeEscola = nomeEscola.Replace("Escola Básica Integrada", "EBI")
+        If nomeEscola.StartsWith("Escola Básica") Then nomeEscola = nomeEscola.Replace("Escola Básica", "EB")
         If nomeEscola.StartsWith("Escola Secundária") Then nomeEscola = nomeEscola.Replace("Escola Secundária", "ES")
         ' Drops a trailing ", <município>". For example, "Escola Secundária de X, Y" with
         ' município "Y" becomes "ES de X".

@@ -169,6 +169,8 @@ Public Class AlunosContinuamSaemTests
             Assert.True(c.NeeCei AndAlso c.NeeReduzTurma)
             Assert.Equal(2, c.EscalaoAbonoFamilia)
             Assert.Equal(Color.LightPink, Cor(m, "Bruno Costa"))
+            m.btnLimpar_Click()
+            Assert.Equal(Color.LightPink, Cor(m, "Bruno Costa"))
         Finally
             FechaTodas()
         End Try
@@ -352,11 +354,11 @@ Public Class AlunosContinuamSaemTests
                   Cab("2990401", "Ana Sousa", processo:=555),            ' the pupil's NIF as the id
                   Cab("CC 99999999", "Ivo Neves", processo:=990404),     ' process
                   Cab("CI0000777", "I. Neves", processo:=990404),        ' process of a "CI" id: the name does not count
-                  Cab("CC 12345678", "Ana Sousa Lima"),                  ' document, but another name
+                  Cab("CC 12345678", "Ana Sousa Lima"),                  ' document: the name does not count
                   Cab("CC 99999998", "Ivo Neves"),                       ' no document or process of a pupil
                   Cab("CI0000778", "Rui Novo", processo:=990499))
         Dim restam = New AlunosQueContinuamController().GetAlunos(Ano5).Select(Function(c) c.NomeAluno).OrderBy(Function(n) n)
-        Assert.Equal({"Ana Sousa Lima", "Ivo Neves", "Rui Novo"}, restam)
+        Assert.Equal({"Ivo Neves", "Rui Novo"}, restam)
     End Sub
 
     <Fact>
@@ -369,5 +371,6 @@ Public Class AlunosContinuamSaemTests
         Dim saem = New AlunosQueSaemController().GetAlunosQueSaem(Ano5).OrderBy(Function(a) a.nome).ToList()
         Assert.Equal({"Filipe Gomes", "Helena Pinto", "José Faria", "Maria Reis"}, saem.Select(Function(a) a.nome))
         Assert.Equal({1, 4, 3, 2}, saem.Select(Function(a) a.cabecalhoCentral.Id))
+        Assert.Equal({"2990402", "2990403", "2990406", "2990405"}, saem.Select(Function(a) a.nif))
     End Sub
 End Class

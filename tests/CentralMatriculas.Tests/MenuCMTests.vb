@@ -203,17 +203,17 @@ Public Class MenuCMTests
         Dim m = Abre()
         Escolhe(m, 14)
         Dim texto = Ctl(Of SWF.TextBox)(m, "txtFiltro")
-        texto.Text = "sílva"
+        texto.Text = "sílva sóusa"
         Ctl(Of SWF.Button)(m, "btnFiltro").PerformClick()
         Assert.Equal({"Ana Maria Silva"}, Coluna(Portal(m), "dgtNome"))
-        Assert.Equal({"Ana Maria Silva"}, Coluna(Continuacao(m), "dgtNome"))
+        Assert.Equal({"Carla Sousa"}, Coluna(Continuacao(m), "dgtNome"))
         texto.Text = "92345678"
         Evento(texto, "OnKeyDown", New SWF.KeyEventArgs(SWF.Keys.Enter))
         Assert.Equal({"Bruno Costa"}, Coluna(Portal(m), "dgtNome"))
 
         Ctl(Of SWF.Button)(m, "btnLimpar").PerformClick()
         Assert.Equal(2, Portal(m).RowCount)
-        Assert.Equal(3, Continuacao(m).RowCount)
+        Assert.Equal(2, Continuacao(m).RowCount)
         Evento(texto, "OnLeave", EventArgs.Empty)
         Assert.StartsWith("Procurar por nome", texto.Text)
     End Sub
@@ -225,12 +225,13 @@ Public Class MenuCMTests
         Dim ofertas = Ctl(Of SWF.ComboBox)(m, "cmbOfertas")
         ofertas.SelectedValue = Nomes & " - " & CT
         SWF.Application.DoEvents()
-        ' Tab 1: a preference at the school and one in the course; tab 2: the first choice exactly.
+        ' Tab 1: a preference at the school and one in the course; tab 2: the first choice exactly
+        ' (Bruno's is at another school, Carla's in another course).
         Assert.Equal({"Ana Maria Silva", "Bruno Costa"}, Coluna(Portal(m), "dgtNome").OrderBy(Function(x) x))
-        Assert.Equal({"Ana Maria Silva"}, Coluna(Continuacao(m), "dgtNome"))
+        Assert.Empty(Coluna(Continuacao(m), "dgtNome"))
         ofertas.SelectedIndex = 0
         SWF.Application.DoEvents()
-        Assert.Equal(3, Continuacao(m).RowCount)
+        Assert.Equal(2, Continuacao(m).RowCount)
     End Sub
 
     <Fact>
@@ -265,6 +266,9 @@ Public Class MenuCMTests
         Dim nomes = Coluna(dg, "colNomeAluno")
         Assert.Equal({"Ana Maria Silva", "Bruno Costa"}, nomes.OrderBy(Function(x) x))
 
+        ' Not recorded by the central, the complaint stays.
+        Central.Inacessivel(Sub() Clica(dg, nomes.IndexOf("Bruno Costa"), "colAceitar"))
+        Assert.Equal(2, dg.RowCount)
         Clica(dg, nomes.IndexOf("Bruno Costa"), "colConsultar")
         Assert.Equal(2, Aberta(Of JMunicipiosFichaDeCandidatura)().candidatura.Id)
         Clica(dg, Coluna(dg, "colNomeAluno").IndexOf("Ana Maria Silva"), "colAceitar")
@@ -293,10 +297,10 @@ Public Class MenuCMTests
     ''' <summary>Rule: portal applications come first; a continuation one of the same person and school year sharing a curricular year is left out whole.</summary>
     <Fact>
     Public Sub Regra_ListaCandidaturasPortalPrecedeContinuacao()
-        Envia(Cand("CC 91234567", "Ana Maria Silva", Nothing, 0, Linha(1, Secundaria, 14, 280), Linha(2, Secundaria, 15, 280)))
+        Envia(Cand("CC 92345678", "Bruno Costa", Nothing, 0, Linha(1, Secundaria, 14, 280), Linha(2, Secundaria, 15, 280)))
         Dim m = Abre()
         Escolhe(m, 14)
-        Assert.Equal(4, Continuacao(m).RowCount)
+        Assert.Equal(3, Continuacao(m).RowCount)
         Dim lista = DirectCast(GetType(MenuCM).GetMethod("GetListaCandidaturas", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, Nothing), List(Of CandidaturaCab))
         Assert.Equal({"Ana Maria Silva/P1001", "Bruno Costa/P1002", "Carla Sousa/"}, lista.Select(Function(c) c.NomeAluno & "/" & c.IdMatriculaDoPortal).OrderBy(Function(x) x))
     End Sub

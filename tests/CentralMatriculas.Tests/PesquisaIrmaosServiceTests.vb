@@ -51,6 +51,8 @@ Public Class PesquisaIrmaosServiceTests
             ' A vocational 11.º ano raises the maximum: year id 13 is kept.
             InscritoProfissional("Marta Simões", 6007, 15)
             Assert.Equal({6001, 6002, 6003, 6006, 6007}, Processos({"simoes"}, {}).OrderBy(Function(p) p))
+            ' The guardian's surnames alone.
+            Assert.Equal({6005}, Processos({}, {"Lima"}))
         Finally
             LimpaProfissional()
         End Try

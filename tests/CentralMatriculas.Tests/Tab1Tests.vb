@@ -303,6 +303,10 @@ Public Class Tab1Tests
             Membro(Of SWF.CheckBox)(t.Ficha("Hugo Verificar"), "ckbValidada").Checked = True
             Assert.Equal({False, True}, NaCentral(2).LinhasCandidatura.Select(Function(l) l.Validada))
             Assert.Equal(Color.MediumAquamarine, t.Fila("Hugo Verificar").DefaultCellStyle.BackColor)
+            ' The edited row is found by a school of its preferences.
+            t.Ctl.FiltraOferta("Escola Básica do Teste", "")
+            Assert.Equal({"Ana Validada", "Hugo Verificar"}, t.Nomes())
+            t.Ctl.FiltraOferta("", "")
             ' Opening an application leaves the other rows' data as loaded.
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 1
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 0
@@ -366,6 +370,8 @@ Public Class Tab1Tests
             Dim a = Dialogo(Of JEditarAreasInfluencia)()
             Dim dg = Membro(Of SWF.DataGridView)(a, "dg")
             Dim ree = Coluna(a, "colREE"), eee = Coluna(a, "colEEE")
+            ' Before the 10.º ano the pupil's own address does not count.
+            Assert.True(Membro(Of SWF.DataGridViewColumn)(a, "colRA").ReadOnly)
             Dim estado = Function(col As Integer) dg.Rows.Cast(Of SWF.DataGridViewRow).Select(Function(r) CStr(r.Cells(col).Value)).ToArray()
             Clica(dg, ree, 0)
             Assert.Equal({"Sim", "", ""}, estado(ree))
@@ -485,6 +491,11 @@ Public Class Tab1Tests
         Using t As New Tab1(5)
             Dim w = Preferencia(Of JSinalizarNaoColocado)(t.Ficha("Rui Fora"), 0)
             Membro(Of SWF.CheckBox)(w, "ckbNaoColocado").Checked = True
+            ' Not recorded by the central, the form stays open.
+            Central.Inacessivel(Sub() Prime(w, "btnGuardar"))
+            Assert.Equal("Não foi possível comunicar com a central do município", Aviso())
+            Responde("OK")
+            Assert.True(w.Visible)
             Prime(w, "btnGuardar")
             Assert.True(NaCentral(1).LinhasCandidatura(0).ConfirmadoComoNaoColocado)
             Assert.False(w.Visible)
@@ -594,7 +605,7 @@ Public Class Tab1Tests
             Prime(f, "btnGuardar")
             Assert.StartsWith("Candidaturas enviadas com sucesso : 1", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
             Dim c = NaCentral(1)
-            Assert.Equal({"299990501", "Wilson Muda"}, {c.NumeroDeIdentificacao, c.NomeAluno})
+            Assert.Equal({"299990501", "Wilson Muda", CStr(SharedFunctions.GetCodMunicipio)}, {c.NumeroDeIdentificacao, c.NomeAluno, CStr(c.CodigoMunicipio)})
             Dim l = c.LinhasCandidatura.Single()
             Assert.Equal({14, 279, Escola1, Agr}, {l.AnoCurricular, l.CodigoCurso, l.CodigoEscola, l.CodigoAgrupamento})
             Assert.Equal({disciplina}, l.DisciplinasDesejadas)

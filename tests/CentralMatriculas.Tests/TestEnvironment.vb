@@ -26,6 +26,19 @@ Public Module Central
         End Get
     End Property
 
+    ''' <summary>Runs the action with the school record's central address at a closed local port.</summary>
+    Public Sub Inacessivel(acao As Action)
+        Dim url = Db.Exec("select endpointcentralmatriculas from escola where pk_escola = 1").Rows(0)(0)
+        Db.Exec("update escola set endpointcentralmatriculas = 'http://127.0.0.1:9/' where pk_escola = 1")
+        SharedFunctions.ForceRefresh()
+        Try
+            acao()
+        Finally
+            Db.Exec("update escola set endpointcentralmatriculas = @v0 where pk_escola = 1", url)
+            SharedFunctions.ForceRefresh()
+        End Try
+    End Sub
+
     ''' <summary>Forgets every application, complaint and log the central holds.</summary>
     Public Sub Limpa()
         IO.File.Delete(IO.Path.Combine(Pasta, "dados.json"))

@@ -165,7 +165,7 @@ Public Class JExclusaoDaSeriacao
             ' Reverting the box without the handler keeps the revert from being sent back to the
             ' central.
             RemoveHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
-            ckbValidada.Checked = False
+            ckbValidada.Checked = Not ckbValidada.Checked
             AddHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
         End If
     End Sub

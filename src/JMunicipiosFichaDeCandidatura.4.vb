@@ -166,12 +166,12 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         dadosCandidatura.EscalaoAbonoFamilia = candidatura.EscalaoAbonoFamilia
         dadosCandidatura.Processo = candidatura.Processo
 
-        ' The attachment is uploaded only when a file was picked on this form. Unticking deletes
-        ' the server copy. Both happen before the header is sent and do not depend on its result.
-        If CKBReduzTurma.Checked AndAlso Not String.IsNullOrEmpty(nomeFicheiroRTP) Then
+        ' The attachment (the proof of a reduced class or of a CEI, which share it) is uploaded
+        ' only when a file was picked on this form. Unticking both deletes the server copy. Both happen before the header is sent and do not depend on its result.
+        If (CKBReduzTurma.Checked OrElse ckbCEI.Checked) AndAlso Not String.IsNullOrEmpty(nomeFicheiroRTP) Then
             CentralCandidaturasService.EnviaAnexoRTP(candidatura.Id, ficheiroRTP, nomeFicheiroRTP, "/api/candidaturas/SaveRTP")
         End If
-        If Not CKBReduzTurma.Checked Then
+        If Not CKBReduzTurma.Checked AndAlso Not ckbCEI.Checked Then
             CentralCandidaturasService.DeleteAnexoRTP("/api/candidaturas/DeleteRTP/{0}".FormatWith(candidatura.Id))
         End If
 
@@ -212,7 +212,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
             MyMsg.W("Não foi possível comunicar com a central do município")
             ' The handler is detached so resetting the box does not call the central again.
             RemoveHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
-            ckbValidada.Checked = False
+            ckbValidada.Checked = Not ckbValidada.Checked
             AddHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
         End If
     End Sub

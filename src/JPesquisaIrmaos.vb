@@ -82,6 +82,12 @@ Public Class JPesquisaIrmaos
             MyMsg.W("Processo inválido.")
             Return
         End If
+        ' A student already listed is ticked, not added again.
+        Dim listado = DG.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) r.Tag IsNot Nothing AndAlso CType(r.Tag, Irmao).Processo = aluno.Processo)
+        If listado IsNot Nothing Then
+            listado.Cells(Me.dgtSelect.Index).Value = True
+            Return
+        End If
         Dim tooltip = "EE: " & aluno.EE &
             vbCrLf & "Pai: " & aluno.Pai &
             vbCrLf & "Mãe: " & aluno.Mae

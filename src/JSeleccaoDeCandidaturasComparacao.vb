@@ -94,7 +94,7 @@ Public Class JSeleccaoDeCandidaturasComparacao
     'PODE EXECUTAR O CANDIDATURAR
     Public Function PodeContinuar() As Boolean
         If _idAno < 0 Then Return False
-        If cmbEscolas.SelectedIndex < 0 Then Return False
+        If cmbEscolas.SelectedIndex <= 0 Then Return False
 
         Dim i As Integer = 0
         For Each linha As DataGridViewRow In dgCandidaturas.Rows

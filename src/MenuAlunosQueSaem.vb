@@ -119,7 +119,7 @@ Public Class MenuAlunosQueSaem
         If DG.Rows.Count = 0 Then Exit Sub
         Dim DT = DG.ToDataTableByHeaderText(True, Nothing)
         Dim xlsMem = ExportToNewXLSXByteArrayExcel(DT, False, "")
-        SendFile(xlsMem, "AlunosQueSaem.xls", DownloadContentType.Excel)
+        SendFile(xlsMem, "AlunosQueSaem.xlsx", DownloadContentType.Excel)
 
     End Sub
 

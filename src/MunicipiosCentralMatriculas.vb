@@ -454,7 +454,7 @@ Public Class MunicipiosCentralMatriculas
         ' Built from the grid, so only the rows currently shown are exported.
         MyBase.SendFile(
             dgMatriculas.ToDataTableByHeaderText(True, Nothing).ExportToNewXLSXByteArrayExcel(False, ""),
-            "Candidaturas.xls",
+            "Candidaturas.xlsx",
             InovarMais.Core.Shared.DownloadContentType.Excel)
     End Sub
 

@@ -35,13 +35,17 @@ Public Class SharedFunctions
     End Function
 
     Public Shared Sub OcultarProcessoAoNIF(ByVal nif As String)
-        If NOT NIFsAOcultarProcesso.Contains(nif) Then
-            NIFsAOcultarProcesso.Add(nif)
-        End If
+        SyncLock NIFsAOcultarProcesso
+            If NOT NIFsAOcultarProcesso.Contains(nif) Then
+                NIFsAOcultarProcesso.Add(nif)
+            End If
+        End SyncLock
     End Sub
 
     Public Shared Function ProcessoOculto(ByVal nif As String) As Boolean
-        Return NIFsAOcultarProcesso.Contains(nif)
+        SyncLock NIFsAOcultarProcesso
+            Return NIFsAOcultarProcesso.Contains(nif)
+        End SyncLock
     End Function
     ''' <summary>
     ''' While the endpoint is missing, JaPreencheuDados stays False, so every call reads the school

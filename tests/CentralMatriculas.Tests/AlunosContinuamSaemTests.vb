@@ -300,7 +300,7 @@ Public Class AlunosContinuamSaemTests
         Turma((990402, "Filipe Gomes", 5, "11223344"))
         NaCentral(Cab("CC 11223344", "Filipe Gomes", Fora))
         Dim m = QueSaem()
-        Dim ficheiro = IO.Path.GetFullPath(IO.Path.Combine(System.Configuration.ConfigurationManager.AppSettings("PastaDownloads"), "AlunosQueSaem.xls"))
+        Dim ficheiro = IO.Path.GetFullPath(IO.Path.Combine(System.Configuration.ConfigurationManager.AppSettings("PastaDownloads"), "AlunosQueSaem.xlsx"))
         IO.File.Delete(ficheiro)
         ' The download stand-in says where it wrote the file in a message box, closed here.
         Dim relogio As New Timer With {.Interval = 200}

@@ -34,6 +34,9 @@ Public Class ControladoresTests
         ' Unmatched documents and "CI" identifiers have their process hidden.
         Assert.True(SharedFunctions.ProcessoOculto("CC 79999998"))
         Assert.True(SharedFunctions.ProcessoOculto("CI 123"))
+        ' A line of a curricular year the list does not know is named "".
+        CentralCom(("CC 71234567", agr, 3))
+        Assert.Equal("", New CandidaturasController().getCandidaturaByID(1).LinhasCandidatura.Single().AnoDescricao)
     End Sub
 
     <Fact>

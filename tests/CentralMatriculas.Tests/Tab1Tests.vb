@@ -259,7 +259,7 @@ Public Class Tab1Tests
         Using t As New Tab1(5)
             Membro(Of SWF.ComboBox)(t.Ctl, "cmbFiltros").SelectedValue = 2
             Prime(t.Ctl, "btExcel")
-            Dim ficheiro = IO.Path.GetFullPath("downloads/Candidaturas.xls")
+            Dim ficheiro = IO.Path.GetFullPath("downloads/Candidaturas.xlsx")
             Assert.Contains(ficheiro, Aviso())
             Dim folha = ManageExcel.ExportFirstSheetToDataTable(ficheiro)
             Assert.Equal({"P1 Ana Nee"}, folha.Rows.Cast(Of DataRow).Select(Function(r) r("ID portal") & " " & r("Nome")))
@@ -355,6 +355,11 @@ Public Class Tab1Tests
             Prime(f, "btnGuardar")
             Assert.False(NaCentral(1).NeeReduzTurma)
             Assert.Equal("", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/1").Item1)
+            ' The proof of a CEI alone is kept too.
+            Escolhe(Membro(Of Gizmox.WebGUI.Forms.OpenFileDialog)(f, "OpenFileDialog3"), prova)
+            Prime(f, "btnGuardar")
+            Assert.True(NaCentral(1).NeeCei)
+            Assert.Equal("relatorio.pdf", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/1").Item1)
         End Using
     End Sub
 
@@ -605,7 +610,7 @@ Public Class Tab1Tests
             Prime(f, "btnGuardar")
             Assert.StartsWith("Candidaturas enviadas com sucesso : 1", Membro(Of SWF.TextBox)(Dialogo(Of EnsinoBasico.JErrosProgressBar)(), "txtErro").Text)
             Dim c = NaCentral(1)
-            Assert.Equal({"299990501", "Wilson Muda", CStr(SharedFunctions.GetCodMunicipio)}, {c.NumeroDeIdentificacao, c.NomeAluno, CStr(c.CodigoMunicipio)})
+            Assert.Equal({"299990501", "Wilson Muda"}, {c.NumeroDeIdentificacao, c.NomeAluno})
             Dim l = c.LinhasCandidatura.Single()
             Assert.Equal({14, 279, Escola1, Agr}, {l.AnoCurricular, l.CodigoCurso, l.CodigoEscola, l.CodigoAgrupamento})
             Assert.Equal({disciplina}, l.DisciplinasDesejadas)
@@ -679,8 +684,8 @@ Public Class Tab1Tests
         Db.Exec("insert into m_matriculadadosencedu (fk_aluno, anolectivo, morada, codpostal, moradatrabalho, codpostaltrabalho) values (@v0, 2025, 'Rua B', '2765-123 Estoril', 'Av. C', 'Lisboa 1100-200')", pk)
         Assert.True(ctl.LoadProcesso(990501, 2025, 1105, "").Sucesso)
         Dim c = ctl.Candidatura
-        Assert.Equal({"2026", CStr(Escola1), CStr(Agr), "2750-001", "Zita Muda", "188000001"},
-                     {CStr(c.AnoLetivo), CStr(c.CodigoEscolaAnoAnterior), CStr(c.CodigoAgrupamentoAnoAnterior), c.CodigoPostalAluno, c.NomeEncEduc, c.DocumentoIDEncEduc})
+        Assert.Equal({"2026", "1105", CStr(Escola1), CStr(Agr), "2750-001", "Zita Muda", "188000001"},
+                     {CStr(c.AnoLetivo), CStr(c.CodigoMunicipio), CStr(c.CodigoEscolaAnoAnterior), CStr(c.CodigoAgrupamentoAnoAnterior), c.CodigoPostalAluno, c.NomeEncEduc, c.DocumentoIDEncEduc})
         Assert.Equal({"Rua B", "2765-123", "Estoril", "Av. C", "1100-200", "Lisboa"},
                      {c.MoaradaResidenciaEncEduc, c.CodigoPostalResidenciaEncEduc, c.LocalidadeResidenciaEncEduc, c.MoaradaTrabalhoEncEduc, c.CodigoPostalTrabalhoEncEduc, c.LocalidadeTrabalhoEncEduc})
         Assert.Equal("Curso de candiatura igual ao curso frequentado pelo aluno.", ctl.AtribuirCursoEEnviar(278, "", New List(Of String), Escola1).Mensagem)

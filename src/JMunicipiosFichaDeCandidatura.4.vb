@@ -167,7 +167,8 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         dadosCandidatura.Processo = candidatura.Processo
 
         ' The attachment (the proof of a reduced class or of a CEI, which share it) is uploaded
-        ' only when a file was picked on this form. Unticking both deletes the server copy. Both happen before the header is sent and do not depend on its result.
+        ' only when a file was picked on this form. Unticking both deletes the server copy. Both
+        ' happen before the header is sent and do not depend on its result.
         If (CKBReduzTurma.Checked OrElse ckbCEI.Checked) AndAlso Not String.IsNullOrEmpty(nomeFicheiroRTP) Then
             CentralCandidaturasService.EnviaAnexoRTP(candidatura.Id, ficheiroRTP, nomeFicheiroRTP, "/api/candidaturas/SaveRTP")
         End If

@@ -6,7 +6,7 @@ Imports InovarServices.GLOBAL_
 Public Class JCandidaturasMudancaCurso
     Inherits InovarMais.Core.Web.FormBase
 
-    Dim candidatura As CandidaturasMudancaCursoController
+    Dim controller As CandidaturasMudancaCursoController
 
     ''' <summary>
     ''' Must run before a save, because btnGuardar_Click reads nrsID and only this method sets it.
@@ -32,22 +32,22 @@ Public Class JCandidaturasMudancaCurso
             Return
         End If
 
-        candidatura = New CandidaturasMudancaCursoController
-        Dim resultado = candidatura.LoadProcesso(nrProcesso, SessionHelper.AnoLetivo, SharedFunctions.GetCodMunicipio, SessionHelper.Username)
+        controller = New CandidaturasMudancaCursoController
+        Dim resultado = controller.LoadProcesso(nrProcesso, SessionHelper.AnoLetivo, SharedFunctions.GetCodMunicipio, SessionHelper.Username)
 
         If Not resultado.Sucesso Then
-            candidatura = Nothing
+            controller = Nothing
             MyMsg.W(resultado.Mensagem)
             Return
         End If
 
-        txtNome.Text = candidatura.Candidatura.NomeAluno
-        txtNrID.Text = candidatura.Candidatura.NumeroDeIdentificacao
+        txtNome.Text = controller.Candidatura.NomeAluno
+        txtNrID.Text = controller.Candidatura.NumeroDeIdentificacao
 
         Dim cursos = CentralCandidaturasService.CursosPorAno(14)
 
         'remove do comboBox o atual curso do aluno
-        cursos.RemoveAll(Function(x As Tuple(Of Integer, String)) x.Item1 = candidatura.CodigoInternoCurso)
+        cursos.RemoveAll(Function(x As Tuple(Of Integer, String)) x.Item1 = controller.CodigoInternoCurso)
 
         ' The placeholder sits at index 0 with value 0, and the selection handler ignores index 0.
         cursos.Insert(0, Tuple.Create(0, "<Escolher o curso>"))
@@ -75,14 +75,14 @@ Public Class JCandidaturasMudancaCurso
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
 
-        If candidatura Is Nothing Then
+        If controller Is Nothing Then
             MyMsg.W("Número de processo em falta")
             Return
         End If
 
         ' IDs already in the list passed to PopulateForm are refused, so the same ID is not
         ' submitted twice.
-        If nrsID.Contains(candidatura.Candidatura.NumeroDeIdentificacao) Then
+        If nrsID.Contains(controller.Candidatura.NumeroDeIdentificacao) Then
             MyMsg.W("Já existe uma candidatura com este número de identificação")
             Return
         End If
@@ -102,7 +102,7 @@ Public Class JCandidaturasMudancaCurso
         ' row.
         Int32.TryParse(cmbEscolas.SelectedValue, escola)
 
-        Dim resultado = candidatura.AtribuirCursoEEnviar(codCurso, desCurso, disciplinas, escola)
+        Dim resultado = controller.AtribuirCursoEEnviar(codCurso, desCurso, disciplinas, escola)
         If resultado.Sucesso Then
 
             Using frm As New JErrosProgressBar
@@ -113,7 +113,7 @@ Public Class JCandidaturasMudancaCurso
                 frm.ShowDialog()
             End Using
 
-            candidatura = Nothing
+            controller = Nothing
             txtNome.Text = ""
             txtProcesso.Text = ""
             dg.Rows.Clear()

@@ -29,7 +29,7 @@ Partial Class JSeleccaoDeCandidaturasComparacao
         Me.colNIF = New Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn()
         Me.colPrioridade = New Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn()
         Me.colSelCan = New Gizmox.WebGUI.Forms.DataGridViewCheckBoxColumn()
-        Me.btnComprar = New Gizmox.WebGUI.Forms.Button()
+        Me.btnComparar = New Gizmox.WebGUI.Forms.Button()
         Me.cmbCurso = New Gizmox.WebGUI.Forms.ComboBox()
         Me.Label3 = New Gizmox.WebGUI.Forms.Label()
         CType(Me.dgCandidaturas, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -113,18 +113,18 @@ Partial Class JSeleccaoDeCandidaturasComparacao
         Me.colSelCan.Name = "colSelCan"
         Me.colSelCan.Width = 25
         '
-        'btnComprar
+        'btnComparar
         '
-        Me.btnComprar.Anchor = CType((Gizmox.WebGUI.Forms.AnchorStyles.Top Or Gizmox.WebGUI.Forms.AnchorStyles.Right), Gizmox.WebGUI.Forms.AnchorStyles)
-        Me.btnComprar.BackColor = System.Drawing.Color.White
-        Me.btnComprar.CustomTemplate = "BTFlatFundoAzulClaro"
-        Me.btnComprar.Enabled = False
-        Me.btnComprar.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.btnComprar.Location = New System.Drawing.Point(533, 33)
-        Me.btnComprar.Name = "btnComprar"
-        Me.btnComprar.Size = New System.Drawing.Size(119, 23)
-        Me.btnComprar.TabIndex = 3
-        Me.btnComprar.Text = "Comparar"
+        Me.btnComparar.Anchor = CType((Gizmox.WebGUI.Forms.AnchorStyles.Top Or Gizmox.WebGUI.Forms.AnchorStyles.Right), Gizmox.WebGUI.Forms.AnchorStyles)
+        Me.btnComparar.BackColor = System.Drawing.Color.White
+        Me.btnComparar.CustomTemplate = "BTFlatFundoAzulClaro"
+        Me.btnComparar.Enabled = False
+        Me.btnComparar.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnComparar.Location = New System.Drawing.Point(533, 33)
+        Me.btnComparar.Name = "btnComparar"
+        Me.btnComparar.Size = New System.Drawing.Size(119, 23)
+        Me.btnComparar.TabIndex = 3
+        Me.btnComparar.Text = "Comparar"
         '
         'cmbCurso
         '
@@ -152,7 +152,7 @@ Partial Class JSeleccaoDeCandidaturasComparacao
         Me.BackColor = System.Drawing.Color.LightSteelBlue
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.cmbCurso)
-        Me.Controls.Add(Me.btnComprar)
+        Me.Controls.Add(Me.btnComparar)
         Me.Controls.Add(Me.dgCandidaturas)
         Me.Controls.Add(Me.cmbEscolas)
         Me.Controls.Add(Me.Label2)
@@ -167,7 +167,7 @@ Partial Class JSeleccaoDeCandidaturasComparacao
     Friend WithEvents Label2 As Gizmox.WebGUI.Forms.Label
     Friend WithEvents cmbEscolas As Gizmox.WebGUI.Forms.ComboBox
     Friend WithEvents dgCandidaturas As Gizmox.WebGUI.Forms.DataGridView
-    Private WithEvents btnComprar As Gizmox.WebGUI.Forms.Button
+    Private WithEvents btnComparar As Gizmox.WebGUI.Forms.Button
     Friend WithEvents colNome As Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colNIF As Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn
     Friend WithEvents colPrioridade As Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn

@@ -52,7 +52,7 @@ Public Class JSeleccaoDeCandidaturasComparacao
 
     End Sub
 
-    Private Sub btnComprar_Click(sender As Object, e As EventArgs) Handles btnComprar.Click
+    Private Sub btnComparar_Click(sender As Object, e As EventArgs) Handles btnComparar.Click
         If PodeContinuar() Then
             Dim dadosComparador = New InovarSisoDal.CentralMatriculas.DadosComparador()
             dadosComparador.AnoLetivo = SharedFunctions.GetAnoLetivoCentral()
@@ -112,7 +112,7 @@ Public Class JSeleccaoDeCandidaturasComparacao
             dgCandidaturas.Rows.Clear()
             ' Enabled even if the course has no applicants; PodeContinuar still requires at least
             ' one ticked row.
-            btnComprar.Enabled = True
+            btnComparar.Enabled = True
             Dim idEscola As Object = cmbEscolas.SelectedValue
             Dim curso As Object = cmbCurso.SelectedValue
             Dim idAnoCurricular As Integer = _idAno

@@ -10,7 +10,7 @@ Imports System.Configuration
 Public Class SharedFunctions
     ''' <summary>
     ''' These values are shared across the whole process and are filled together by
-    ''' TryFieldSharedInfo. JaPreencheuDados is True only after a full fill.
+    ''' TryFillSharedInfo. JaPreencheuDados is True only after a full fill.
     ''' </summary>
     Private Shared UrlCentral As String
     Private Shared ApiKeyCentral As String
@@ -57,7 +57,7 @@ Public Class SharedFunctions
             Return String.IsNullOrWhiteSpace(UrlCentral)
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return String.IsNullOrWhiteSpace(UrlCentral)
     End Function
 
@@ -67,7 +67,7 @@ Public Class SharedFunctions
             Return UrlCentral
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return UrlCentral
     End Function
     Public Shared Function GetApiKeyCentral() As String
@@ -76,7 +76,7 @@ Public Class SharedFunctions
             Return ApiKeyCentral
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return ApiKeyCentral
     End Function
     Public Shared Function GetCodMunicipio() As Integer
@@ -85,7 +85,7 @@ Public Class SharedFunctions
             Return CodMunicipio
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return CodMunicipio
     End Function
 
@@ -94,7 +94,7 @@ Public Class SharedFunctions
             Return NomeMunicipio
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return NomeMunicipio
     End Function
     Public Shared Function GetCodAgrupamento() As Integer
@@ -103,7 +103,7 @@ Public Class SharedFunctions
             Return CodAgrupamento
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return CodAgrupamento
     End Function
 
@@ -112,7 +112,7 @@ Public Class SharedFunctions
             Return AnoLetivoCentral
         End If
 
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
         Return AnoLetivoCentral
     End Function
 
@@ -120,10 +120,10 @@ Public Class SharedFunctions
     ''' Reloads even when the values are already cached.
     ''' </summary>
     Public Shared Sub ForceRefresh()
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
     End Sub
 
-    Private Shared Sub TryFieldSharedInfo()
+    Private Shared Sub TryFillSharedInfo()
         ' The flag is cleared first, so a load that throws or finds no endpoint leaves the getters
         ' retrying on their next call.
         JaPreencheuDados = False

@@ -6,7 +6,7 @@ Imports Gizmox.WebGUI.Common.Resources
 Imports InovarSisoDal.CentralCandidaturas
 Imports CentralMatriculas
 
-' The jobs of MenuCM's "Opções" combo and of its "Candidatura manual" button, through MenuCM's own handlers
+' The actions of MenuCM's "Opções" combo and of its "Candidatura manual" button, through MenuCM's own handlers
 ' and the forms they open, against the database and the central server replacement, with the schools,
 ' pupils and applications each test makes.
 Public Class OpcoesTests
@@ -301,7 +301,7 @@ Public Class OpcoesTests
         Dim dg = Ctl(Of SWF.DataGridView)(f, "dgCandidaturas")
         Assert.Equal(2, dg.Rows.Count)
         Linhas(dg).ForEach(Sub(r) r.Cells("colSelCan").Value = True)
-        Clica(f, "btnComprar")
+        Clica(f, "btnComparar")
 
         Dim tabela = Ctl(Of SWF.DataGridView)(Aberta(Of JComparadorCandidaturas)(), "dgComparador")
         Assert.Equal({"Ana Compara", "Bia Compara"}, tabela.Columns.Cast(Of SWF.DataGridViewColumn).Skip(1).Select(Function(c) c.HeaderText).OrderBy(Function(x) x))

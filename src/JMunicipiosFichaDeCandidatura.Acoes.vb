@@ -348,19 +348,19 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
     Private Sub GereCondicional()
         Dim jaExisteAno1 = candidatura.LinhasCandidatura.Any(Function(x) x.AnoCurricular = 1)
-        Dim codAgrupamento = EnsinoBasico.Utils.CInteger(cmbAgrupamento.SelectedValue) = SharedFunctions.GetCodAgrupamento()
+        Dim mesmoAgrupamento = EnsinoBasico.Utils.CInteger(cmbAgrupamento.SelectedValue) = SharedFunctions.GetCodAgrupamento()
         Dim idade = (New UtilService).CalculaIdade(candidatura.DataNascimento, New DateTime(SharedFunctions.GetAnoLetivoCentral(), 9, 15))
-        Dim idadeInicoAnoLetivo = (New UtilService).CalculaIdade(candidatura.DataNascimento, New DateTime(SharedFunctions.GetAnoLetivoCentral() + 1, 1, 1))
+        Dim idadeEm1Janeiro = (New UtilService).CalculaIdade(candidatura.DataNascimento, New DateTime(SharedFunctions.GetAnoLetivoCentral() + 1, 1, 1))
         Dim visibilidadeCondicional = False
         ' The year-1 conditional button stays hidden if the application has exactly six lines,
         ' already has a year-1 line, or the selected group is not the session's group.
         If candidatura.LinhasCandidatura.Count <> 6 Then
             If Not jaExisteAno1 Then
-                If codAgrupamento Then
+                If mesmoAgrupamento Then
                     ' The button appears only when the age at 15 September of the central school
                     ' year is 5 and the age at 1 January of the following year differs from it.
                     ' For example, 5 and then 6 shows it, while 5 and 5 keeps it hidden.
-                    If idade = 5 AndAlso idade <> idadeInicoAnoLetivo Then
+                    If idade = 5 AndAlso idade <> idadeEm1Janeiro Then
                         visibilidadeCondicional = True
                     End If
                 End If
@@ -374,7 +374,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
             candidatura.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento())
         btCondicionalSecundario.Visible = False
         If existeNivelSecundario Then
-            If codAgrupamento AndAlso candidatura.Processo > 0 Then
+            If mesmoAgrupamento AndAlso candidatura.Processo > 0 Then
                 Dim ultimoCurso = CodigoCursoDaLinha(CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo))
                 ' The button shows only while no line in one of the session's groups already has
                 ' that course.

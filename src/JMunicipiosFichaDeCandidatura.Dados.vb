@@ -68,7 +68,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         Me.txtNomeAluno.Text = candidatura.NomeAluno
 
         ' 1900-01-01 means no birth date stored; today's date is shown instead.
-        txtDtnNascimento.Text = If(candidatura.DataNascimento <> New Date(1900, 1, 1), CDate(candidatura.DataNascimento).ToLocalTime().ToString("dd-MM-yyyy"), Dates.To_ddmmyyyy_ZeroPadded(Date.Now))
+        txtDtnNascimento.Text = If(candidatura.DataNascimento <> New Date(1900, 1, 1), candidatura.DataNascimento.ToLocalTime().ToString("dd-MM-yyyy"), Dates.To_ddmmyyyy_ZeroPadded(Date.Now))
         Me.txtMoradaAluno.Text = candidatura.MoaradaAluno
         ' "0000-000" means no postal code and is shown blank, as for the guardian addresses below.
         Me.txtCodPostalAluno.Text = If(candidatura.CodigoPostalAluno = "0000-000", "", candidatura.CodigoPostalAluno)
@@ -201,10 +201,10 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
         Dim codAgrupamento = GetCodAgrupamento()
         ' Nothing when no line has preference 1, which skips the first branch.
-        Dim codEscolaLinha1 = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = 1)?.CodigoAgrupamento
+        Dim codAgrupamentoLinha1 = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = 1)?.CodigoAgrupamento
 
         Dim linhaPrincipal = candidatura.LinhasCandidatura.OrderBy(Function(x) x.OrdemPreferencia).FirstOrDefault(Function(x) SharedFunctions.ListaAgrupamentos().Contains(x.CodigoAgrupamento))
-        If CentralPermiteEdicao AndAlso candidatura.ImportadaDoPortal AndAlso codEscolaLinha1.HasValue AndAlso codAgrupamento = codEscolaLinha1 Then
+        If CentralPermiteEdicao AndAlso candidatura.ImportadaDoPortal AndAlso codAgrupamentoLinha1.HasValue AndAlso codAgrupamento = codAgrupamentoLinha1 Then
             'atraves portal e agrupamento é o mesmo da primeira opção
             EditaCamposExtra = True
 
@@ -279,24 +279,24 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     Private Sub dgEscolas_CellClick(sender As Object, e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dgEscolas.CellClick
         If e.RowIndex < 0 Then Exit Sub
 
-        Dim tv = DirectCast(dgEscolas.Rows(e.RowIndex).Tag, CandidaturaLinha)
+        Dim linha = DirectCast(dgEscolas.Rows(e.RowIndex).Tag, CandidaturaLinha)
 
-        If tv IsNot Nothing AndAlso e.ColumnIndex = dgtImagem.Index Then
+        If linha IsNot Nothing AndAlso e.ColumnIndex = dgtImagem.Index Then
 
-            If tv.CodigoAgrupamento = GetCodAgrupamento() Then
+            If linha.CodigoAgrupamento = GetCodAgrupamento() Then
                 Dim win = New JMunicipiosInserirEscolaCandidatura() With {
                                     .PodeEditar = CentralPermiteEdicao,
                                     .ImportadaDoPortal = candidatura.ImportadaDoPortal,
-                                    .ordemMenor = candidatura.LinhasCandidatura.Where(Function(x) x.OrdemPreferencia < tv.OrdemPreferencia).ToList()
+                                    .ordemMenor = candidatura.LinhasCandidatura.Where(Function(x) x.OrdemPreferencia < linha.OrdemPreferencia).ToList()
                                 }
 
-                win.PopulateForm(tv, candidatura)
+                win.PopulateForm(linha, candidatura)
                 AddHandler win.AtualizaDados, AddressOf AtualizaDados
                 win.ShowDialog()
 
-            ElseIf Not SharedFunctions.ListaAgrupamentos().Contains(tv.CodigoAgrupamento) Then
+            ElseIf Not SharedFunctions.ListaAgrupamentos().Contains(linha.CodigoAgrupamento) Then
                 Dim win = New JSinalizarNaoColocado
-                win.Populate(AddressOf AtualizaDados, tv)
+                win.Populate(AddressOf AtualizaDados, linha)
                 win.ShowDialog()
             End If
 

@@ -108,9 +108,9 @@ Partial Public Class JMunicipiosFichaDeCandidatura
                         l.Disciplinas(),
                         BoolToPT(l.FrequentouIpssDaArea),
                         GetStatusIrmaos(l),
-                        BoolToPT(l.SitInfluenciaMoradaResidenciaEncEduc = 1),
-                        BoolToPT(l.SitInfluenciaMoradaTrabalhoEncEduc = 1),
-                        BoolToPT(l.SitInfluenciaMoradaAluno = 1),
+                        BoolToPT(l.SitInfluenciaMoradaResidenciaEncEduc = SitsInfluencia.Influencia),
+                        BoolToPT(l.SitInfluenciaMoradaTrabalhoEncEduc = SitsInfluencia.Influencia),
+                        BoolToPT(l.SitInfluenciaMoradaAluno = SitsInfluencia.Influencia),
                         BoolToPT(l.ColocadaPorForcaMaior)
                     )
 

@@ -1,7 +1,7 @@
 Imports RestSharp
 
 
-Public Module CenctralExt
+Public Module CentralExt
 
     ''' <summary>
     ''' Adds the three headers every central request carries. Their values come from the cached

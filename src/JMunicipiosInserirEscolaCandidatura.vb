@@ -63,7 +63,7 @@ Public Class JMunicipiosInserirEscolaCandidatura
         '-----------------------------------------------------------------------------------------------------
         If candidatura.AnosFreqIrmaos IsNot Nothing Then
             ' Only runs when the stored years are not Nothing; otherwise the tags stay unset until
-            ' RecebeIrmanos fills them.
+            ' RecebeIrmaos fills them.
             Dim anos As List(Of String) = candidatura.AnosFreqIrmaos.Split(","c).ToList
             For Each ctrl As Control In FlowLayoutPanel1.Controls
                 Dim ck = TryCast(ctrl, CheckBox)
@@ -178,18 +178,18 @@ Public Class JMunicipiosInserirEscolaCandidatura
         dados.CodigoAgrupamento = CInt(cmbAgrupamento.SelectedValue)
         ' There is no sibling checkbox; the flag is true when a name is typed or any year is
         ' ticked.
-        Dim botaoTemConteudo = (Not String.IsNullOrEmpty(txtNomeIrmao.Text.Trim) OrElse Not String.IsNullOrEmpty(s))
+        Dim temIrmaoNaEscola = (Not String.IsNullOrEmpty(txtNomeIrmao.Text.Trim) OrElse Not String.IsNullOrEmpty(s))
         dados.AnosEscolariedadeDosIrmaos = s
         dados.NomeDosIrmaos = txtNomeIrmao.Text
         dados.IPSS = ckbIPSS.Checked
-        dados.TemIrmaoNaEscola = botaoTemConteudo
+        dados.TemIrmaoNaEscola = temIrmaoNaEscola
         dados.ProcessosDosIrmaos = candidatura.ProcessosDosIrmaos
         dados.DisciplinasDeOpcaoSuportadas = ckbCobreAsOfertas.Checked
         dados.IntegraUnidadeELI = ckbELI.Checked
         dados.Disciplinas = candidatura.DisciplinasDesejadas
 
         ' The local line is updated before the service replies, whatever the result.
-        candidatura.TemIrmaosNaEscola = botaoTemConteudo
+        candidatura.TemIrmaosNaEscola = temIrmaoNaEscola
         candidatura.AnosFreqIrmaos = s
         candidatura.NomesIrmaos = txtNomeIrmao.Text
         candidatura.FrequentouIpssDaArea = ckbIPSS.Checked
@@ -264,14 +264,14 @@ Public Class JMunicipiosInserirEscolaCandidatura
     ''' </summary>
     Private Sub btPesquisa_Click(sender As Object, e As EventArgs) Handles btPesquisa.Click, Panel1.Click
         Using popup = New JPesquisaIrmaos()
-            popup.Populate(cab, candidatura, AddressOf RecebeIrmanos)
+            popup.Populate(cab, candidatura, AddressOf RecebeIrmaos)
             popup.ShowDialog()
         End Using
     End Sub
 
-    Private Sub RecebeIrmanos(irmanos As List(Of Irmao))
-        txtNomeIrmao.Text = String.Join("; ", irmanos.Select(Function(x) x.Nome))
-        Dim anos = irmanos.Select(Function(x) x.Ano).ToList
+    Private Sub RecebeIrmaos(irmaos As List(Of Irmao))
+        txtNomeIrmao.Text = String.Join("; ", irmaos.Select(Function(x) x.Nome))
+        Dim anos = irmaos.Select(Function(x) x.Ano).ToList
         For Each ctrl As Control In FlowLayoutPanel1.Controls
             Dim ck = TryCast(ctrl, CheckBox)
             If Not ck Is Nothing Then
@@ -287,6 +287,6 @@ Public Class JMunicipiosInserirEscolaCandidatura
             End If
         Next
         ' Replaces the previous sibling process list; EnviaDados sends it unchanged.
-        candidatura.ProcessosDosIrmaos = irmanos.Select(Function(x) x.Processo).ToList
+        candidatura.ProcessosDosIrmaos = irmaos.Select(Function(x) x.Processo).ToList
     End Sub
 End Class

@@ -52,7 +52,7 @@ Public Class AlunosQueSaemController
 
         ' OutroDocIdent holds only the first 8 characters and OutroDocIdentX the full value. Both
         ' turn a null into an empty string, so the later comparisons never see null.
-        Dim ia = DALIDENT.DB.Select(DALIDENT.IdentAluno.Columns.Pk_IdentAluno, DALIDENT.IdentAluno.Columns.Id_TipoDocIdent,
+        Dim identificacoes = DALIDENT.DB.Select(DALIDENT.IdentAluno.Columns.Pk_IdentAluno, DALIDENT.IdentAluno.Columns.Id_TipoDocIdent,
                                     "substring(isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", ''), 1, 8) OutroDocIdent",
                                     "isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", '') OutroDocIdentX",
                                     DALIDENT.IdentAluno.Columns.NumeroProcesso, DALIDENT.IdentAluno.Columns.Nome, DALIDENT.IdentAluno.Columns.NFiscal).
@@ -71,15 +71,15 @@ Public Class AlunosQueSaemController
                                             .codigoAgrupamento = SharedFunctions.GetCodAgrupamento,
                                             .anoCurricular = idAno, .lNifs = New List(Of String)}
 
-        For Each tel In ia
+        For Each ident In identificacoes
             ' Types 1 and 5 are sent as prefix plus the 8-character value, for example "CC " &
             ' "12345678". Other types are sent with the full value.
-            If tel.Id_TipoDocIdent.IsIn({1, 5}) Then
-                prepData.lNifs.Add(tiposIdentificacao(tel.Id_TipoDocIdent) & tel.OutroDocIdent)
+            If ident.Id_TipoDocIdent.IsIn({1, 5}) Then
+                prepData.lNifs.Add(tiposIdentificacao(ident.Id_TipoDocIdent) & ident.OutroDocIdent)
             Else
                 ' Types with no entry in tiposIdentificacao are sent with no prefix, just the bare
                 ' document value.
-                prepData.lNifs.Add(tiposIdentificacao.Try(tel.Id_TipoDocIdent, "") & tel.OutroDocIdentX)
+                prepData.lNifs.Add(tiposIdentificacao.Try(ident.Id_TipoDocIdent, "") & ident.OutroDocIdentX)
             End If
         Next
 
@@ -106,10 +106,10 @@ Public Class AlunosQueSaemController
         ' Processo is positive.
         Dim prCentral = cabCentral.Where(Function(x) x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") And x.Processo > 0).Select(Function(x) x.Processo).Distinct.ToList
 
-        Dim alunosQueSai = ia.Where(Function(x) noCentral.Any(Function(n) Me.CheckId(n, x.OutroDocIdentX, x.OutroDocIdent))).Select(Function(x) x.Pk_IdentAluno).ToList
+        Dim alunosQueSai = identificacoes.Where(Function(x) noCentral.Any(Function(n) Me.CheckId(n, x.OutroDocIdentX, x.OutroDocIdent))).Select(Function(x) x.Pk_IdentAluno).ToList
         ' A student matched both by document and by process number appears twice here. That only
         ' repeats a value in the IN list below.
-        alunosQueSai.AddRange(ia.Where(Function(x) prCentral.Contains(x.NumeroProcesso)).Select(Function(x) x.Pk_IdentAluno).ToList)
+        alunosQueSai.AddRange(identificacoes.Where(Function(x) prCentral.Contains(x.NumeroProcesso)).Select(Function(x) x.Pk_IdentAluno).ToList)
 
 
         ' Returning early avoids building an empty IN filter.
@@ -131,7 +131,7 @@ Public Class AlunosQueSaemController
             Dim desTurma = DataRows.Try(dr, DALENSINOBASICO.Turma.Columns.Designacao)
             Dim idEsc = DataRows.Try(dr, DALENSINOBASICO.Turma.Columns.Fk_Escola, 0)
 
-            Dim aluno = ia.Find(Function(x) x.Pk_IdentAluno = idAluno)
+            Dim aluno = identificacoes.Find(Function(x) x.Pk_IdentAluno = idAluno)
 
 
             ret.Add(New AlunoQueSai With {

@@ -331,7 +331,7 @@ Public Class CandidaturasController
         'remover influencia de todas as escolas do agrupamento
 
         Dim escolasDoAgrupamento = (From c In candidatura.LinhasCandidatura
-                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaResidenciaEncEduc = 1
+                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaResidenciaEncEduc = SitsInfluencia.Influencia
                                     Select c.CodigoEscola).ToList
 
         Dim todoValido = True
@@ -354,7 +354,7 @@ Public Class CandidaturasController
 
         'remover influencia de todas as escolas do agrupamento
         Dim escolasDoAgrupamento = (From c In candidatura.LinhasCandidatura
-                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaTrabalhoEncEduc = 1
+                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaTrabalhoEncEduc = SitsInfluencia.Influencia
                                     Select c.CodigoEscola).ToList
 
         Dim todoValido = True
@@ -377,7 +377,7 @@ Public Class CandidaturasController
 
         'remover influencia de todas as escolas do agrupamento
         Dim escolasDoAgrupamento = (From c In candidatura.LinhasCandidatura
-                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaAluno = 1
+                                    Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.AnoCurricular = idAno AndAlso c.SitInfluenciaMoradaAluno = SitsInfluencia.Influencia
                                     Select c.CodigoEscola).ToList
 
         Dim todoValido = True
@@ -394,11 +394,11 @@ Public Class CandidaturasController
         ' Unlike the removal above, this local reset ignores the year. Lines of other years in the
         ' group with status 1 are set to NI here without any request to the central.
         Dim linhasDoAgrupamento = (From c In candidatura.LinhasCandidatura
-                  Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.SitInfluenciaMoradaAluno = 1
+                  Where c.CodigoAgrupamento = codigoAgrupamento AndAlso c.CodigoEscola <> codigoEscolaParaArea AndAlso c.SitInfluenciaMoradaAluno = SitsInfluencia.Influencia
                   Select c).ToList
 
-        For Each _escola In linhasDoAgrupamento
-            _escola.SitInfluenciaMoradaAluno = SitsInfluencia.NI
+        For Each linha In linhasDoAgrupamento
+            linha.SitInfluenciaMoradaAluno = SitsInfluencia.NI
         Next
 
 
@@ -409,8 +409,8 @@ Public Class CandidaturasController
     Public Function SetAreaInfluenciaResidenciaEE(codigoEscola As Integer, idAno As Integer, candidatura As CandidaturaCab) As Boolean
         ' idAno goes as AnoCurricular and its converted level as nivel. The claim and removal
         ' requests send nivel 0.
-        Dim anocurricular = ConverteAnosEmNivel(idAno)
-        Dim response = EnviaPedidoAreaInfluencia("/api/areasinfluencia/SetAreaInfluenciaResidenciaEE", codigoEscola, candidatura.NumeroDeIdentificacao, candidatura.AnoLetivo, idAno, anocurricular)
+        Dim nivel = ConverteAnosEmNivel(idAno)
+        Dim response = EnviaPedidoAreaInfluencia("/api/areasinfluencia/SetAreaInfluenciaResidenciaEE", codigoEscola, candidatura.NumeroDeIdentificacao, candidatura.AnoLetivo, idAno, nivel)
 
         If response Then
             ' Updates every line for that school, whatever its year.
@@ -447,8 +447,8 @@ Public Class CandidaturasController
     End Function
 
     Public Function SetAreaInfluenciaResidenciaAluno(codigoEscola As Integer, idAno As Integer, ByRef candidatura As CandidaturaCab) As Boolean
-        Dim anoCurricular = ConverteAnosEmNivel(idAno)
-        Dim result = EnviaPedidoAreaInfluencia("/api/areasinfluencia/SetAreaInfluenciaResidenciaAluno", codigoEscola, candidatura.NumeroDeIdentificacao, candidatura.AnoLetivo, idAno, anoCurricular)
+        Dim nivel = ConverteAnosEmNivel(idAno)
+        Dim result = EnviaPedidoAreaInfluencia("/api/areasinfluencia/SetAreaInfluenciaResidenciaAluno", codigoEscola, candidatura.NumeroDeIdentificacao, candidatura.AnoLetivo, idAno, nivel)
 
         If result Then
             candidatura.LinhasCandidatura.ForEach(Sub(x)

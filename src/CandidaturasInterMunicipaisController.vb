@@ -110,9 +110,9 @@ Public Class CandidaturasInterMunicipaisController
     ''' agrupamento, e.g. order 2 outside the municipality and order 3 here.
     ''' </summary>
     Private Sub ProcessaEntrada(ByVal candidatura As CandidaturaCab, ByVal linhaExtraMunicipal As CandidaturaLinha)
-        Dim linBefore As CandidaturaLinha = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = linhaExtraMunicipal.OrdemPreferencia + 1)
+        Dim linSeguinte As CandidaturaLinha = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = linhaExtraMunicipal.OrdemPreferencia + 1)
 
-        If linBefore Is Nothing OrElse linBefore.CodigoAgrupamento <> CodigoAgrupamento Then
+        If linSeguinte Is Nothing OrElse linSeguinte.CodigoAgrupamento <> CodigoAgrupamento Then
             Exit Sub
         End If
 
@@ -126,8 +126,8 @@ Public Class CandidaturasInterMunicipaisController
     ''' agrupamento. The same line can land in both lists.
     ''' </summary>
     Private Sub ProcessaSaida(ByVal candidatura As CandidaturaCab, ByVal linhaExtraMunicipal As CandidaturaLinha)
-        Dim linAfter As CandidaturaLinha = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = linhaExtraMunicipal.OrdemPreferencia - 1)
-        If linAfter Is Nothing OrElse linAfter.CodigoAgrupamento <> CodigoAgrupamento Then
+        Dim linAnterior As CandidaturaLinha = candidatura.LinhasCandidatura.Find(Function(x) x.OrdemPreferencia = linhaExtraMunicipal.OrdemPreferencia - 1)
+        If linAnterior Is Nothing OrElse linAnterior.CodigoAgrupamento <> CodigoAgrupamento Then
             Exit Sub
         End If
 

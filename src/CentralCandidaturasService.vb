@@ -341,7 +341,7 @@ Public Class CentralCandidaturasService
                                                       escolasAgrupamento As Dictionary(Of Integer, Escolas_Misi)) _
         As List(Of Tuple(Of Boolean, String, InovarSisoDal.CentralCandidaturas.CandidaturaCab))
 
-        ' Level 2 is handled as 1 from here on. CriaEscolaParaAlunoInterno2 folds it into
+        ' Level 2 is handled as 1 from here on. CriaEscolaParaAlunoInterno folds it into
         ' pre-school anyway, and the missing-averbamento check below skips level 1.
         If codAno = 2 Then
             codAno = 1
@@ -428,7 +428,7 @@ Public Class CentralCandidaturasService
                 ' Every Fk_Aluno in qMatAlunos must have an IdentAluno row, because the first
                 ' match is indexed directly here.
                 Dim nasc = DataRows.Try(Of DateTime)(lDadosIdent(0), "Nascimento", DateTime.Now)
-                Dim idAnoCurricuar As Integer = DataRows.Try(dr, "Fk_Nivel", 0)
+                Dim idAnoCurricular As Integer = DataRows.Try(dr, "Fk_Nivel", 0)
 
                 ' Pupils applying for 1.º ano (5) who are under six at 15 September of the new
                 ' school year get no application at all.
@@ -441,19 +441,19 @@ Public Class CentralCandidaturasService
                     If Not escolasAgrupamento.ContainsKey(idEscola) Then Continue For
                     Dim escolaMisi As Escolas_Misi = escolasAgrupamento(idEscola)
 
-                    Dim nanomejar = New CandidaturaCab
+                    Dim novaCandidatura = New CandidaturaCab
 
-                    nanomejar.CodigoAgrupamentoMISIEnvio = codAgrupamento
-                    nanomejar.ImportadaDoPortal = False
-                    nanomejar.NeeCei = DataRows.Try(Of Boolean)(dr, "CEI", False)
-                    nanomejar.NeeReduzTurma = DataRows.Try(dr, "ReduzTurma", 0) = 1
+                    novaCandidatura.CodigoAgrupamentoMISIEnvio = codAgrupamento
+                    novaCandidatura.ImportadaDoPortal = False
+                    novaCandidatura.NeeCei = DataRows.Try(Of Boolean)(dr, "CEI", False)
+                    novaCandidatura.NeeReduzTurma = DataRows.Try(dr, "ReduzTurma", 0) = 1
                     ' The application is for the year after the enrolment being renewed.
-                    ' CriaEscolaParaAlunoInterno2 receives this +1 value and subtracts 1 again for
+                    ' CriaEscolaParaAlunoInterno receives this +1 value and subtracts 1 again for
                     ' its age checks.
-                    nanomejar.AnoLetivo = anoLetivo + 1
-                    nanomejar.CodigoEscolaAnoAnterior = escolaMisi.Cod_Escola
-                    nanomejar.CodigoAgrupamentoAnoAnterior = codAgrupamento
-                    nanomejar.IdExterno = DataRows.Try(dr, "fk_aluno", 0)
+                    novaCandidatura.AnoLetivo = anoLetivo + 1
+                    novaCandidatura.CodigoEscolaAnoAnterior = escolaMisi.Cod_Escola
+                    novaCandidatura.CodigoAgrupamentoAnoAnterior = codAgrupamento
+                    novaCandidatura.IdExterno = DataRows.Try(dr, "fk_aluno", 0)
 
                     ' These are two-letter prefixes keyed by Id_TipoDocIdent. Each already carries
                     ' the space that separates it from the number.
@@ -481,17 +481,17 @@ Public Class CentralCandidaturasService
                         End If
 
 
-                        nanomejar.NomeAluno = DataRows.Try(Of String)(lDadosIdent(0), "Nome", "")
-                        nanomejar.MoaradaAluno = DataRows.Try(Of String)(lDadosIdent(0), "Residencia", "")
+                        novaCandidatura.NomeAluno = DataRows.Try(Of String)(lDadosIdent(0), "Nome", "")
+                        novaCandidatura.MoaradaAluno = DataRows.Try(Of String)(lDadosIdent(0), "Residencia", "")
 
                         Dim cp = loader.GetCodigoPostal(DataRows.Try(lDadosIdent(0), "Id_Codigo_Postal", 0))
                         ' Postcodes are sent as "NNNN-NNN", built from the two stored parts.
-                        nanomejar.CodigoPostalAluno = cp.Codigo4Dig & "-" & cp.Codigo3Dig
-                        nanomejar.LocalidadeAluno = cp.Localidade
-                        nanomejar.DataNascimento = DataRows.Try(Of DateTime)(lDadosIdent(0), "Nascimento", Date.Now)
-                        nanomejar.Processo = DataRows.Try(lDadosIdent(0), "NumeroProcesso", 0)
+                        novaCandidatura.CodigoPostalAluno = cp.Codigo4Dig & "-" & cp.Codigo3Dig
+                        novaCandidatura.LocalidadeAluno = cp.Localidade
+                        novaCandidatura.DataNascimento = DataRows.Try(Of DateTime)(lDadosIdent(0), "Nascimento", Date.Now)
+                        novaCandidatura.Processo = DataRows.Try(lDadosIdent(0), "NumeroProcesso", 0)
 
-                        nanomejar.NumeroDeIdentificacao = docId
+                        novaCandidatura.NumeroDeIdentificacao = docId
                     End If
 
                     ' Procurar os dados do EE
@@ -502,12 +502,12 @@ Public Class CentralCandidaturasService
                     ' questionnaire data below overwrites them whenever it has a postcode or
                     ' address, so this order decides which source wins.
                     If (lEE.Count > 0) Then
-                        nanomejar.NomeEncEduc = DataRows.Try(Of String)(lEE(0), "nomeEE", "")
-                        nanomejar.MoaradaResidenciaEncEduc = DataRows.Try(Of String)(lEE(0), "MoradaEER", "")
+                        novaCandidatura.NomeEncEduc = DataRows.Try(Of String)(lEE(0), "nomeEE", "")
+                        novaCandidatura.MoaradaResidenciaEncEduc = DataRows.Try(Of String)(lEE(0), "MoradaEER", "")
 
                         Dim cp2 = loader.GetCodigoPostal(DataRows.Try(lEE(0), "CodPostalEER", 0))
-                        nanomejar.CodigoPostalResidenciaEncEduc = cp2.Codigo4Dig & "-" & cp2.Codigo3Dig
-                        nanomejar.LocalidadeResidenciaEncEduc = cp2.Localidade
+                        novaCandidatura.CodigoPostalResidenciaEncEduc = cp2.Codigo4Dig & "-" & cp2.Codigo3Dig
+                        novaCandidatura.LocalidadeResidenciaEncEduc = cp2.Localidade
 
 
                     End If
@@ -520,28 +520,28 @@ Public Class CentralCandidaturasService
                         ' and locality "Vila".
                         Dim aux As String = DaCodigoPostal(dadosEE.CodPostalTrabalho)
                         If Not String.IsNullOrWhiteSpace(aux) Then
-                            nanomejar.CodigoPostalTrabalhoEncEduc = aux
+                            novaCandidatura.CodigoPostalTrabalhoEncEduc = aux
                         End If
 
                         If Not String.IsNullOrWhiteSpace(aux) Then
-                            nanomejar.LocalidadeTrabalhoEncEduc = dadosEE.CodPostalTrabalho.Replace(aux, "").Trim()
+                            novaCandidatura.LocalidadeTrabalhoEncEduc = dadosEE.CodPostalTrabalho.Replace(aux, "").Trim()
                         End If
 
                         If Not String.IsNullOrWhiteSpace(dadosEE.MoradaTrabalho) Then
-                            nanomejar.MoaradaTrabalhoEncEduc = dadosEE.MoradaTrabalho
+                            novaCandidatura.MoaradaTrabalhoEncEduc = dadosEE.MoradaTrabalho
                         End If
 
                         aux = DaCodigoPostal(dadosEE.CodPostal)
                         If Not String.IsNullOrWhiteSpace(aux) Then
-                            nanomejar.CodigoPostalResidenciaEncEduc = aux
+                            novaCandidatura.CodigoPostalResidenciaEncEduc = aux
                         End If
 
                         If Not String.IsNullOrWhiteSpace(aux) Then
-                            nanomejar.LocalidadeResidenciaEncEduc = dadosEE.CodPostal.Replace(aux, "").Trim()
+                            novaCandidatura.LocalidadeResidenciaEncEduc = dadosEE.CodPostal.Replace(aux, "").Trim()
                         End If
 
                         If Not String.IsNullOrWhiteSpace(dadosEE.Morada) Then
-                            nanomejar.MoaradaResidenciaEncEduc = dadosEE.Morada
+                            novaCandidatura.MoaradaResidenciaEncEduc = dadosEE.Morada
                         End If
 
                     End If
@@ -550,13 +550,13 @@ Public Class CentralCandidaturasService
                     Dim pKMatricula = DataRows.Try(dr, "PK_Matricula", 0)
                     Dim averbamento = DataRows.Try(dr, "Averb")
 
-                    nanomejar.CodAnoAnterior = idAnoCurricuar
+                    novaCandidatura.CodAnoAnterior = idAnoCurricular
 
                     ' Any outcome other than the three passing ones, including an empty
                     ' averbamento, marks the pupil as repeating. This decides promotion in
-                    ' CriaEscolaParaAlunoInterno2.
-                    nanomejar.Repetente = (Not averbamento.IsIn("Progride", "Aprovado", "Transita"))
-                    nanomejar.LinhasCandidatura.RemoveAll(Function(l) l.OrdemPreferencia = 1)
+                    ' CriaEscolaParaAlunoInterno.
+                    novaCandidatura.Repetente = (Not averbamento.IsIn("Progride", "Aprovado", "Transita"))
+                    novaCandidatura.LinhasCandidatura.RemoveAll(Function(l) l.OrdemPreferencia = 1)
 
 
                     ' Course precedence, where the last assignment wins: first the enrolment's
@@ -584,9 +584,9 @@ Public Class CentralCandidaturasService
                     End If
 
 
-                    Dim nl = CriaEscolaParaAlunoInterno2(codAno, nanomejar.Repetente, escolaMisi, codAgrupamento, pKMatricula, nanomejar.DataNascimento, nanomejar.AnoLetivo, idCurso)
+                    Dim nl = CriaEscolaParaAlunoInterno(codAno, novaCandidatura.Repetente, escolaMisi, codAgrupamento, pKMatricula, novaCandidatura.DataNascimento, novaCandidatura.AnoLetivo, idCurso)
 
-                    nanomejar.LinhasCandidatura.Add(nl)
+                    novaCandidatura.LinhasCandidatura.Add(nl)
 
                     Dim apt As Boolean = True
                     Dim obs As String = ""
@@ -600,7 +600,7 @@ Public Class CentralCandidaturasService
                     End If
 
 
-                    result.Add(Tuple.Create(apt, obs, nanomejar))
+                    result.Add(Tuple.Create(apt, obs, novaCandidatura))
                 End If
             Next
 
@@ -1230,13 +1230,13 @@ Public Class CentralCandidaturasService
         '-----------------------------------------------------------------------------------------------
         ' Cursos artísticos
 
-        For Each anoCurrucular As Integer In {14, 15, 16}
+        For Each anoCurricular As Integer In {14, 15, 16}
 
             For Each curso As Integer In
                 New Integer() {340, 341, 342, 343, 344, 345, 346, 347, 639, 640, 641, 642, 643, 644, 645, 646}
                 ' Artistic courses, in both of their code ranges, get only Educação Moral e
                 ' Religiosa in every secondary year.
-                result.Add(Tuple.Create(curso, anoCurrucular, "Educação Moral e Religiosa"))
+                result.Add(Tuple.Create(curso, anoCurricular, "Educação Moral e Religiosa"))
             Next
 
         Next
@@ -1315,7 +1315,7 @@ Public Class CentralCandidaturasService
     ''' group, the curricular year and course for the target year, and the desired subjects. FK_Ano
     ''' is the current level. anoLetivo is the year being applied for.
     ''' </summary>
-    Public Shared Function CriaEscolaParaAlunoInterno2(
+    Public Shared Function CriaEscolaParaAlunoInterno(
                             FK_Ano As Integer, Repetente As Boolean, escolaMisi As Escolas_Misi, codigoAgrupamento As Integer,
                             pkMAtricula As Integer, dataNAscimento As Date, anoLetivo As Integer,
                             codigoInternoCurso As Integer) _
@@ -1453,12 +1453,12 @@ Public Class CentralCandidaturasService
 
             ' CursosPorAno returns an empty list for values outside 1, 2 and 5–16. In that case
             ' the (0) index throws.
-            Dim anoAnteiror =
+            Dim cursoDoAno =
                     CursosPorAno(val) _
                         (0)
 
-            result.CodigoCurso = anoAnteiror.Item1
-            result.NomeCurso = anoAnteiror.Item2
+            result.CodigoCurso = cursoDoAno.Item1
+            result.NomeCurso = cursoDoAno.Item2
 
 
         End If
@@ -1500,7 +1500,7 @@ Public Class CentralCandidaturasService
     ''' </summary>
     Private Shared Function RetornaDisciplinas(disc1 As String, disc2 As String, disc3 As String) As String
 
-        Dim peles As String = ""
+        Dim nomesDisciplinas As String = ""
 
 
         ' determinar as disciplinas
@@ -1530,19 +1530,19 @@ Public Class CentralCandidaturasService
 
 
         If codD1 > 0 Then
-            peles = ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD1).NomeExtenso
+            nomesDisciplinas = ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD1).NomeExtenso
         End If
 
 
         If codD2 > 0 Then
-            peles = peles & "," & ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD2).NomeExtenso
+            nomesDisciplinas = nomesDisciplinas & "," & ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD2).NomeExtenso
         End If
 
 
         If codD3 > 0 Then
-            peles = peles & "," & ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD3).NomeExtenso
+            nomesDisciplinas = nomesDisciplinas & "," & ldiscs.FirstOrDefault(Function(d) d.Pk_Disciplina = codD3).NomeExtenso
         End If
-        Return peles
+        Return nomesDisciplinas
 
     End Function
 
@@ -1550,7 +1550,7 @@ Public Class CentralCandidaturasService
     ''' Folds alternative course codes onto the keys of Cursos. The groups 200–203, 613–616 and
     ''' 697–700 each map onto 278–281, though not in the same order. 639–646 map onto 340–347. Any
     ''' other code passes through unchanged and must already be in Cursos for
-    ''' CriaEscolaParaAlunoInterno2.
+    ''' CriaEscolaParaAlunoInterno.
     ''' </summary>
     Private Shared Function ConverteCodigoInternoCurso(codInterno As Integer) As Integer
 
@@ -1794,7 +1794,7 @@ Public Class CentralCandidaturasService
 
 
         Dim request As RestRequest = New RestRequest(url, Method.GET)
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         Dim response = client.Execute(request)
 
         Return New Tuple(Of String, Byte())(response.Headers.FirstOrDefault(Function(x) x.Name = "Name").Value _
@@ -1814,7 +1814,7 @@ Public Class CentralCandidaturasService
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest(url, Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddHeader("MyIdCandidaturaCab", idCand.ToString())
         request.AddHeader("MyFileName", fileName)
         request.AddFileBytes("RTP", file, fileName, "application/x-gzip")
@@ -1834,7 +1834,7 @@ Public Class CentralCandidaturasService
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest(url, Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         client.Execute(request)
 
     End Sub
@@ -1855,7 +1855,7 @@ Public Class CentralCandidaturasService
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest(APIUrl, Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddHeader("AnoLetivo", anoLetivo.ToString)
         request.AddHeader("loginInovar", username)
         request.AddJsonBody(jSONCandidaturas)
@@ -1884,7 +1884,7 @@ Public Class CentralCandidaturasService
         If SharedFunctions.CentralNaoConfigurada() Then _
             Throw New Exception("Central de Matricula não configurada.")
 
-        Dim apms As New ApagaCandidatura With {
+        Dim pedidoApagar As New ApagaCandidatura With {
                                         .AnoCurricular = anoCurricular,
                                         .AnoLetivo = anoLetivo,
                                         .CodigoAgrupamento = codigoAgrupamento,
@@ -1896,8 +1896,8 @@ Public Class CentralCandidaturasService
 
 
         Dim request = New RestRequest(Method.POST)
-        Dim strData As String = apms.ToJson
-        CenctralExt.AddCentralHeaders(request)
+        Dim strData As String = pedidoApagar.ToJson
+        CentralExt.AddCentralHeaders(request)
         request.AddHeader("accept", "application/json")
         request.AddParameter("application/json", strData, ParameterType.RequestBody)
 
@@ -1920,7 +1920,7 @@ Public Class CentralCandidaturasService
 
         Dim request = New RestRequest(Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddHeader("accept", "application/json")
         request.AddParameter("application/json", jSONPedido, ParameterType.RequestBody)
 
@@ -1939,7 +1939,7 @@ Public Class CentralCandidaturasService
 
         Dim request = New RestRequest(Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         client.Execute(request)
 
     End Sub
@@ -1958,7 +1958,7 @@ Public Class CentralCandidaturasService
         ' The payload is built with IdCandidatura and Propvalue. The response is not inspected.
         Dim strData As String = (New UpdatePropCandidatura() With {.IdCandidatura = idCandidaturaCab, .Propvalue = anotacao}).
             ToJson()
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddParameter("application/json", strData, ParameterType.RequestBody)
         client.Execute(request)
 
@@ -1982,7 +1982,7 @@ Public Class CentralCandidaturasService
                           ), Method.POST
             )
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         Dim response = client.Execute(request)
         If response Is Nothing OrElse String.IsNullOrEmpty(response.Content) Then
             Return Nothing
@@ -2028,9 +2028,9 @@ Public Class CentralCandidaturasService
     ''' </summary>
     Private Shared Function DevolveMatriculasBasico(anoLetivo As Integer, codAno As Integer) As DataTable
 
-        Dim nanos = {codAno}.ToList()
+        Dim niveis = {codAno}.ToList()
         If codAno = 1 Then
-            nanos = {1, 2, 3, 4}.ToList()
+            niveis = {1, 2, 3, 4}.ToList()
         End If
 
 
@@ -2052,15 +2052,13 @@ Public Class CentralCandidaturasService
         nquery = nquery & String.Format(" where AnoLectivo = {0} and Fk_SituacaoDaMatricula in (1, 4, 6) ", anoLetivo)
 
         If codAno = 1 Then
-            nquery = nquery & String.Format(" and Fk_Nivel in ({0})", nanos.ToCsv())
+            nquery = nquery & String.Format(" and Fk_Nivel in ({0})", niveis.ToCsv())
         Else
             nquery = nquery & String.Format(" and Fk_Nivel = {0}", codAno)
         End If
 
 
-        Dim result1 = SQL.Q(BdItem.ENSINOBASICO, nquery)
-
-        Return result1
+        Return SQL.Q(BdItem.ENSINOBASICO, nquery)
     End Function
 
 
@@ -2100,7 +2098,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest("/api/candidaturas/SendFiles", Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddHeader("AnoCurricular", anoCurricular.ToString())
         request.AddFileBytes("zipper.zip", ficheirosZip, "zipper.zip", "application/x-gzip")
         client.Execute(request)
@@ -2121,7 +2119,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest("/api/candidaturas/GetHashesFor", Method.POST)
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
 
         Dim matriculas = New List(Of MatriculaHash)
 
@@ -2153,7 +2151,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
         Dim request As RestRequest = New RestRequest($"/api/areasinfluencia/ValidaCP/{cp}", Method.GET)
 
 
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         Dim response = client.Execute(Of Boolean)(request)
         Return response.Data
 
@@ -2169,7 +2167,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
             Throw New Exception("central de matricula não configurada.")
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest("/api/candidaturas/UpdateIrmaosCandidatura", Method.POST)
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddJsonBody(info)
         Dim response = client.Execute(request)
         Dim msg = response.Content
@@ -2192,7 +2190,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest(String.Format("/api/candidaturas/ByIdPortal/{0}", idPortal),
                                                      Method.DELETE)
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         client.Execute(request)
     End Sub
 
@@ -2221,7 +2219,7 @@ Where AnoLectivo = {0} and Fk_SituacaoDaMatricula In (1, 4, 6) and Fk_Nivel = {1
       Throw New Exception("central de matricula não configurada.")
         Dim client = New RestClient(SharedFunctions.GetUrlCentral)
         Dim request As RestRequest = New RestRequest("/api/candidaturas/UpdateSchools", Method.POST)
-        CenctralExt.AddCentralHeaders(request)
+        CentralExt.AddCentralHeaders(request)
         request.AddJsonBody(lEscolas)
         client.Execute(request)
     End Sub

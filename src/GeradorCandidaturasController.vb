@@ -160,7 +160,7 @@ Public Class GeradorCandidaturasController
         Dim candidatsFromPortal = (From x In CandidaturasNoSistema Where x.ImportadaDoPortal).ToList()
         Dim numidsDoPortal = (From x In candidatsFromPortal Select x.NumeroDeIdentificacao).Distinct().ToArray()
 
-        Dim LinhasACriar = New List(Of String)()
+        Dim candidaturasARemover = New List(Of String)()
 
         For Each nCand As CandidaturaCab In (From l In CandidaturasParaImportar Where l.NumeroDeIdentificacao.IsIn(numidsDoPortal)).ToList()
             ' With several portal records sharing a number, only the first found is compared.
@@ -169,12 +169,12 @@ Public Class GeradorCandidaturasController
                 Continue For
             End If
 
-            ComparaLinhas(nCand.LinhasCandidatura, dbCand.LinhasCandidatura, LinhasACriar)
+            ComparaLinhas(nCand.LinhasCandidatura, dbCand.LinhasCandidatura, candidaturasARemover)
 
         Next
 
         ' Removes every file application with a collected number, duplicates included.
-        CandidaturasParaImportar.RemoveAll(Function(x) LinhasACriar.Contains(x.NumeroDeIdentificacao))
+        CandidaturasParaImportar.RemoveAll(Function(x) candidaturasARemover.Contains(x.NumeroDeIdentificacao))
 
     End Sub
 
@@ -227,9 +227,9 @@ Public Class GeradorCandidaturasController
 
         Dim candidaturasEscola = (From x In CandidaturasNoSistema Where Not x.ImportadaDoPortal AndAlso
                                      (x.CodigoAgrupamentoMISIEnvio = CodigoAgrupamento)).ToList()
-        Dim numidsEscola = (From x In candidaturasEscola Select x.NomeAluno).Distinct().ToArray()
+        Dim nomesAlunosEscola = (From x In candidaturasEscola Select x.NomeAluno).Distinct().ToArray()
 
-        For Each nCand As CandidaturaCab In (From l In candidaturasContinuacao Where l.NomeAluno.IsIn(numidsEscola)).ToList()
+        For Each nCand As CandidaturaCab In (From l In candidaturasContinuacao Where l.NomeAluno.IsIn(nomesAlunosEscola)).ToList()
             Dim dbCand = candidaturasEscola.Find(Function(c) c.NomeAluno = nCand.NomeAluno)
             If dbCand Is Nothing Then Continue For
 

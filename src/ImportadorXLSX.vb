@@ -215,7 +215,7 @@ Public Class ImportadorXLSX
                 Dim localidadeResidenciaEncEduc As String = dr.Try("EE Localidade Postal Residência")
                 Dim moradaTrabalhoEncEduc As String = dr.Try("EE Endereco Emprego")
                 Dim codPostTrabEncEduc As String = dr.Try("EE Código Postal Emprego")
-                Dim localideTrabEncEduc As String = dr.Try("EE Localidade Postal Emprego")
+                Dim localidadeTrabEncEduc As String = dr.Try("EE Localidade Postal Emprego")
 
                 Dim nomeAluno As String = dr.Try("A Nome Completo")
                 Dim tipoDocIdentAluno As String = dr.Try("A Tipo Documento Identificação")
@@ -505,7 +505,7 @@ Public Class ImportadorXLSX
                         localidadeResidenciaEncEduc,
                         moradaTrabalhoEncEduc,
                         codPostTrabEncEduc,
-                        localideTrabEncEduc,
+                        localidadeTrabEncEduc,
                         nomeAluno,
                         numeroDocIdentAluno,
                         dataNascAluno,
@@ -617,7 +617,7 @@ Public Class ImportadorXLSX
                         candidatura.LocalidadeResidenciaEncEduc = localidadeResidenciaEncEduc
                         candidatura.MoaradaTrabalhoEncEduc = moradaTrabalhoEncEduc
                         candidatura.CodigoPostalTrabalhoEncEduc = codPostTrabEncEduc
-                        candidatura.LocalidadeTrabalhoEncEduc = localideTrabEncEduc
+                        candidatura.LocalidadeTrabalhoEncEduc = localidadeTrabEncEduc
                         ' The code is 0 for other relations, 1 for the father and 2 for the
                         ' mother.
                         candidatura.ParentescoEncEduc = 0
@@ -631,8 +631,7 @@ Public Class ImportadorXLSX
                             ' Spaces are stripped so that only character differences count.
                             Dim addrAlu As String = If(candidatura.MoaradaAluno, "").Trim().Replace(" ", "")
                             Dim similarity As Double = TextSimilarity.LevenshteinDistance(addrRep, addrAlu)
-                            Dim repDeleg As Boolean = similarity < 0.75
-                            candidatura.EncarregadoDelegadoNaoResidente = repDeleg
+                            candidatura.EncarregadoDelegadoNaoResidente = similarity < 0.75
                         End If
 
                         '#region "Sem matrícula no ano anterior, usar os dados da escola e do escalão indicados no ficheiro"
@@ -832,8 +831,7 @@ Public Class ImportadorXLSX
             " from Escolas_MISI  " +
             " left join Agrupamentos_MISI on Cod_Agrupamento = Agrup_ID  " +
             " order by C "
-        Dim dt As DataTable = SQL.Q(InovarMais.Core.Shared.BdItem.CentralCandidaturas, query)
-        Return dt
+        Return SQL.Q(InovarMais.Core.Shared.BdItem.CentralCandidaturas, query)
     End Function
 
     ''' <summary>
@@ -1010,13 +1008,13 @@ Public Class ImportadorXLSX
     Public Shared Function TryToLoadIdsAlunos(listaNIFeBi As List(Of NIFeBi)) As List(Of NIFeBi)
         Dim result As New List(Of NIFeBi)
         Dim lBi As List(Of String) = listaNIFeBi.Select(Function(x) x.BI).ToList()
-        lBi.RemoveAll(Function(x) CStr(x).Trim = "")
+        lBi.RemoveAll(Function(x) x.Trim = "")
         ' The placeholder keeps the IN clause non-empty when no document numbers were given.
         If Not lBi.Any() Then lBi.Add("SOPARANAOREBENTAR")
         Dim dtBiFound8 As DataTable = InovarDal.DALIDENT.DB.Select(IdentAluno.Columns.Pk_IdentAluno, IdentAluno.Columns.NumeroProcesso, IdentAluno.Columns.OutroDocIdent).
         From(IdentAluno.Schema).Where(IdentAluno.Columns.OutroDocIdent).In(lBi).ExecuteDataSet().Tables(0)
         Dim lBi_8digitos As List(Of String) = listaNIFeBi.Select(Function(x) x.BI8Digitos()).ToList()
-        lBi_8digitos.RemoveAll(Function(x) CStr(x).Trim = "")
+        lBi_8digitos.RemoveAll(Function(x) x.Trim = "")
         If Not lBi_8digitos.Any() Then lBi_8digitos.Add("SOPARANAOREBENTAR")
 
         ' Single quotes are doubled inside the LIKE literal, and % makes it a prefix match. The

@@ -99,10 +99,10 @@ Public Class JAdicionarEscolaCandidatura
 
         ' A new line preselects the first school whose code starts with "4". If there is none, the
         ' selection is left as binding set it.
-        Dim e311 = escolas.FirstOrDefault(Function(x) x.Cod_Escola.ToString.StartsWith("4"))
+        Dim escolaPreSelecionada = escolas.FirstOrDefault(Function(x) x.Cod_Escola.ToString.StartsWith("4"))
 
-        If e311 IsNot Nothing Then
-            cmbEscola.SelectedValue = e311.Cod_Escola
+        If escolaPreSelecionada IsNot Nothing Then
+            cmbEscola.SelectedValue = escolaPreSelecionada.Cod_Escola
         End If
 
     End Sub

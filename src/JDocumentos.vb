@@ -33,8 +33,8 @@ Public Class JDocumentos
         ' PDF.
         Dim _type As DownloadContentType = DownloadContentType.Pdf
         If e.ColumnIndex = dgtExcel.Index Then _type = DownloadContentType.Excel
-        Dim update As PublicacaoColocados = DG.CurrentRow.Tag
+        Dim publicacao As PublicacaoColocados = DG.CurrentRow.Tag
         ' The file is always sent as colocados.zip, whatever type was requested.
-        SendFile(controller.Download(update,  _type), "colocados.zip", DownloadContentType.Zip)
+        SendFile(controller.Download(publicacao,  _type), "colocados.zip", DownloadContentType.Zip)
     End Sub
 End Class

@@ -73,11 +73,11 @@ Public Class JEditarAreasInfluencia
 
         For Each linha In Me.oCandidatura.LinhasCandidatura.OrderBy(Function(x) x.OrdemPreferencia)
             ' Rows.Add fills cells by position, so the order here must match the designer's column
-            ' order: Opção, Escola, REE, EEE, RA. Go by the property read, not the variable name.
-            Dim sitEncEduTrab As String = linha.RetornaDescricaoSitAreaInfluencia(CodigoAgrupamento, linha.SitInfluenciaMoradaResidenciaEncEduc)
+            ' order: Opção, Escola, REE, EEE, RA.
+            Dim sitEncEduResid As String = linha.RetornaDescricaoSitAreaInfluencia(CodigoAgrupamento, linha.SitInfluenciaMoradaResidenciaEncEduc)
             Dim sitEncEduEmpr As String = linha.RetornaDescricaoSitAreaInfluencia(CodigoAgrupamento, linha.SitInfluenciaMoradaTrabalhoEncEduc)
             Dim sitEncEduAlu As String = linha.RetornaDescricaoSitAreaInfluencia(CodigoAgrupamento, linha.SitInfluenciaMoradaAluno)
-            Me.dg.Rows.Add(linha.OrdemPreferencia, linha.NomeEscola, sitEncEduTrab, sitEncEduEmpr, sitEncEduAlu)
+            Me.dg.Rows.Add(linha.OrdemPreferencia, linha.NomeEscola, sitEncEduResid, sitEncEduEmpr, sitEncEduAlu)
 
             ' Handlers and callbacks get the line back from this Tag.
             Me.dg.LastRow.Tag = linha
@@ -131,11 +131,11 @@ Public Class JEditarAreasInfluencia
     Private Sub MarcaAreaInfluenciaResidenciaTrabalhoEE(escola As CandidaturaLinha)
         ' Going by the prompts, 1 means marked and 2 means contested. Both lead to the same
         ' remover, which clears the mark and the claim together.
-        If escola.SitInfluenciaMoradaTrabalhoEncEduc = 1 Then
+        If escola.SitInfluenciaMoradaTrabalhoEncEduc = SitsInfluencia.Influencia Then
             MyMsg.PrintYN("Deseja remover a área de influência?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaTrabalhoEE, Nothing)
             Exit Sub
         End If
-        If (escola.SitInfluenciaMoradaTrabalhoEncEduc = 2) Then
+        If (escola.SitInfluenciaMoradaTrabalhoEncEduc = SitsInfluencia.Reclamado) Then
             MyMsg.PrintYN("Deseja remover a reclamação?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaTrabalhoEE, Nothing)
             Exit Sub
         End If
@@ -188,11 +188,11 @@ Public Class JEditarAreasInfluencia
     ''' Same flow as the workplace address, applied to the guardian's home.
     ''' </summary>
     Private Sub MarcaAreaInfluenciaResidenciaMoradaEE(escola As CandidaturaLinha)
-        If escola.SitInfluenciaMoradaResidenciaEncEduc = 1 Then
+        If escola.SitInfluenciaMoradaResidenciaEncEduc = SitsInfluencia.Influencia Then
             MyMsg.PrintYN("Deseja remover a área de influência?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaMoradaEE, Nothing)
             Exit Sub
         End If
-        If (escola.SitInfluenciaMoradaResidenciaEncEduc = 2) Then
+        If (escola.SitInfluenciaMoradaResidenciaEncEduc = SitsInfluencia.Reclamado) Then
             MyMsg.PrintYN("Deseja remover a reclamação?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaMoradaEE, Nothing)
             Exit Sub
         End If
@@ -240,11 +240,11 @@ Public Class JEditarAreasInfluencia
     ''' Same flow as the workplace address, applied to the student's home.
     ''' </summary>
     Private Sub MarcaAreaInfluenciaResidenciaAluno(escola As CandidaturaLinha)
-        If escola.SitInfluenciaMoradaAluno = 1 Then
+        If escola.SitInfluenciaMoradaAluno = SitsInfluencia.Influencia Then
             MyMsg.PrintYN("Deseja remover a área de influência?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaMoradaAluno, Nothing)
             Exit Sub
         End If
-        If (escola.SitInfluenciaMoradaAluno = 2) Then
+        If (escola.SitInfluenciaMoradaAluno = SitsInfluencia.Reclamado) Then
             MyMsg.PrintYN("Deseja remover a reclamação?", AddressOf RemoveAreaInfluenciaEReclamacaoResidenciaMoradaAluno, Nothing)
             Exit Sub
         End If

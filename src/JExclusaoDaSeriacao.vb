@@ -45,8 +45,8 @@ Public Class JExclusaoDaSeriacao
         dt.SetStructure
 
         dt.Rows.Add(0, "--")
-        For scalao = 1 To 6
-            dt.Rows.Add(scalao, scalao)
+        For escalao = 1 To 6
+            dt.Rows.Add(escalao, escalao)
         Next
 
         dt.AcceptChanges()
@@ -125,9 +125,9 @@ Public Class JExclusaoDaSeriacao
 
         ' The year sent is the highest among the lines, for example lines for years 4 and 5 send
         ' 5. Max throws if there are no lines.
-        Dim C As New DadosDoCabecalho With {.NumeroDeIdentificacao = cand.NumeroDeIdentificacao, .AnoLetivo = cand.AnoLetivo, .CodigoAgrupamento = cand.CodigoAgrupamentoAnoAnterior, .CodigoEscola = cand.CodigoEscolaAnoAnterior, .CodigoMunicipio = cand.CodigoMunicipio, .AnoCurricular = cand.LinhasCandidatura.Select(Function(x) x.AnoCurricular).Max, .NEECEI = ckbCEI.Checked, .ReduzTurma = CKBReduzTurma.Checked, .PaisMenoresEEstudantes = cand.PaisEstudantesMenores, .Repetente = cand.Repetente, .Proveniencia = cand.Proveniencia, .CodigoAgrupamentoMISIEnvio = GetCodAgrupamento(), .ExcluidaDaSeriacao = cand.ExcluidaDaSeriacao, .JustificacaoDaExclusao = cand.JustificacaoDaExclusao, .EscalaoAbonoFamilia = CInt(cmbAbonoFam.SelectedValue), .CandidaturaTardia = cand.CandidaturaTardia, .EEDelegadoNaoResidente = cand.EncarregadoDelegadoNaoResidente}
+        Dim dadosCandidatura As New DadosDoCabecalho With {.NumeroDeIdentificacao = cand.NumeroDeIdentificacao, .AnoLetivo = cand.AnoLetivo, .CodigoAgrupamento = cand.CodigoAgrupamentoAnoAnterior, .CodigoEscola = cand.CodigoEscolaAnoAnterior, .CodigoMunicipio = cand.CodigoMunicipio, .AnoCurricular = cand.LinhasCandidatura.Select(Function(x) x.AnoCurricular).Max, .NEECEI = ckbCEI.Checked, .ReduzTurma = CKBReduzTurma.Checked, .PaisMenoresEEstudantes = cand.PaisEstudantesMenores, .Repetente = cand.Repetente, .Proveniencia = cand.Proveniencia, .CodigoAgrupamentoMISIEnvio = GetCodAgrupamento(), .ExcluidaDaSeriacao = cand.ExcluidaDaSeriacao, .JustificacaoDaExclusao = cand.JustificacaoDaExclusao, .EscalaoAbonoFamilia = CInt(cmbAbonoFam.SelectedValue), .CandidaturaTardia = cand.CandidaturaTardia, .EEDelegadoNaoResidente = cand.EncarregadoDelegadoNaoResidente}
 
-        Dim resp = CentralCandidaturasService.EnviaCandidaturas(cand.CodigoMunicipio, cand.AnoLetivo, cand.CodigoAgrupamentoMISIEnvio, C, "/api/candidaturas/AtualizaDadosCandidatura", "")
+        Dim resp = CentralCandidaturasService.EnviaCandidaturas(cand.CodigoMunicipio, cand.AnoLetivo, cand.CodigoAgrupamentoMISIEnvio, dadosCandidatura, "/api/candidaturas/AtualizaDadosCandidatura", "")
         ' On any other status the dialog stays open with no message here, but cand already holds
         ' the new exclusion values.
         If resp.Status = HttpStatusCode.OK Then

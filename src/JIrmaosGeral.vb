@@ -121,13 +121,13 @@ Public Class JIrmaosGeral
         Next
         ' Names and years keep the order of the process list, e.g. "Ana; Rui" and "3; 5". With
         ' nothing ticked, both are empty strings and the list is empty.
-        Dim irmaosTT = String.Join("; ", lIrmaos.Select(Function(x) x.Nome))
+        Dim irmaosNomes = String.Join("; ", lIrmaos.Select(Function(x) x.Nome))
         Dim irmaosAnos = String.Join("; ", lIrmaos.Select(Function(x) x.Ano))
         Dim irmaosProc = lIrmaos.Select(Function(x) x.Processo).ToList
 
         CentralCandidaturasService.UpdateIrmaos(New UpdateIrmaosAnos With {
                                                 .IdCandidatura = currentCandEscola.Id,
-                                                 .Irmaos = irmaosTT,
+                                                 .Irmaos = irmaosNomes,
                                                 .Anos = irmaosAnos,
                                                 .lProcessos = irmaosProc})
     End Sub

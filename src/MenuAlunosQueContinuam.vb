@@ -144,10 +144,10 @@ Public Class MenuAlunosQueContinuam
             For Each cand In lCandidaturas
 
                 Dim fields = GetValuesFromCandidaturaCab(cand)
-                Dim idMatricula As String = cand.NumeroIdentificacao
+                Dim numeroIdentificacao As String = cand.NumeroIdentificacao
 
                 If Not fields.Intersect(keywords).Any() Then
-                    lCand.RemoveAll(Function(x) x.NumeroIdentificacao = idMatricula)
+                    lCand.RemoveAll(Function(x) x.NumeroIdentificacao = numeroIdentificacao)
                 End If
 
             Next
@@ -166,22 +166,22 @@ Public Class MenuAlunosQueContinuam
 
         ' Grid order differs from list order, so each row keeps its DGRowObject in Tag and
         ' handlers read that, never a list index.
-        For Each clc In lCand.OrderBy(Function(x) x.NomeAluno)
+        For Each dgcand In lCand.OrderBy(Function(x) x.NomeAluno)
 
-            DG.Rows.Add(clc.NomeAluno,
-                        clc.Processo,
-                        clc.NumeroIdentificacao,
-                        clc.NomeEscola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio()),
-                        clc.NomeCurso.ReduzNomeCursoMunicipio(),
-                        clc.Disciplinas,
-                        clc.ImportadaDoPortal)
+            DG.Rows.Add(dgcand.NomeAluno,
+                        dgcand.Processo,
+                        dgcand.NumeroIdentificacao,
+                        dgcand.NomeEscola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio()),
+                        dgcand.NomeCurso.ReduzNomeCursoMunicipio(),
+                        dgcand.Disciplinas,
+                        dgcand.ImportadaDoPortal)
 
-            DG.LastRow().Tag = clc
-            If clc.OriginalObject.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada) Then
+            DG.LastRow().Tag = dgcand
+            If dgcand.OriginalObject.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada) Then
                 DG.LastRow.DefaultCellStyle.BackColor = Color.MediumAquamarine
             End If
             ' Exclusion is applied after validation so pink overrides aquamarine when both hold.
-            If clc.OriginalObject.ExcluidaDaSeriacao Then
+            If dgcand.OriginalObject.ExcluidaDaSeriacao Then
                 DG.LastRow.DefaultCellStyle.BackColor = Color.LightPink
             End If
 

@@ -296,7 +296,7 @@ Public Class MenuCM
                 ListaIntermunicipais()
 
             ElseIf cmbOpcoes.SelectedIndex = 6 Then
-                CompradorDeCandidaturas()
+                ComparadorDeCandidaturas()
 
             ElseIf cmbOpcoes.SelectedIndex = 7 Then
                 ChamaMudadorDeEscola()
@@ -357,7 +357,7 @@ Public Class MenuCM
                 Dim v = New frmImportarCandidaturasPortalEscolas
                 AddHandler v.CandidaturasImportadas, AddressOf PreencheMenus
                 v.AnoCurricular = CType(cmbAno.SelectedValue, Integer)
-                v.AnoCurricularDescricao = CType(cmbAno.GetItemText(cmbAno.SelectedItem), String)
+                v.AnoCurricularDescricao = cmbAno.GetItemText(cmbAno.SelectedItem)
                 ' Gives the import the applications already loaded in the tabs, merged as in
                 ' GetListaCandidaturas.
                 v.candidaturasNoSistema = GetListaCandidaturas()
@@ -395,7 +395,7 @@ Public Class MenuCM
         Else
 
             ' Kept in a field so Ficheirolr can read its file once PodesImprimir is raised.
-            btnlr = New MLR(lRedutores, GetCodAgrupamento, CType(cmbAno.GetItemText(cmbAno.SelectedItem), String))
+            btnlr = New MLR(lRedutores, GetCodAgrupamento, cmbAno.GetItemText(cmbAno.SelectedItem))
 
             btnlr.Print(False)
 
@@ -445,7 +445,7 @@ Public Class MenuCM
             MyMsg.W("Não existem candidatos para imprimir")
         Else
 
-            btnLC = New MLC(ListaCandidaturas, GetCodAgrupamento, CType(cmbAno.GetItemText(cmbAno.SelectedItem), String), incluirColunaTardia)
+            btnLC = New MLC(ListaCandidaturas, GetCodAgrupamento, cmbAno.GetItemText(cmbAno.SelectedItem), incluirColunaTardia)
 
             btnLC.Print(False)
 
@@ -460,13 +460,13 @@ Public Class MenuCM
     Private btnIM As MLIM
     Private Sub ListaIntermunicipais()
 
-        Dim ltcc As New CandidaturasInterMunicipaisController(GetListaCandidaturas(), GetCodMunicipio, GetCodAgrupamento)
+        Dim controllerInterMunicipais As New CandidaturasInterMunicipaisController(GetListaCandidaturas(), GetCodMunicipio, GetCodAgrupamento)
         ' Warns only when both incoming and outgoing lists are empty.
-        If (ltcc.CandidaturasDeFora Is Nothing OrElse ltcc.CandidaturasDeFora.Count = 0) AndAlso (ltcc.CandidaturasParaFora Is Nothing OrElse ltcc.CandidaturasParaFora.Count = 0) Then
+        If (controllerInterMunicipais.CandidaturasDeFora Is Nothing OrElse controllerInterMunicipais.CandidaturasDeFora.Count = 0) AndAlso (controllerInterMunicipais.CandidaturasParaFora Is Nothing OrElse controllerInterMunicipais.CandidaturasParaFora.Count = 0) Then
             MyMsg.W("Não existem candidatos noutros municípios para listar.")
         Else
 
-            btnIM = New MLIM(ltcc)
+            btnIM = New MLIM(controllerInterMunicipais)
             btnIM.Print(False)
             AddHandler btnIM.PodesImprimir, AddressOf FicheiroInter
 
@@ -479,7 +479,7 @@ Public Class MenuCM
         SendFile(btnIM.PDF, "ListaDeCandidatosNoutrosMunicipios" & btnIM.Extensao, btnIM.tipoFicheiro)
     End Sub
 
-    Private Sub CompradorDeCandidaturas()
+    Private Sub ComparadorDeCandidaturas()
 
         Dim jsc As New JSeleccaoDeCandidaturasComparacao
         jsc.Populate(CInt(cmbAno.SelectedValue))
@@ -498,9 +498,9 @@ Public Class MenuCM
     End Sub
 
     Private Sub lblDocs_LinkClicked(sender As Object, e As Gizmox.WebGUI.Forms.LinkLabelLinkClickedEventArgs) Handles lblDocs.LinkClicked
-        Dim XR As New JDocumentos
-        XR.Populate(controllerFicheiros)
-        XR.ShowDialog()
+        Dim jDocs As New JDocumentos
+        jDocs.Populate(controllerFicheiros)
+        jDocs.ShowDialog()
     End Sub
 
     Private Sub btnNovasCandidaturas_Click(sender As Object, e As EventArgs) Handles btnNovasCandidaturas.Click

@@ -142,20 +142,20 @@ Public Class MunicipiosCentralMatriculas
                 rowIndexEdicao = e.RowIndex
                 ' Collects copies of the candidatures that have a sibling-flagged line in this agrupamento.
                 ' They are listed after the clicked one in the siblings view; the loaded rows keep their lines.
-                Dim candidaturasRemover = lCandidaturas.Select(Function(x) x.OriginalObject).ToList.DeepClone
+                Dim candidaturasComIrmaos = lCandidaturas.Select(Function(x) x.OriginalObject).ToList.DeepClone
 
-                candidaturasRemover.ForEach(Sub(x) x.LinhasCandidatura.RemoveAll(Function(f) f.TemIrmaosNaEscola = False))
+                candidaturasComIrmaos.ForEach(Sub(x) x.LinhasCandidatura.RemoveAll(Function(f) f.TemIrmaosNaEscola = False))
 
-                candidaturasRemover.ForEach(Sub(x) x.LinhasCandidatura.RemoveAll(Function(f) f.CodigoAgrupamento <> GetCodAgrupamento()))
+                candidaturasComIrmaos.ForEach(Sub(x) x.LinhasCandidatura.RemoveAll(Function(f) f.CodigoAgrupamento <> GetCodAgrupamento()))
 
-                candidaturasRemover.RemoveAll(Function(x) x.LinhasCandidatura.Any = False)
+                candidaturasComIrmaos.RemoveAll(Function(x) x.LinhasCandidatura.Any = False)
 
-                Dim c1 = DirectCast(dgMatriculas.Rows(e.RowIndex).Tag, DGRowObject).OriginalObject.Id
-                Dim candidatura = candidaturas.getCandidaturaByID(c1)
+                Dim idCandidatura = DirectCast(dgMatriculas.Rows(e.RowIndex).Tag, DGRowObject).OriginalObject.Id
+                Dim candidatura = candidaturas.getCandidaturaByID(idCandidatura)
 
                 ' A reloaded candidature with a different Id is treated as a failed call to the
                 ' central, and nothing opens.
-                If candidatura.Id <> c1 Then
+                If candidatura.Id <> idCandidatura Then
                     MyMsg.W("Ocorreu um erro a comunicar com a central municipal de candidaturas")
                     Return
                 End If
@@ -165,8 +165,8 @@ Public Class MunicipiosCentralMatriculas
                     lc.Add(candidatura)
                     ' The clicked candidature is taken out here so it appears only once, at the
                     ' top.
-                    candidaturasRemover.RemoveAll(Function(x) x.Id = candidatura.Id)
-                    lc.AddRange(candidaturasRemover)
+                    candidaturasComIrmaos.RemoveAll(Function(x) x.Id = candidatura.Id)
+                    lc.AddRange(candidaturasComIrmaos)
                     Using f As New JIrmaosGeral
                         f.Populate(lc)
                         f.ShowDialog
@@ -388,9 +388,9 @@ Public Class MunicipiosCentralMatriculas
                                   )
                     dgMatriculas.LastRow.Tag = c
 
-                    Dim hasvalidtion = c.OriginalObject.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = GetCodAgrupamento AndAlso x.Validada)
+                    Dim hasValidation = c.OriginalObject.LinhasCandidatura.Any(Function(x) x.CodigoAgrupamento = GetCodAgrupamento AndAlso x.Validada)
                     ' Later colours win: manual yellow over excluded pink over validated green.
-                    If hasvalidtion Then
+                    If hasValidation Then
                         dgMatriculas.LastRow.DefaultCellStyle.BackColor = Color.MediumAquamarine
                     End If
                     If c.OriginalObject.ExcluidaDaSeriacao Then

@@ -370,10 +370,9 @@ Public Module UiExtensions
     Public Function Sort(dt As DataTable, column As String, Optional orderByAsc As Boolean = True) As DataView
         ' column may hold a full sort expression. The view stays bound to dt, and ToTable gives a
         ' copy.
-        Dim dv = New DataView(dt) With {
+        Return New DataView(dt) With {
             .Sort = column & If(orderByAsc, " ASC", " DESC")
         }
-        Return dv
     End Function
 
 
@@ -651,19 +650,17 @@ Public Module UiExtensions
         Dim max = dgv.Rows.Count() - 1
         Dim itemCount = dgv.ItemsPerPage() * dgv.CurrentPage() - 1
         ' Clamped to the last row index so a partly filled last page does not point past the end.
-        Dim min = Math.Min(max, itemCount)
-
-        Return min
+        Return Math.Min(max, itemCount)
     End Function
 
     <Extension>
     Public Function SkipCellClick(dg As DataGridView, e As DataGridViewCellEventArgs) As Boolean
         ' Returns True for header clicks (RowIndex -1), for an empty grid, or when there is no
         ' current row.
-        Dim c = Not IsBetween(e.RowIndex, 0, dg.Rows.Count - 1)
-        Dim g = dg.CurrentRow Is Nothing
-        Dim z = dg.Rows.Count = 0
-        Return c OrElse g OrElse z
+        Dim rowOutOfRange = Not IsBetween(e.RowIndex, 0, dg.Rows.Count - 1)
+        Dim noCurrentRow = dg.CurrentRow Is Nothing
+        Dim noRows = dg.Rows.Count = 0
+        Return rowOutOfRange OrElse noCurrentRow OrElse noRows
     End Function
 
     <Extension>
@@ -672,7 +669,7 @@ Public Module UiExtensions
         grid.Clear()
 
         ' Columns share the grid width evenly, and row values fill them by ordinal.
-        Dim width = CDbl(grid.Width / dt.Columns.Count)
+        Dim width = grid.Width / dt.Columns.Count
         For Each col As DataColumn In dt.Columns
             Dim c = New DataGridViewTextBoxColumn() With {
                 .AutoSizeMode = DataGridViewAutoSizeColumnMode.NotSet,
@@ -723,7 +720,7 @@ Public Module UiExtensions
     <Extension()> Public Sub SetColumnsAutoSize(ByRef dgv As Gizmox.WebGUI.Forms.DataGridView, ParamArray columns As Integer())
 
         Dim width = 0
-        Dim count = 0
+        Dim columnWidth = 0
 
         'nao executar metodo se as colunas nao forem configuradas
         If columns.Count() = 0 Then Exit Sub
@@ -739,12 +736,12 @@ Public Module UiExtensions
         ' The remaining width is shared by the listed indices. For example, a 600 px grid with
         ' fixed visible columns of 100 and 150 gives 350 / 2 = 175 each. Listed but hidden columns
         ' still count in the divisor.
-        count = width / columns.Count
+        columnWidth = width / columns.Count
 
         'aplica o novo width as columns configuradas
         For Each column As Gizmox.WebGUI.Forms.DataGridViewColumn In dgv.Columns
             If column.Visible = True Then
-                If columns.Contains(column.Index) Then column.Width = count
+                If columns.Contains(column.Index) Then column.Width = columnWidth
             End If
         Next
 
@@ -813,7 +810,7 @@ Public Module UiExtensions
 
         Dim formatDataColumn As String = "{0} = {1}"
         ' String key columns are quoted in the filter, and the first matching row wins.
-        If CType(dt.Columns(cmb.ValueMember), DataColumn).DataType Is GetType(String) Then _
+        If dt.Columns(cmb.ValueMember).DataType Is GetType(String) Then _
             formatDataColumn = "{0} = '{1}'"
 
         Dim rows = dt.Select(formatDataColumn.FormatWith(cmb.ValueMember, value))
@@ -1379,12 +1376,12 @@ Public Module UiExtensions
     End Sub
 
     <Extension>
-    Public Function TryMid(str As String, start As Integer, lenght As Integer) As String
+    Public Function TryMid(str As String, start As Integer, length As Integer) As String
         If start < 1 Then Return ""
-        If lenght > str.Length Then Return ""
+        If length > str.Length Then Return ""
         ' Mid stops at the end of the string, so TryMid("abcdef", 5, 4) gives "ef". A start below
         ' 1 or a length over the whole string gives "".
-        Return Mid(str, start, lenght)
+        Return Mid(str, start, length)
     End Function
 
     ''' <summary>
@@ -1438,8 +1435,7 @@ Public Module UiExtensions
     <Extension>
     Public Sub IfCustomPostBackDo(page As System.Web.UI.Page, postBackSource As String, work As Action(Of String))
         If GetPostBackEventTarget(page) = postBackSource AndAlso Not work Is Nothing Then
-            Dim arg As String = GetPostBackEventArgument(page)
-            work(arg)
+            work(GetPostBackEventArgument(page))
         End If
     End Sub
 
@@ -1500,10 +1496,9 @@ Public Module UiExtensions
     <Extension>
     Public Function ToASCII(value As String) As String
         Dim result As String = ""
-        Dim key = value
         ' The result has no separator between codes, because the empty result string is used as
         ' the separator. For example, "AB" gives "6566".
-        result = String.Join(result, key.[Select](Function(x) Convert.ToInt32(x)))
+        result = String.Join(result, value.[Select](Function(x) Convert.ToInt32(x)))
         Return result
     End Function
 
@@ -1598,17 +1593,17 @@ Public Module UiExtensions
         If dt Is Nothing Then Return
 
 
-        Dim overflow As Integer = 0
+        Dim maxTextLength As Integer = 0
         For Each dr As DataRow In dt.Rows
             Dim value = dr(cmb.DisplayMember).ToString().Trim()
-            If value.Length > overflow Then overflow = value.Length
+            If value.Length > maxTextLength Then maxTextLength = value.Length
             ' Scanning stops once a display text reaches 170 characters, which already exceeds the
             ' 1000 px cap.
-            If overflow >= 170 Then Exit For
+            If maxTextLength >= 170 Then Exit For
         Next
 
         ' calculate pixels*chars, as seen 1024/170cars=6.01 pixels por char
-        Dim pixelWidth As Integer = overflow * 6
+        Dim pixelWidth As Integer = maxTextLength * 6
         ' For example, a 120-character longest item gives 720 px, and anything over 166 characters
         ' is capped at 1000.
         If pixelWidth > 1000 Then pixelWidth = 1000

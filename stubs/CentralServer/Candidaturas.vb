@@ -59,9 +59,9 @@ Public Module Candidaturas
     Private Function Permissao(p As Pedido, edicao As Boolean) As Resposta
         Dim ano = p.HeaderInt("AnoLetivo"), anoCurricular = p.HeaderInt("AnoCurricular")
         Dim aberto = If(edicao, EdicaoAberta(ano, anoCurricular), EnvioAberto(ano, anoCurricular))
-        Dim o = If(edicao, "A edição de candidaturas", "O envio de candidaturas")
-        If aberto Then Return Resposta.Ok(o & " está disponível.")
-        Return Resposta.Recusa(o & " ao " & DescricaoAno(anoCurricular) & " em " & ano & " não está disponível na central.")
+        Dim operacao = If(edicao, "A edição de candidaturas", "O envio de candidaturas")
+        If aberto Then Return Resposta.Ok(operacao & " está disponível.")
+        Return Resposta.Recusa(operacao & " ao " & DescricaoAno(anoCurricular) & " em " & ano & " não está disponível na central.")
     End Function
 
     ''' <summary>Sets Validada on the lines of the calling agrupamento.</summary>
@@ -309,28 +309,28 @@ Public Module Candidaturas
         Dim recebidas = n.LinhasCandidatura.ToList()
         n.LinhasCandidatura = c.LinhasCandidatura.Where(Function(l) Not anos.Contains(l.AnoCurricular)).ToList()
         For Each l In recebidas
-            Dim v = c.LinhasCandidatura.FirstOrDefault(Function(x) x.OrdemPreferencia = l.OrdemPreferencia AndAlso anos.Contains(x.AnoCurricular))
-            If v Is Nothing Then
+            Dim antiga = c.LinhasCandidatura.FirstOrDefault(Function(x) x.OrdemPreferencia = l.OrdemPreferencia AndAlso anos.Contains(x.AnoCurricular))
+            If antiga Is Nothing Then
                 AcrescentaLinha(n, l)
                 Continue For
             End If
-            l.Id = v.Id
+            l.Id = antiga.Id
             l.Fk_CandidaturaCab = c.Id
-            If v.CodigoEscola = l.CodigoEscola AndAlso v.CodigoCurso = l.CodigoCurso AndAlso v.AnoCurricular = l.AnoCurricular Then
-                l.Validada = v.Validada
-                l.SitInfluenciaMoradaResidenciaEncEduc = v.SitInfluenciaMoradaResidenciaEncEduc
-                l.SitInfluenciaMoradaTrabalhoEncEduc = v.SitInfluenciaMoradaTrabalhoEncEduc
-                l.SitInfluenciaMoradaAluno = v.SitInfluenciaMoradaAluno
-                l.ColocadaPorForcaMaior = v.ColocadaPorForcaMaior
-                l.InvalidadaPorForcaMaior = v.InvalidadaPorForcaMaior
-                l.JustificacaoForcaMaior = v.JustificacaoForcaMaior
-                l.BeneficiaFrequencia = v.BeneficiaFrequencia
-                l.ConfirmadoComoNaoColocado = v.ConfirmadoComoNaoColocado
-                l.FrequentouIpssDaArea = v.FrequentouIpssDaArea
-                l.NomesIrmaos = v.NomesIrmaos
-                l.AnosFreqIrmaos = v.AnosFreqIrmaos
-                l.ProcessosDosIrmaos = v.ProcessosDosIrmaos
-                l.IntegraUnidadeELI = v.IntegraUnidadeELI
+            If antiga.CodigoEscola = l.CodigoEscola AndAlso antiga.CodigoCurso = l.CodigoCurso AndAlso antiga.AnoCurricular = l.AnoCurricular Then
+                l.Validada = antiga.Validada
+                l.SitInfluenciaMoradaResidenciaEncEduc = antiga.SitInfluenciaMoradaResidenciaEncEduc
+                l.SitInfluenciaMoradaTrabalhoEncEduc = antiga.SitInfluenciaMoradaTrabalhoEncEduc
+                l.SitInfluenciaMoradaAluno = antiga.SitInfluenciaMoradaAluno
+                l.ColocadaPorForcaMaior = antiga.ColocadaPorForcaMaior
+                l.InvalidadaPorForcaMaior = antiga.InvalidadaPorForcaMaior
+                l.JustificacaoForcaMaior = antiga.JustificacaoForcaMaior
+                l.BeneficiaFrequencia = antiga.BeneficiaFrequencia
+                l.ConfirmadoComoNaoColocado = antiga.ConfirmadoComoNaoColocado
+                l.FrequentouIpssDaArea = antiga.FrequentouIpssDaArea
+                l.NomesIrmaos = antiga.NomesIrmaos
+                l.AnosFreqIrmaos = antiga.AnosFreqIrmaos
+                l.ProcessosDosIrmaos = antiga.ProcessosDosIrmaos
+                l.IntegraUnidadeELI = antiga.IntegraUnidadeELI
             End If
             n.LinhasCandidatura.Add(l)
         Next
@@ -510,9 +510,9 @@ Public Module Candidaturas
     ''' <summary>(key to compare, bare document): "CC 12345678XY" gives ("12345678", "12345678XY").</summary>
     Private Function ChaveDocumento(documento As String) As Tuple(Of String, String)
         Dim partes = documento.Trim().Split({" "c}, 2)
-        Dim nu = If(partes.Length = 2, partes(1).Replace(" ", ""), partes(0))
+        Dim numero = If(partes.Length = 2, partes(1).Replace(" ", ""), partes(0))
         Dim tipo = If(partes.Length = 2, partes(0).ToUpperInvariant(), "")
-        Return Tuple.Create(If(tipo = "CC" OrElse tipo = "BI", Left(nu, 8), nu).ToUpperInvariant(), nu)
+        Return Tuple.Create(If(tipo = "CC" OrElse tipo = "BI", Left(numero, 8), numero).ToUpperInvariant(), numero)
     End Function
 
 End Module

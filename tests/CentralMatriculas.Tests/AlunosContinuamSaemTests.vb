@@ -121,7 +121,7 @@ Public Class AlunosContinuamSaemTests
         caixa.Controls.OfType(Of Button).Single(Function(b) b.Text = "Sim").PerformClick()
     End Sub
 
-    ' ---- Tab 2: continuing pupils (J35, J34) ----
+    ' ---- Tab 2: continuing pupils ----
 
     <Fact>
     Public Sub Continuacao_ListaOsNaoInscritosComCoresEContagem()
@@ -267,7 +267,7 @@ Public Class AlunosContinuamSaemTests
         End Try
     End Sub
 
-    ' ---- Tab 3: pupils leaving (J36, J37, J38) ----
+    ' ---- Tab 3: pupils leaving ----
 
     <Fact>
     Public Sub QueSaem_ListaComTurmaEscolaEContagemEFiltra()

@@ -4,7 +4,7 @@ Imports SWF = System.Windows.Forms
 Imports InovarSisoDal.CentralCandidaturas
 Imports CentralMatriculas
 
-' The jobs of MenuCM as Form1 joins them (start, curricular year with the reconciliation of
+' The actions of MenuCM as Form1 joins them (start, curricular year with the reconciliation of
 ' getCandidaturas, search, offers, placement lists, complaints), against the database and the central
 ' server replacement, with the pupils, applications and complaints each test makes.
 Public Class MenuCMTests
@@ -154,7 +154,7 @@ Public Class MenuCMTests
 #End Region
 
     <Fact>
-    Public Sub J1_ArranqueMostraAnosEListasPublicadas()
+    Public Sub ArranqueMostraAnosEListasPublicadas()
         Dim raiz = Publica("colocados.pdf")
         Try
             Dim m = Abre()
@@ -170,9 +170,9 @@ Public Class MenuCMTests
         Assert.False(Ctl(Of SWF.Control)(Abre(), "lblDocs").Visible)
     End Sub
 
-    ''' <summary>J2 and J39: the tabs load, matched pupils are corrected at the central, others hide their process number, pre-school stays are validated.</summary>
+    ''' <summary>The tabs load, matched pupils are corrected at the central, others hide their process number, pre-school stays are validated.</summary>
     <Fact>
-    Public Sub J2_AnoCarregaSeparadoresEReconciliaComMatriculas()
+    Public Sub AnoCarregaSeparadoresEReconciliaComMatriculas()
         Reclamacao(1, 1)
         Dim m = Abre()
         Escolhe(m, 14)
@@ -199,7 +199,7 @@ Public Class MenuCMTests
     End Sub
 
     <Fact>
-    Public Sub J3_PesquisaPorNomeELimpar()
+    Public Sub PesquisaPorNomeELimpar()
         Dim m = Abre()
         Escolhe(m, 14)
         Dim texto = Ctl(Of SWF.TextBox)(m, "txtFiltro")
@@ -219,7 +219,7 @@ Public Class MenuCMTests
     End Sub
 
     <Fact>
-    Public Sub J4_FiltroPorOfertaNosSeparadores1e2()
+    Public Sub FiltroPorOfertaNosSeparadores1e2()
         Dim m = Abre()
         Escolhe(m, 14)
         Dim ofertas = Ctl(Of SWF.ComboBox)(m, "cmbOfertas")
@@ -235,7 +235,7 @@ Public Class MenuCMTests
     End Sub
 
     <Fact>
-    Public Sub J5_DescarregaListasDeColocados()
+    Public Sub DescarregaListasDeColocados()
         Dim raiz = Publica("lista.pdf", "lista.xlsx")
         Dim destino = IO.Path.GetFullPath("downloads/colocados.zip")
         Try
@@ -255,7 +255,7 @@ Public Class MenuCMTests
     End Sub
 
     <Fact>
-    Public Sub J8aJ11_ReclamacoesListaAceitaContestaEVisualiza()
+    Public Sub ReclamacoesListaAceitaContestaEVisualiza()
         Reclamacao(1, 1)
         Reclamacao(2, 2)
         Dim m = Abre()
@@ -323,7 +323,7 @@ Public Class MenuCMTests
         Assert.Equal("Costa", texto.Text)
     End Sub
 
-    ''' <summary>Issue 7: the central's periods open editing and sending per school year and curricular year; below 1 nothing is asked.</summary>
+    ''' <summary>The central's periods open editing and sending per school year and curricular year; below 1 nothing is asked.</summary>
     <Fact>
     Public Sub Central_PermiteEdicaoEEnvioPorPeriodo()
         Dim ficheiro = IO.Path.Combine(Central.Pasta, "configuracao.json")
@@ -341,7 +341,7 @@ Public Class MenuCMTests
         End Try
     End Sub
 
-    ''' <summary>Issue 7: an accepted complaint leaves the list; contesting one the central refuses (already decided) keeps it.</summary>
+    ''' <summary>An accepted complaint leaves the list; contesting one the central refuses (already decided) keeps it.</summary>
     <Fact>
     Public Sub Central_ReclamacaoAceitaEContestacaoRecusada()
         Reclamacao(1, 1)

@@ -64,9 +64,9 @@ Public Class PesquisaIrmaosServiceTests
         LimpaProfissional()
         Try
             InscritoProfissional("Duarte Neves", 6102, 15)
-            Dim i = PesquisaIrmaosService.GetStudent(6101, Ano)
-            Assert.Equal({"Inês Teixeira", "Rosa Teixeira"}, {i.Nome, i.EE})
-            Assert.Equal({pk, 10}, {i.IdAluno, i.IdAno})
+            Dim irmao = PesquisaIrmaosService.GetStudent(6101, Ano)
+            Assert.Equal({"Inês Teixeira", "Rosa Teixeira"}, {irmao.Nome, irmao.EE})
+            Assert.Equal({pk, 10}, {irmao.IdAluno, irmao.IdAno})
             Assert.Equal(15, PesquisaIrmaosService.GetStudent(6102, Ano).IdAno)
             Assert.Null(PesquisaIrmaosService.GetStudent(6101, Ano - 1))
             Assert.Equal({6101, 10}, {PesquisaIrmaosService.GetStudentByFKAluno(pk, Ano).Processo, PesquisaIrmaosService.GetStudentByFKAluno(pk, Ano).IdAno})

@@ -8,7 +8,7 @@ Imports SWF = System.Windows.Forms
 
 ' Tab 1 (MunicipiosCentralMatriculas) and the application form, driven as the program opens them
 ' (Form1 → MenuCM → year → grid → edit icon), against the database and the central replacement, with
-' the schools, pupils and applications each test enters; then the rules under those jobs.
+' the schools, pupils and applications each test enters; then the rules underneath.
 
 ''' <summary>Tab 1 in the program's window for one curricular year; the data and screen helpers as Shared members.</summary>
 Public Class Tab1
@@ -223,7 +223,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J18_FiltrosCoresEContagem()
+    Public Sub FiltrosCoresEContagem()
         Envia("Ana Validada", Nothing, Linha(1, Escola1, Agr))
         Envia("Bruno Excluido", Sub(c) c.ExcluidaDaSeriacao = True, Linha(1, Escola1, Agr), Linha(2, EscolaOutro, OutroAgr))
         Envia("Carla Manual", Sub(c)
@@ -253,7 +253,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J19_ExcelComAsLinhasVisiveis()
+    Public Sub ExcelComAsLinhasVisiveis()
         Envia("Ana Nee", Sub(c) c.NEEDeclarado = True, Linha(1, Escola1, Agr))
         Envia("Bruno Sem", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
@@ -267,7 +267,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J20_AbrirEditarGravar()
+    Public Sub AbrirEditarGravar()
         Envia("Gil Guardar", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Gil Guardar")
@@ -295,7 +295,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J21_MarcarVerificada()
+    Public Sub MarcarVerificada()
         Envia("Ana Validada", Nothing, Linha(1, Escola1, Agr))
         Envia("Hugo Verificar", Nothing, Linha(1, EscolaOutro, OutroAgr), Linha(2, Escola1, Agr))
         Assert.True(New CandidaturasController().MarcaCandidatura(1, True))
@@ -315,7 +315,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J22_ExcluirComJustificacao()
+    Public Sub ExcluirComJustificacao()
         Envia("Ines Excluir", Nothing, Linha(1, Escola1, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Ines Excluir")
@@ -333,7 +333,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J23_ReduzTurmaComComprovativo()
+    Public Sub ReduzTurmaComComprovativo()
         Envia("Joao Rtp", Nothing, Linha(1, Escola1, Agr))
         Dim prova = IO.Path.Combine(IO.Path.GetTempPath(), "relatorio.pdf")
         IO.File.WriteAllText(prova, "relatorio tecnico-pedagogico")
@@ -364,7 +364,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J24_AreasDeInfluencia()
+    Public Sub AreasDeInfluencia()
         Envia("Luis Areas", Sub(c) c.ParentescoEncEduc = 3, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr), Linha(3, EscolaOutro, OutroAgr))
         Using t As New Tab1(5)
             Prime(t.Ficha("Luis Areas"), "btnAreaInfluencia")
@@ -399,7 +399,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J25_EditarUmaPreferencia()
+    Public Sub EditarUmaPreferencia()
         Envia("Nuno Linha", Sub(c)
                                       c.CandidaturaManual = True
                                       c.ImportadaDoPortal = False
@@ -433,7 +433,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J26_PreSelecaoArtistico()
+    Public Sub PreSelecaoArtistico()
         Envia("Paula Artes", Nothing, Linha(1, Escola1, Agr, 9, 276), Linha(2, Escola2, Agr, 9, 276))
         Using t As New Tab1(9)
             Dim f = t.Ficha("Paula Artes")
@@ -462,7 +462,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J27_PesquisaDeIrmaos()
+    Public Sub PesquisaDeIrmaos()
         Inscrito(990201, "Pedro Sousa Lima", 5)
         Inscrito(990202, "Rita Lima", 7)
         Inscrito(990203, "Zeca Alves", 3)
@@ -491,7 +491,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J28_NaoColocadoForaDoMunicipio()
+    Public Sub NaoColocadoForaDoMunicipio()
         Envia("Rui Fora", Nothing, Linha(1, EscolaFora, ForaAgr), Linha(2, Escola1, Agr))
         Using t As New Tab1(5)
             Dim w = Preferencia(Of JSinalizarNaoColocado)(t.Ficha("Rui Fora"), 0)
@@ -508,7 +508,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J29_AdiarIngresso()
+    Public Sub AdiarIngresso()
         Envia("Sara Adiar", Nothing, Linha(1, Escola1, Agr), Linha(2, Escola2, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Sara Adiar")
@@ -528,7 +528,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J30_OpcaoCondicionalParaOJI()
+    Public Sub OpcaoCondicionalParaOJI()
         Envia("Tiago Condicional", Sub(c) c.DataNascimento = New Date(Ano - 6, 11, 10), Linha(1, Escola2, Agr))
         Using t As New Tab1(5)
             Dim f = t.Ficha("Tiago Condicional")
@@ -543,7 +543,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J31_OpcaoParaOCursoQueFrequenta()
+    Public Sub OpcaoParaOCursoQueFrequenta()
         Db.Exec("delete from i_identaluno where numeroprocesso = 990301")
         Matricula(Escolaridade.Aluno("Ulisses Repete", 990301), Ano - 1, 14, curso:=636)
         Envia("Ulisses Repete", Sub(c)
@@ -565,7 +565,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J32_IrmaosDeVariasCandidaturas()
+    Public Sub IrmaosDeVariasCandidaturas()
         Inscrito(990401, "Bruno Costa Reis", 7)
         Envia("Vera Costa Reis", Sub(c) c.LinhasCandidatura(0).TemIrmaosNaEscola = True, Linha(1, Escola1, Agr))
         Envia("Xavier Lopes", Sub(c) c.LinhasCandidatura(0).TemIrmaosNaEscola = True, Linha(1, Escola2, Agr))
@@ -587,7 +587,7 @@ Public Class Tab1Tests
     End Sub
 
     <Fact>
-    Public Sub J33_CandidaturaMudancaDeCurso()
+    Public Sub CandidaturaMudancaDeCurso()
         AlunoSecundario(990501, 278)
         Using t As New Tab1(14, inovar:=True)
             Dim abre = Function()
@@ -624,7 +624,7 @@ Public Class Tab1Tests
         End Using
     End Sub
 
-    ' ---- The rules under the jobs ----
+    ' ---- The rules underneath ----
 
     <Fact>
     Public Sub AreasInfluencia_ReclamacaoERecusasDaCentral()
